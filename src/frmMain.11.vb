@@ -1,0 +1,308 @@
+Option Strict On
+Imports CANCtrl
+
+Partial Public Class frmMain
+    Inherits System.Windows.Forms.Form
+
+#Region "CAN Filters"
+    Private Sub CaptureCANIDToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CaptureCANIDToolStripMenuItem.Click
+        Dim str1 As String
+        Dim i As Integer
+        Dim Extended As Integer = -1
+        Dim CaptureCANID_Input As String
+        Dim MaskCANID_Input As String
+        ' The menu item works as a toggle: clicking it while unchecked asks for a new filter, and
+        ' clicking it while checked clears the filter.
+        If CaptureCANIDToolStripMenuItem.Checked = False Then
+            If Capture_CANID_old <> -1 Then
+                If (Capture_CANID_old And &H40000000) <> 0 Then
+                    ' The previous ID is offered only if its frame type is allowed under the
+                    ' current protocol: no extended IDs for CANOpen and no standard IDs for J1939.
+                    If Me.Protocol <> 2 Then
+                        CaptureCANID_Input = (Capture_CANID_old And &H1FFFFFFF).ToString("X") + "x"
+                    Else
+                        CaptureCANID_Input = ""
+                    End If
+                Else
+                    If Me.Protocol <> 1 Then
+                        CaptureCANID_Input = (Capture_CANID_old And &H7FF).ToString("X")
+                    Else
+                        CaptureCANID_Input = ""
+                    End If
+                End If
+                str1 = InputBox("Please input Hex CAN BUS ID you want to capture (29Bits ID with suffix x):", "Capture CAN ID", CaptureCANID_Input)
+            Else
+                str1 = InputBox("Please input Hex CAN BUS ID you want to capture (29Bits ID with suffix x):", "Capture CAN ID")
+            End If
+
+            ' Pressing Cancel in InputBox returns an empty string, which ends up at the "must
+            ' input" message below.
+            str1 = str1.Trim
+            If str1 <> "" Then
+                str1 = str1.ToLower()
+            Else
+                MessageBox.Show("You must input CAN ID in hex")
+                Capture_CANID = -1
+                Exit Sub
+            End If
+
+            ' A trailing "x" selects a 29-bit ID. It is removed before the hex parse, so it never
+            ' reaches Convert.ToInt32.
+            If str1.Last = "x"c Then
+                Extended = &H40000000
+                str1 = str1.Substring(0, Len(str1) - 1)
+                If Me.Protocol = 2 Then
+                    MessageBox.Show("CAN ID can not be extended for CANOpen")
+                    Capture_CANID = -1
+                    Exit Sub
+                End If
+            Else
+                Extended = 0
+                If Me.Protocol = 1 Then
+                    MessageBox.Show("CAN ID can not be standard for J1939")
+                    Capture_CANID = -1
+                    Exit Sub
+                End If
+            End If
+
+            ' Every failed check sets Capture_CANID to -1, so a half-validated value never remains
+            ' as the active filter.
+            Try
+                Capture_CANID = Convert.ToInt32(str1, 16)
+            Catch ex As Exception
+                MessageBox.Show("You must input CAN ID in hex")
+                Capture_CANID = -1
+                Exit Sub
+            End Try
+
+            If Extended = &H40000000 Then
+                If Capture_CANID > &H1FFFFFFF Then
+                    MessageBox.Show("Cappure extended CAN ID in hex must be 0x to 1FFFFFFFx")
+                    Capture_CANID = -1
+                    Exit Sub
+                End If
+                ' A mask of 0 is treated as unset, and the prompt then offers the full mask, which
+                ' compares every ID bit.
+                If Capture_Mask = 0 Then
+                    Capture_Mask = &H1FFFFFFF
+                End If
+                ' The flag bit is stripped so that only the 29 ID bits are shown for editing.
+                CaptureCANID_Input = (Capture_Mask And &H1FFFFFFF).ToString("X")
+                MaskCANID_Input = InputBox("Please input Hex CAN BUS ID Mask for CAN BUS ID you want to capture (bit value 0 means don't care):", "Capture CAN ID Mask", CaptureCANID_Input)
+            Else
+                If Capture_CANID > &H7FF Then
+                    MessageBox.Show("Cappure standard CAN ID in hex must be 0 to 7FF")
+                    Capture_CANID = -1
+                    Exit Sub
+                End If
+                ' A mask left from an extended filter still carries the flag bit and is above 7FF.
+                ' It is clamped to the full standard mask, so 5FFFFFFF shows as 7FF.
+                If Capture_Mask >= &H7FF Then
+                    Capture_Mask = &H7FF
+                End If
+                If Capture_Mask = 0 Then
+                    Capture_Mask = &H7FF
+                End If
+                CaptureCANID_Input = (Capture_Mask).ToString("X")
+                MaskCANID_Input = InputBox("Please input Hex CAN BUS ID Mask for CAN BUS ID you want to capture (bit value 0 means don't care):", "Capture CAN ID Mask", CaptureCANID_Input)
+            End If
+
+            Try
+                ' The mask must be plain hex with no suffix. Anything that fails to parse,
+                ' including a cancelled prompt, leaves the filter off.
+                i = Convert.ToInt32(MaskCANID_Input, 16)
+            Catch ex As Exception
+                MessageBox.Show("You must input CAN ID Mask in hex, and don't have suffix 'x' ")
+                Capture_CANID = -1
+                Exit Sub
+            End Try
+            If Extended = &H40000000 Then
+                If i > &H1FFFFFFF Then
+                    MessageBox.Show("Cappure extended CAN ID Mask in hex must be 0 to 1FFFFFFF")
+                    Capture_CANID = -1
+                    Exit Sub
+                End If
+            Else
+                If i > &H7FF Then
+                    MessageBox.Show("Cappure standard CAN ID Mask in hex must be 0 to 7FF")
+                    Capture_CANID = -1
+                    Exit Sub
+                End If
+            End If
+            ' The flag bit &H40000000 marks a filter as extended, both here and in Capture_CANID.
+            ' Since i is at most 1FFFFFFF, adding the flag equals a bitwise Or. For example, mask
+            ' 1FFFFFFF becomes 5FFFFFFF.
+            Capture_Mask = i + Extended
+            CaptureCANIDToolStripMenuItem.Checked = True
+
+            ' The same encoding applies to the ID: 18FEF100 entered as extended is stored as
+            ' 58FEF100. The value is kept in Capture_CANID_old so the next prompt can offer it
+            ' again.
+            Capture_CANID = Capture_CANID + CInt(Extended)
+            Capture_CANID_old = Capture_CANID
+
+        Else
+            ' Only the active ID is cleared. Capture_Mask and Capture_CANID_old are kept so the
+            ' next prompt can prefill them.
+            CaptureCANIDToolStripMenuItem.Checked = False
+            Capture_CANID = -1
+        End If
+    End Sub
+#End Region
+
+#Region "Variable load and Save"
+
+    ''' <summary>
+    ''' The saved settings record. captureCANID and captureMask use the same flag-bit encoding as
+    ''' the filter fields. Renaming or retyping fields can stop previously serialized data from
+    ''' loading.
+    ''' </summary>
+    <Serializable()>
+    Structure VariableConfigDate
+        Dim Protocol As Byte
+        Dim ID_DisplayInDecimal As Boolean
+        Dim Data_DisplayInDecimal As Boolean
+        Dim TerminationON As Boolean
+        Dim CANBaudRate As UInteger
+        Dim ComPortNumber As String
+        Dim LogFile As String
+        Dim EnableLogFile As Boolean
+        Dim captureCANID As Integer
+        Dim captureMask As Integer
+    End Structure
+#End Region
+
+#Region "Transmit Once"
+    ''' <summary>
+    ''' These records are marked Serializable so that transmit jobs can be stored. The same rule
+    ''' about renaming or retyping fields applies.
+    ''' </summary>
+    <Serializable()> _
+    Structure TransmitOnceJ1939
+        Dim PGN As Integer
+        Dim PS As Int16
+        Dim SA As Int16
+        Dim Pri_index As Byte
+        Dim Res As SByte
+        Dim Page As SByte
+        Dim dlc_index As Byte
+        Dim D1 As Int16
+        Dim D2 As Int16
+        Dim D3 As Int16
+        Dim D4 As Int16
+        Dim D5 As Int16
+        Dim D6 As Int16
+        Dim D7 As Int16
+        Dim D8 As Int16
+    End Structure
+
+    <Serializable()>
+    Structure TransmitOnceCANOpen
+        Dim ObjIDtype_index As Byte
+        Dim Node_ID As Int16
+        Dim dlc_index As Byte
+        Dim D1 As Int16
+        Dim D2 As Int16
+        Dim D3 As Int16
+        Dim D4 As Int16
+        Dim D5 As Int16
+        Dim D6 As Int16
+        Dim D7 As Int16
+        Dim D8 As Int16
+        Dim SpecialCOBID As Boolean
+        Dim COBID As Int16
+        Dim RTR As Boolean
+    End Structure
+
+    <Serializable()>
+    Structure TransmitOnceNoProtocol
+        Dim CANID As Integer
+        Dim extend As Boolean
+        Dim dlc_index As Byte
+        Dim D1 As Int16
+        Dim D2 As Int16
+        Dim D3 As Int16
+        Dim D4 As Int16
+        Dim D5 As Int16
+        Dim D6 As Int16
+        Dim D7 As Int16
+        Dim D8 As Int16
+        Dim RTR As Boolean
+    End Structure
+#End Region
+
+#Region "TransmitPeriod"
+
+    <Serializable()> _
+    Structure TransmitPriodJ1939
+        Dim PGN As Integer
+        Dim PS As Int16
+        Dim SA As Int16
+        Dim Pri_index As Byte
+        Dim Res As SByte
+        Dim Page As SByte
+        Dim dlc_index As Byte
+        Dim mode_index As Byte
+        Dim startPos_index As Byte
+        Dim ByteQty_index As Byte
+        Dim D1 As Int16
+        Dim D2 As Int16
+        Dim D3 As Int16
+        Dim D4 As Int16
+        Dim D5 As Int16
+        Dim D6 As Int16
+        Dim D7 As Int16
+        Dim D8 As Int16
+        Dim Periods As String
+        Dim Sync As Boolean
+    End Structure
+
+    <Serializable()> _
+    Structure TransmitPriodCANOpen
+        Dim ObjIDtype_index As Byte
+        Dim Node_ID As Int16
+        Dim dlc_index As Byte
+        Dim mode_index As Byte
+        Dim startPos_index As Byte
+        Dim ByteQty_index As Byte
+        Dim D1 As Int16
+        Dim D2 As Int16
+        Dim D3 As Int16
+        Dim D4 As Int16
+        Dim D5 As Int16
+        Dim D6 As Int16
+        Dim D7 As Int16
+        Dim D8 As Int16
+        Dim Periods As String
+        Dim Sync As Boolean
+        Dim SpecialCOBID As Boolean
+        Dim COBID As Int16
+    End Structure
+
+    <Serializable()> _
+    Structure TransmitPriodNoProtocol
+        Dim CANID As Integer
+        Dim extend As Boolean
+        Dim dlc_index As Byte
+        Dim mode_index As Byte
+        Dim startPos_index As Byte
+        Dim ByteQty_index As Byte
+        Dim D1 As Int16
+        Dim D2 As Int16
+        Dim D3 As Int16
+        Dim D4 As Int16
+        Dim D5 As Int16
+        Dim D6 As Int16
+        Dim D7 As Int16
+        Dim D8 As Int16
+        Dim Periods As String
+        Dim Sync As Boolean
+    End Structure
+#End Region
+
+#Region "Common Function"
+    Public Delegate Sub setStatusStripLabelBackColor_Delegate(ByVal StatusStrip As StatusStrip, ByVal name As String, ByVal color As Color)
+
+#End Region
+
+End Class
