@@ -771,6 +771,65 @@ Partial Public Class frmMain
 
     End Sub
 
+    ''' <summary>
+    ''' Starts the analyzer when it is stopped and stops it when it runs. Starting hands the rows of
+    ''' the shown periodic window to the adapter; a row it refuses keeps the analyzer stopped.
+    ''' </summary>
+    Private Sub Start_Stop_Handle()
+        If CANEnabled = False Then
+            Dim QTY As Byte
+            Dim ID() As UInt32, DLC() As Byte, Mode() As Byte, StartNo() As Byte, ByteQTY() As Byte, WDValue() As UInt64, Periods() As UInt16
+            Dim periodWin As Object = transmitWinPeriod
+            If Protocol = Protocols.J1939 Then periodWin = transmitWinPeriodJ1939
+            If Protocol = Protocols.CANOpen Then periodWin = transmitWinPeriodCANOpen
+            If periodWin.Visible AndAlso periodWin.getConfig(QTY, ID, DLC, Mode, StartNo, ByteQTY, WDValue, Periods) = False Then
+                ToolStripButton1.Checked = False
+                Exit Sub
+            End If
+
+            If EnableLogFile Then
+                FS_Log = New FileStream(LogFile, FileMode.Append, FileAccess.Write)
+                StreamWrite_Log = New StreamWriter(FS_Log)
+            End If
+            CanCtrl1.ComPort = ComPortNumber
+            CanCtrl1.BaudRate = CANBaudRate
+            CanCtrl1.Termination = TerminationON
+            For i As Byte = 1 To QTY
+                CanCtrl1.SetTxWatchdog_Sync(i - 1, ID(i - 1), DLC(i - 1), Mode(i - 1), StartNo(i - 1), ByteQTY(i - 1), WDValue(i - 1), Periods(i - 1))
+            Next
+            CanCtrl1.Open_Sync()
+            CANEnabled = True
+        Else
+            CANEnabled = False
+            CanCtrl1.Close_Sync()
+            If StreamWrite_Log IsNot Nothing Then StreamWrite_Log.Close()
+            StreamWrite_Log = Nothing
+        End If
+
+        OpenTransmitFileToolStripMenuItem.Enabled = (Not CANEnabled)
+        ProtocolSetupToolStripMenuItem.Enabled = (Not CANEnabled)
+        HaToolStripMenuItem.Enabled = (Not CANEnabled)
+        OpenLogFileToolStripMenuItem.Enabled = (Not CANEnabled)
+        LogFileSetupToolStripMenuItem.Enabled = (Not CANEnabled)
+        OpenAllToolWindowsToolStripMenuItem.Enabled = (Not CANEnabled)
+        TransmitPeriodicallyToolStripMenuItem.Enabled = (Not CANEnabled)
+        If CANEnabled Then
+            ToolStripStatusToolEnable.Text = "  CAN Bus Analyzer Running"
+            ToolStripButton1.Image = My.Resources.Resources.myRunning
+            ToolStripButton1.Text = "Stop CAN Bus Analyzer"
+            StartToolStripMenuItem.Text = "Stop"
+        Else
+            ToolStripStatusToolEnable.Text = "  CAN Bus Analyzer Stopped"
+            ToolStripButton1.Image = My.Resources.Resources.myRunning2
+            ToolStripButton1.Text = "Start CAN Bus Analyzer"
+            StartToolStripMenuItem.Text = "Start"
+        End If
+        ToolStripButton1.Checked = CANEnabled
+        For Each win As Object In New Object() {transmitWinOnce, transmitWinPeriod, transmitWinOnceJ1939, transmitWinPeriodJ1939, transmitWinOnceCANOpen, transmitWinPeriodCANOpen}
+            If win.IsDisposed = False Then win.setSendButtonState(CANEnabled)
+        Next
+    End Sub
+
     Private Sub frmMain_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Set before anything else, so it is already True while CAN is stopped and the tool
         ' windows are closed below.

@@ -1,0 +1,128 @@
+Imports System.IO
+Imports System.Threading
+Imports System.Runtime.ExceptionServices
+
+' The windows share frmMain's Shared tables and the working directory, so tests run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Opens the main window the way the program does (its My.Forms default instance), on an STA
+''' thread of its own, in a new temp working directory, and closes it after the test.
+''' </summary>
+Public Module Harness
+
+    Public Sub WithMain(ByVal body As Action(Of frmMain), Optional ByVal workDir As String = Nothing)
+        If workDir Is Nothing Then workDir = NewDir()
+        Dim failure As ExceptionDispatchInfo = Nothing
+        Dim t As New Thread(
+            Sub()
+                Directory.SetCurrentDirectory(workDir)
+                frmMain.IamCloseingApp = False
+                frmMain.PauseDisplay = False
+                frmMain.getSignal4fixedWin = 1
+                frmMain.getSignal4RollingWin = 1
+                Dim main As frmMain = CAN_Analyzer.My.MyProject.Forms.frmMain
+                Try
+                    main.Show()
+                    Application.DoEvents()
+                    body(main)
+                Catch ex As Exception
+                    failure = ExceptionDispatchInfo.Capture(ex)
+                Finally
+                    Try
+                        main.Close()
+                        main.Dispose()
+                    Catch ex As Exception
+                        If failure Is Nothing Then failure = ExceptionDispatchInfo.Capture(ex)
+                    End Try
+                End Try
+            End Sub)
+        t.SetApartmentState(ApartmentState.STA)
+        t.Start()
+        t.Join()
+        If failure IsNot Nothing Then failure.Throw()
+    End Sub
+
+    Public Function NewDir() As String
+        Dim d As String = Path.Combine(Path.GetTempPath(), "cananalyzer-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(d)
+        Return d
+    End Function
+
+    ''' <summary>Pumps messages until cond holds or ms pass; returns cond.</summary>
+    Public Function PumpUntil(ByVal cond As Func(Of Boolean), Optional ByVal ms As Integer = 5000) As Boolean
+        Dim sw As Stopwatch = Stopwatch.StartNew()
+        Do
+            Application.DoEvents()
+            If cond() Then Return True
+            Thread.Sleep(10)
+        Loop While sw.ElapsedMilliseconds < ms
+        Return cond()
+    End Function
+
+    Public Sub Pump(ByVal ms As Integer)
+        PumpUntil(Function() False, ms)
+    End Sub
+
+    ''' <summary>
+    ''' Answers the next modal dialog (InputBox, MsgBox, ShowDialog) from a timer: handler gets the
+    ''' dialog form. The texts it showed are collected in seen.
+    ''' </summary>
+    Public Sub OnDialog(ByVal handler As Action(Of Form), Optional ByVal seen As List(Of String) = Nothing)
+        Dim timer As New System.Windows.Forms.Timer With {.Interval = 50}
+        AddHandler timer.Tick,
+            Sub()
+                For Each f As Form In Application.OpenForms
+                    If f.Modal AndAlso f.Visible Then
+                        timer.Stop()
+                        timer.Dispose()
+                        If seen IsNot Nothing Then seen.Add(AllText(f))
+                        handler(f)
+                        Return
+                    End If
+                Next
+            End Sub
+        timer.Start()
+    End Sub
+
+    ''' <summary>Closes the next modal dialog with its first button (OK), collecting its texts.</summary>
+    Public Sub Acknowledge(ByVal seen As List(Of String))
+        OnDialog(Sub(f) Controls(f).OfType(Of Button)().First().PerformClick(), seen)
+    End Sub
+
+    ''' <summary>Types text into the next InputBox and presses OK.</summary>
+    Public Sub AnswerInput(ByVal text As String)
+        OnDialog(Sub(f)
+                     Controls(f).OfType(Of TextBox)().First().Text = text
+                     f.AcceptButton.PerformClick()
+                 End Sub)
+    End Sub
+
+    Public Function Controls(ByVal parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Controls(c)))
+    End Function
+
+    Public Function AllText(ByVal parent As Control) As String
+        Return parent.Text & " | " & String.Join(" | ", Controls(parent).Select(Function(c) c.Text))
+    End Function
+
+    Public Function Child(Of T As Form)(ByVal main As frmMain) As T
+        Return main.MdiChildren.OfType(Of T)().First()
+    End Function
+
+    ''' <summary>The control at a column and row of a window's data table.</summary>
+    Public Function Cell(ByVal table As TableLayoutPanel, ByVal col As Integer, ByVal row As Integer) As Control
+        Return table.GetControlFromPosition(col, row)
+    End Function
+
+    ''' <summary>The texts of one row of a data table, joined by spaces.</summary>
+    Public Function RowText(ByVal table As TableLayoutPanel, ByVal row As Integer) As String
+        Return String.Join(" ", Enumerable.Range(0, table.ColumnCount).Select(Function(c) If(Cell(table, c, row)?.Text, "")))
+    End Function
+
+    ''' <summary>All rows of a data table as text.</summary>
+    Public Function TableText(ByVal table As TableLayoutPanel) As String
+        Return String.Join(vbLf, Enumerable.Range(0, table.RowCount).Select(Function(r) RowText(table, r)))
+    End Function
+
+End Module
