@@ -17,10 +17,13 @@ Public Module Harness
         Dim t As New Thread(
             Sub()
                 Directory.SetCurrentDirectory(workDir)
-                frmMain.IamCloseingApp = False
-                frmMain.PauseDisplay = False
-                frmMain.getSignal4fixedWin = 1
-                frmMain.getSignal4RollingWin = 1
+                ' frmMain's Shared tables start as in a new process: its type initializer runs again.
+                GetType(frmMain).TypeInitializer.Invoke(Nothing, Nothing)
+                frmMain.CANOpenTPDOx_FromOnce = Nothing
+                frmMain.CANOpenTPDOx_FromPeriods = Nothing
+                frmMain.CANOpenRPDOx_FromOnce = Nothing
+                frmMain.CANOpenRPDOx_FromPeriods = Nothing
+                frmMain.CANOpenSYNC = Nothing
                 Dim main As frmMain = CAN_Analyzer.My.MyProject.Forms.frmMain
                 Try
                     main.Show()
@@ -72,15 +75,13 @@ Public Module Harness
         Dim timer As New System.Windows.Forms.Timer With {.Interval = 50}
         AddHandler timer.Tick,
             Sub()
-                For Each f As Form In Application.OpenForms
-                    If f.Modal AndAlso f.Visible Then
-                        timer.Stop()
-                        timer.Dispose()
-                        If seen IsNot Nothing Then seen.Add(AllText(f))
-                        handler(f)
-                        Return
-                    End If
-                Next
+                ' The newest open dialog, so a message box over a dialog is answered first.
+                Dim f As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(o) o.Modal AndAlso o.Visible AndAlso o.DialogResult = DialogResult.None)
+                If f Is Nothing Then Return
+                timer.Stop()
+                timer.Dispose()
+                If seen IsNot Nothing Then seen.Add(AllText(f))
+                handler(f)
             End Sub
         timer.Start()
     End Sub

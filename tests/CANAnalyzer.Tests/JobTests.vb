@@ -1,0 +1,234 @@
+Imports System.IO
+
+''' <summary>One short test per job of the main window's menus that no issue test takes.</summary>
+Public Class JobTests
+
+    ''' <summary>Starts the analyzer and sends one plain-CAN frame from the once window's first row.</summary>
+    Private Shared Sub SendOnce(ByVal main As frmMain, ByVal id As String, ParamArray data() As String)
+        Dim once = Child(Of frmTransmitOnceNoProtocol)(main)
+        Cell(once.tloData, 0, 0).Text = id
+        CType(Cell(once.tloData, 1, 0), ComboBox).SelectedIndex = data.Length
+        For i As Integer = 0 To data.Length - 1
+            Cell(once.tloData, 3 + i, 0).Text = data(i)
+        Next
+        CType(Cell(once.tloData, 11, 0), Button).PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub ComPortDialogSetsThePortShownAndHandedToTheAdapter()
+        WithMain(Sub(main)
+                     Dim chosen As String = frmMain.ComPortNumber
+                     OnDialog(Sub(f)
+                                  Dim combo = Controls(f).OfType(Of ComboBox)().First()
+                                  combo.SelectedIndex = combo.Items.Count - 1
+                                  chosen = CStr(combo.SelectedItem)
+                                  CType(f, DiaCOMport).OK_Button.PerformClick()
+                              End Sub)
+                     main.USBCOMPortNumberToolStripMenuItem.PerformClick()
+                     Assert.Equal(chosen, main.ToolStripStatusCOM_name.Text)
+                     main.StartToolStripMenuItem.PerformClick()
+                     Assert.Equal(chosen, main.CanCtrl1.ComPort)
+                     main.StartToolStripMenuItem.PerformClick()
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub BaudRateOutsideItsRulesIsRefusedAndTheRateAndTerminationReachTheAdapter()
+        WithMain(Sub(main)
+                     For Each bad As String In {"40k", "2M", "70000", "abc"}
+                         Dim seen As New List(Of String)
+                         AnswerInput(bad)
+                         Acknowledge(seen)
+                         main.CANBaudRateToolStripMenuItem.PerformClick()
+                         Assert.Contains("CAN BUS Baud Rate Setting Error", seen.Single())
+                     Next
+                     Assert.Equal("   CAN Baud Rate:250000 bps  ", main.ToolStripStatusBaudRate.Text)
+
+                     AnswerInput("1M")
+                     main.CANBaudRateToolStripMenuItem.PerformClick()
+                     main.BusTerminationToolStripMenuItem.PerformClick()
+                     Assert.Equal("Terminator Resistor ON", main.ToolStripStatusTerminator.Text)
+                     main.StartToolStripMenuItem.PerformClick()
+                     Assert.Equal(1000000L, main.CanCtrl1.BaudRate)
+                     Assert.True(main.CanCtrl1.Termination)
+                     main.StartToolStripMenuItem.PerformClick()
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub LogFileSetupNamesEnablesAndClearsTheLog()
+        WithMain(Sub(main)
+                     OnDialog(Sub(f)
+                                  Dim dia = CType(f, DiaLogFileName)
+                                  dia.txtFilename.Text = "bus.log"
+                                  dia.chkEnableLog.Checked = True
+                                  dia.OK_Button.PerformClick()
+                              End Sub)
+                     main.LogFileSetupToolStripMenuItem.PerformClick()
+                     Assert.Equal("bus.log", frmMain.LogFile)
+                     Assert.True(frmMain.EnableLogFile)
+
+                     File.WriteAllText("bus.log", "old frames")
+                     OnDialog(Sub(f)
+                                  Dim dia = CType(f, DiaLogFileName)
+                                  OnDialog(Sub(box) Controls(box).OfType(Of Button)().First().PerformClick())
+                                  dia.btnClear.PerformClick()
+                                  dia.Cancel_Button.PerformClick()
+                              End Sub)
+                     main.LogFileSetupToolStripMenuItem.PerformClick()
+                     Assert.Equal(0L, New FileInfo("bus.log").Length)
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ProtocolSetupSwitchesTheToolWindows()
+        WithMain(Sub(main)
+                     main.FixedTraceToolStripMenuItem.PerformClick()
+                     Dim plain = Child(Of frmFixedTraceNoProtocol)(main)
+                     main.CANOpenToolStripMenuItem.PerformClick()
+                     Assert.False(main.NoProtocolToolStripMenuItem.Checked)
+                     Assert.Equal("CANOpen", main.ToolStripStatusProtocol.Text)
+                     Assert.True(plain.IsDisposed)
+                     main.FixedTraceToolStripMenuItem.PerformClick()
+                     Assert.True(Child(Of frmFixedTraceCANOpen)(main).Visible)
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ViewFormatTogglesRewriteTransmitRowsAndTrace()
+        WithMain(Sub(main)
+                     main.FixedTraceToolStripMenuItem.PerformClick()
+                     main.TransmitOnceToolStripMenuItem.PerformClick()
+                     main.StartToolStripMenuItem.PerformClick()
+                     SendOnce(main, "123", "11")
+                     Dim trace = Child(Of frmFixedTraceNoProtocol)(main)
+                     Assert.True(PumpUntil(Function() RowText(trace.tloData, 0).Contains("0x123")))
+
+                     main.CANIdInDECIMALToolStripMenuItem.PerformClick()
+                     main.CANDataInDECIMALToolStripMenuItem.PerformClick()
+                     Dim once = Child(Of frmTransmitOnceNoProtocol)(main)
+                     Assert.Equal("291", Cell(once.tloData, 0, 0).Text)
+                     Assert.Equal("17", Cell(once.tloData, 3, 0).Text)
+                     Assert.Equal("291", Cell(trace.tloData, 1, 0).Text)
+                     Assert.Equal("17", Cell(trace.tloData, 3, 0).Text)
+                     Assert.Equal("CAN id in HEX", main.CANIdInDECIMALToolStripMenuItem.Text)
+                     main.StartToolStripMenuItem.PerformClick()
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OpenAndCloseAllToolWindows()
+        WithMain(Sub(main)
+                     main.OpenAllToolWindowsToolStripMenuItem.PerformClick()
+                     Assert.Equal(4, main.MdiChildren.Count(Function(f) f.Visible))
+                     main.CloseAllToolWindowsToolStripMenuItem.PerformClick()
+                     Assert.Equal(0, main.MdiChildren.Length)
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FixedTracePauseHoldsAndClearEmptiesIt()
+        WithMain(Sub(main)
+                     main.FixedTraceToolStripMenuItem.PerformClick()
+                     main.TransmitOnceToolStripMenuItem.PerformClick()
+                     main.StartToolStripMenuItem.PerformClick()
+                     Dim trace = Child(Of frmFixedTraceNoProtocol)(main)
+                     SendOnce(main, "123", "11")
+                     Assert.True(PumpUntil(Function() RowText(trace.tloData, 0).Contains("0x11")))
+
+                     trace.PauseTraceToolStripMenuItem.PerformClick()
+                     SendOnce(main, "123", "22")
+                     Pump(300)
+                     Assert.Contains("0x11", RowText(trace.tloData, 0))
+                     trace.PauseTraceToolStripMenuItem.PerformClick()
+                     SendOnce(main, "123", "33")
+                     Assert.True(PumpUntil(Function() RowText(trace.tloData, 0).Contains("0x33")))
+
+                     trace.ClearTraceToolStripMenuItem.PerformClick()
+                     Assert.Equal(0, trace.tloData.Controls.Count)
+                     SendOnce(main, "456", "44")
+                     Assert.True(PumpUntil(Function() RowText(trace.tloData, 0).Contains("0x456")))
+                     Assert.DoesNotContain("0x123", TableText(trace.tloData))
+                     main.StartToolStripMenuItem.PerformClick()
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RollingTraceListsEveryFrameInTurn()
+        WithMain(Sub(main)
+                     main.RollingTraceToolStripMenuItem.PerformClick()
+                     main.TransmitOnceToolStripMenuItem.PerformClick()
+                     main.StartToolStripMenuItem.PerformClick()
+                     Dim rolling = Child(Of frmFixedTraceNoProtocol)(main)
+                     SendOnce(main, "123", "11")
+                     Assert.True(PumpUntil(Function() TableText(rolling.tloData).Contains("0x11")))
+                     SendOnce(main, "123", "22")
+                     Assert.True(PumpUntil(Function() TableText(rolling.tloData).Contains("0x22")))
+                     Assert.Contains("0x11", TableText(rolling.tloData))
+                     main.StartToolStripMenuItem.PerformClick()
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CapturedIdWithMaskTurnsMatchingRowsYellow()
+        WithMain(Sub(main)
+                     main.FixedTraceToolStripMenuItem.PerformClick()
+                     main.TransmitOnceToolStripMenuItem.PerformClick()
+                     OnDialog(Sub(f)
+                                  Controls(f).OfType(Of TextBox)().First().Text = "120"
+                                  AnswerInput("7F0")
+                                  f.AcceptButton.PerformClick()
+                              End Sub)
+                     main.CaptureCANIDToolStripMenuItem.PerformClick()
+                     Assert.True(main.CaptureCANIDToolStripMenuItem.Checked)
+                     main.StartToolStripMenuItem.PerformClick()
+                     SendOnce(main, "123", "11")
+                     Dim trace = Child(Of frmFixedTraceNoProtocol)(main)
+                     Assert.True(PumpUntil(Function() Cell(trace.tloData, 1, 0)?.BackColor = Color.Yellow), RowText(trace.tloData, 0))
+                     SendOnce(main, "456", "11")
+                     Assert.True(PumpUntil(Function() RowText(trace.tloData, 1).Contains("0x456")))
+                     Assert.NotEqual(Color.Yellow, Cell(trace.tloData, 1, 1).BackColor)
+                     main.StartToolStripMenuItem.PerformClick()
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub StartReportsTheAdapterErrorCountersAndNoBusOff()
+        WithMain(Sub(main)
+                     Assert.True(main.ToolStripStatusBusOFF.Visible)
+                     main.StartToolStripMenuItem.PerformClick()
+                     Assert.Equal("Tx ERR: 0", main.ToolStripStatusTxERR.Text)
+                     Assert.Equal("Rx ERR: 0", main.ToolStripStatusRxERR.Text)
+                     Assert.False(main.ToolStripStatusBusOFF.Visible)
+                     main.StartToolStripMenuItem.PerformClick()
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ExitWhileRunningStopsClosesWindowsAndSavesDefaults()
+        Dim dir As String = NewDir()
+        WithMain(Sub(main)
+                     frmMain.LogFile = "exit.log"
+                     frmMain.EnableLogFile = True
+                     main.TransmitOnceToolStripMenuItem.PerformClick()
+                     main.StartToolStripMenuItem.PerformClick()
+                     main.ExitToolStripMenuItem.PerformClick()
+                     Assert.True(main.IsDisposed OrElse main.MdiChildren.Length = 0)
+                 End Sub, dir)
+        Assert.True(File.Exists(Path.Combine(dir, "default.cfg")))
+        Using exclusive As New FileStream(Path.Combine(dir, "exit.log"), FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AboutBoxShowsTheProductAndItsDescription()
+        WithMain(Sub(main)
+                     Dim seen As New List(Of String)
+                     OnDialog(Sub(f) CType(f, AboutBox1).OKButton.PerformClick(), seen)
+                     main.AboutToolStripMenuItem.PerformClick()
+                     Assert.Contains("About CAN BUS Analyzer", seen.Single())
+                     Assert.Contains("Traces and transmits CAN", seen.Single())
+                 End Sub)
+    End Sub
+
+End Class
