@@ -582,16 +582,16 @@ ENDOFWITHCOBIDFORPDOX:
     ''' <summary>
     ''' Checks one row before sending and returns True only if the row can be sent. Each bad field
     ''' turns yellow, and fields that pass go back to the window color. The node ID is not parsed
-    ''' here; a yellow highlight left by txtNodeID_State_Leave counts as the node ID check. The two
+    ''' here; a yellow highlight left by txtNodeID_State_Leave, or a blank box, fails the row. The two
     ''' parameters choose the base for the COB-ID and for the data bytes.
     ''' </summary>
     Private Function verifyRowHEXDecimal(ByVal CANIDUseHexParameter As Boolean, ByVal DataUseHexParameter As Boolean, ByVal row As Integer) As Boolean
         Dim result As Boolean = False
         Dim ms As String
         Dim val As UInt32
-        ' Yellow left by the Leave handler marks an invalid node ID. The row is refused without
-        ' checking anything else.
-        If txtNodeID(row).BackColor = Color.Yellow Then
+        ' Yellow left by the Leave handler, or a blank box as Load restores a saved -1, marks an
+        ' invalid node ID. The row is refused without checking anything else.
+        If txtNodeID(row).BackColor = Color.Yellow Or Trim(txtNodeID(row).Text) = "" Then
             result = True
             Return False
         End If
@@ -1199,15 +1199,11 @@ END_OF_CONVERTION_OF_CS_B:
                 Next
             End If
         End If
-        ' Data boxes are converted one by one until the first hidden box past the DLC or the first
-        ' empty box. Any failure ends that row.
+        ' Data boxes are converted one by one, hidden ones too, and empty ones are passed over. Any
+        ' failure ends that row.
         If DataUseHex <> DataUseHexParameter Then
             If DataUseHexParameter Then '  hex
                 For index As Integer = 0 To 9
-                    ' Rows at DLC 0 have Data1 hidden and are skipped entirely.
-                    If txtData1(index).Visible = False Then
-                        GoTo END_OF_CONVERT_ROW
-                    End If
                     ms = Trim(txtData1(index).Text)
                     If ms.Length Then
                         Try
@@ -1227,154 +1223,130 @@ END_OF_CONVERTION_OF_CS_B:
                         ' The text is written only after a successful parse, so a failed box keeps
                         ' its old-base text.
                         txtData1(index).Text = "0x" + val.ToString("X2")
-                        If txtData2(index).Visible = False Then
-                            GoTo END_OF_CONVERT_ROW
-                        End If
-                        ms = Trim(txtData2(index).Text)
-                        If ms.Length Then
-                            Try
-                                val = Convert.ToUInt32(ms)
-                                If val > 255 Then
-                                    txtData2(index).BackColor = Color.Yellow
-                                    result = True
-                                    GoTo END_OF_CONVERT_ROW
-                                End If
-                            Catch ex As Exception
+                    End If
+                    ms = Trim(txtData2(index).Text)
+                    If ms.Length Then
+                        Try
+                            val = Convert.ToUInt32(ms)
+                            If val > 255 Then
                                 txtData2(index).BackColor = Color.Yellow
                                 result = True
                                 GoTo END_OF_CONVERT_ROW
-                            End Try
-                            txtData2(index).BackColor = SystemColors.Window
-                            txtData2(index).Text = "0x" + val.ToString("X2")
-                            If txtData3(index).Visible = False Then
+                            End If
+                        Catch ex As Exception
+                            txtData2(index).BackColor = Color.Yellow
+                            result = True
+                            GoTo END_OF_CONVERT_ROW
+                        End Try
+                        txtData2(index).BackColor = SystemColors.Window
+                        txtData2(index).Text = "0x" + val.ToString("X2")
+                    End If
+                    ms = Trim(txtData3(index).Text)
+                    If ms.Length Then
+                        Try
+                            val = Convert.ToUInt32(ms)
+                            If val > 255 Then
+                                txtData3(index).BackColor = Color.Yellow
+                                result = True
                                 GoTo END_OF_CONVERT_ROW
                             End If
-                            ms = Trim(txtData3(index).Text)
-                            If ms.Length Then
-                                Try
-                                    val = Convert.ToUInt32(ms)
-                                    If val > 255 Then
-                                        txtData3(index).BackColor = Color.Yellow
-                                        result = True
-                                        GoTo END_OF_CONVERT_ROW
-                                    End If
-                                Catch ex As Exception
-                                    txtData3(index).BackColor = Color.Yellow
-                                    result = True
-                                    GoTo END_OF_CONVERT_ROW
-                                End Try
-                                txtData3(index).BackColor = SystemColors.Window
-                                txtData3(index).Text = "0x" + val.ToString("X2")
-                                If txtData4(index).Visible = False Then
-                                    GoTo END_OF_CONVERT_ROW
-                                End If
-                                ms = Trim(txtData4(index).Text)
-                                If ms.Length Then
-                                    Try
-                                        val = Convert.ToUInt32(ms)
-                                        If val > 255 Then
-                                            txtData4(index).BackColor = Color.Yellow
-                                            result = True
-                                            GoTo END_OF_CONVERT_ROW
-                                        End If
-                                    Catch ex As Exception
-                                        txtData4(index).BackColor = Color.Yellow
-                                        result = True
-                                        GoTo END_OF_CONVERT_ROW
-                                    End Try
-                                    txtData4(index).BackColor = SystemColors.Window
-                                    txtData4(index).Text = "0x" + val.ToString("X2")
-                                    If txtData5(index).Visible = False Then
-                                        GoTo END_OF_CONVERT_ROW
-                                    End If
-                                    ms = Trim(txtData5(index).Text)
-                                    If ms.Length Then
-                                        Try
-                                            val = Convert.ToUInt32(ms)
-                                            If val > 255 Then
-                                                txtData5(index).BackColor = Color.Yellow
-                                                result = True
-                                                GoTo END_OF_CONVERT_ROW
-                                            End If
-                                        Catch ex As Exception
-                                            txtData5(index).BackColor = Color.Yellow
-                                            result = True
-                                            GoTo END_OF_CONVERT_ROW
-                                        End Try
-                                        txtData5(index).BackColor = SystemColors.Window
-                                        txtData5(index).Text = "0x" + val.ToString("X2")
-                                        If txtData6(index).Visible = False Then
-                                            GoTo END_OF_CONVERT_ROW
-                                        End If
-                                        ms = Trim(txtData6(index).Text)
-                                        If ms.Length Then
-                                            Try
-                                                val = Convert.ToUInt32(ms)
-                                                If val > 255 Then
-                                                    txtData6(index).BackColor = Color.Yellow
-                                                    result = True
-                                                    GoTo END_OF_CONVERT_ROW
-                                                End If
-                                            Catch ex As Exception
-                                                txtData6(index).BackColor = Color.Yellow
-                                                result = True
-                                                GoTo END_OF_CONVERT_ROW
-                                            End Try
-                                            txtData6(index).BackColor = SystemColors.Window
-                                            txtData6(index).Text = "0x" + val.ToString("X2")
-                                            If txtData7(index).Visible = False Then
-                                                GoTo END_OF_CONVERT_ROW
-                                            End If
-                                            ms = Trim(txtData7(index).Text)
-                                            If ms.Length Then
-                                                Try
-                                                    val = Convert.ToUInt32(ms)
-                                                    If val > 255 Then
-                                                        txtData7(index).BackColor = Color.Yellow
-                                                        result = True
-                                                        GoTo END_OF_CONVERT_ROW
-                                                    End If
-                                                Catch ex As Exception
-                                                    txtData7(index).BackColor = Color.Yellow
-                                                    result = True
-                                                    GoTo END_OF_CONVERT_ROW
-                                                End Try
-                                                txtData7(index).BackColor = SystemColors.Window
-                                                txtData7(index).Text = "0x" + val.ToString("X2")
-                                                If txtData8(index).Visible = False Then
-                                                    GoTo END_OF_CONVERT_ROW
-                                                End If
-                                                ms = Trim(txtData8(index).Text)
-                                                If ms.Length Then
-                                                    Try
-                                                        val = Convert.ToUInt32(ms)
-                                                        If val > 255 Then
-                                                            txtData8(index).BackColor = Color.Yellow
-                                                            result = True
-                                                            GoTo END_OF_CONVERT_ROW
-                                                        End If
-                                                    Catch ex As Exception
-                                                        txtData8(index).BackColor = Color.Yellow
-                                                        result = True
-                                                        GoTo END_OF_CONVERT_ROW
-                                                    End Try
-                                                    txtData8(index).BackColor = SystemColors.Window
-                                                    txtData8(index).Text = "0x" + val.ToString("X2")
-                                                End If
-                                            End If
-                                        End If
-                                    End If
-                                End If
+                        Catch ex As Exception
+                            txtData3(index).BackColor = Color.Yellow
+                            result = True
+                            GoTo END_OF_CONVERT_ROW
+                        End Try
+                        txtData3(index).BackColor = SystemColors.Window
+                        txtData3(index).Text = "0x" + val.ToString("X2")
+                    End If
+                    ms = Trim(txtData4(index).Text)
+                    If ms.Length Then
+                        Try
+                            val = Convert.ToUInt32(ms)
+                            If val > 255 Then
+                                txtData4(index).BackColor = Color.Yellow
+                                result = True
+                                GoTo END_OF_CONVERT_ROW
                             End If
-                        End If
+                        Catch ex As Exception
+                            txtData4(index).BackColor = Color.Yellow
+                            result = True
+                            GoTo END_OF_CONVERT_ROW
+                        End Try
+                        txtData4(index).BackColor = SystemColors.Window
+                        txtData4(index).Text = "0x" + val.ToString("X2")
+                    End If
+                    ms = Trim(txtData5(index).Text)
+                    If ms.Length Then
+                        Try
+                            val = Convert.ToUInt32(ms)
+                            If val > 255 Then
+                                txtData5(index).BackColor = Color.Yellow
+                                result = True
+                                GoTo END_OF_CONVERT_ROW
+                            End If
+                        Catch ex As Exception
+                            txtData5(index).BackColor = Color.Yellow
+                            result = True
+                            GoTo END_OF_CONVERT_ROW
+                        End Try
+                        txtData5(index).BackColor = SystemColors.Window
+                        txtData5(index).Text = "0x" + val.ToString("X2")
+                    End If
+                    ms = Trim(txtData6(index).Text)
+                    If ms.Length Then
+                        Try
+                            val = Convert.ToUInt32(ms)
+                            If val > 255 Then
+                                txtData6(index).BackColor = Color.Yellow
+                                result = True
+                                GoTo END_OF_CONVERT_ROW
+                            End If
+                        Catch ex As Exception
+                            txtData6(index).BackColor = Color.Yellow
+                            result = True
+                            GoTo END_OF_CONVERT_ROW
+                        End Try
+                        txtData6(index).BackColor = SystemColors.Window
+                        txtData6(index).Text = "0x" + val.ToString("X2")
+                    End If
+                    ms = Trim(txtData7(index).Text)
+                    If ms.Length Then
+                        Try
+                            val = Convert.ToUInt32(ms)
+                            If val > 255 Then
+                                txtData7(index).BackColor = Color.Yellow
+                                result = True
+                                GoTo END_OF_CONVERT_ROW
+                            End If
+                        Catch ex As Exception
+                            txtData7(index).BackColor = Color.Yellow
+                            result = True
+                            GoTo END_OF_CONVERT_ROW
+                        End Try
+                        txtData7(index).BackColor = SystemColors.Window
+                        txtData7(index).Text = "0x" + val.ToString("X2")
+                    End If
+                    ms = Trim(txtData8(index).Text)
+                    If ms.Length Then
+                        Try
+                            val = Convert.ToUInt32(ms)
+                            If val > 255 Then
+                                txtData8(index).BackColor = Color.Yellow
+                                result = True
+                                GoTo END_OF_CONVERT_ROW
+                            End If
+                        Catch ex As Exception
+                            txtData8(index).BackColor = Color.Yellow
+                            result = True
+                            GoTo END_OF_CONVERT_ROW
+                        End Try
+                        txtData8(index).BackColor = SystemColors.Window
+                        txtData8(index).Text = "0x" + val.ToString("X2")
                     End If
 END_OF_CONVERT_ROW:
                 Next
             Else    '  decimal
                 For index As Integer = 0 To 9
-                    If txtData1(index).Visible = False Then
-                        GoTo END_OF_CONVERT_ROW_B
-                    End If
                     ms = Trim(txtData1(index).Text)
                     If ms.Length Then
                         Try
@@ -1393,146 +1365,125 @@ END_OF_CONVERT_ROW:
                         End Try
                         txtData1(index).BackColor = SystemColors.Window
                         txtData1(index).Text = Convert.ToString(val)
-                        If txtData2(index).Visible = False Then
-                            GoTo END_OF_CONVERT_ROW_B
-                        End If
-                        ms = Trim(txtData2(index).Text)
-                        If ms.Length Then
-                            Try
-                                val = Convert.ToUInt32(ms, 16)
-                                If val > 255 Then
-                                    txtData2(index).BackColor = Color.Yellow
-                                    result = True
-                                    GoTo END_OF_CONVERT_ROW_B
-                                End If
-                            Catch ex As Exception
+                    End If
+                    ms = Trim(txtData2(index).Text)
+                    If ms.Length Then
+                        Try
+                            val = Convert.ToUInt32(ms, 16)
+                            If val > 255 Then
                                 txtData2(index).BackColor = Color.Yellow
                                 result = True
                                 GoTo END_OF_CONVERT_ROW_B
-                            End Try
-                            txtData2(index).BackColor = SystemColors.Window
-                            txtData2(index).Text = Convert.ToString(val)
-                            If txtData3(index).Visible = False Then
+                            End If
+                        Catch ex As Exception
+                            txtData2(index).BackColor = Color.Yellow
+                            result = True
+                            GoTo END_OF_CONVERT_ROW_B
+                        End Try
+                        txtData2(index).BackColor = SystemColors.Window
+                        txtData2(index).Text = Convert.ToString(val)
+                    End If
+                    ms = Trim(txtData3(index).Text)
+                    If ms.Length Then
+                        Try
+                            val = Convert.ToUInt32(ms, 16)
+                            If val > 255 Then
+                                txtData3(index).BackColor = Color.Yellow
+                                result = True
                                 GoTo END_OF_CONVERT_ROW_B
                             End If
-                            ms = Trim(txtData3(index).Text)
-                            If ms.Length Then
-                                Try
-                                    val = Convert.ToUInt32(ms, 16)
-                                    If val > 255 Then
-                                        txtData3(index).BackColor = Color.Yellow
-                                        result = True
-                                        GoTo END_OF_CONVERT_ROW_B
-                                    End If
-                                Catch ex As Exception
-                                    txtData3(index).BackColor = Color.Yellow
-                                    result = True
-                                    GoTo END_OF_CONVERT_ROW_B
-                                End Try
-                                txtData3(index).BackColor = SystemColors.Window
-                                txtData3(index).Text = Convert.ToString(val)
-                                If txtData4(index).Visible = False Then
-                                    GoTo END_OF_CONVERT_ROW_B
-                                End If
-                                ms = Trim(txtData4(index).Text)
-                                If ms.Length Then
-                                    Try
-                                        val = Convert.ToUInt32(ms, 16)
-                                        If val > 255 Then
-                                            txtData4(index).BackColor = Color.Yellow
-                                            result = True
-                                            GoTo END_OF_CONVERT_ROW_B
-                                        End If
-                                    Catch ex As Exception
-                                        txtData4(index).BackColor = Color.Yellow
-                                        result = True
-                                        GoTo END_OF_CONVERT_ROW_B
-                                    End Try
-                                    txtData4(index).BackColor = SystemColors.Window
-                                    txtData4(index).Text = Convert.ToString(val)
-                                    If txtData5(index).Visible = False Then
-                                        GoTo END_OF_CONVERT_ROW_B
-                                    End If
-                                    ms = Trim(txtData5(index).Text)
-                                    If ms.Length Then
-                                        Try
-                                            val = Convert.ToUInt32(ms, 16)
-                                            If val > 255 Then
-                                                txtData5(index).BackColor = Color.Yellow
-                                                result = True
-                                                GoTo END_OF_CONVERT_ROW_B
-                                            End If
-                                        Catch ex As Exception
-                                            txtData5(index).BackColor = Color.Yellow
-                                            result = True
-                                            GoTo END_OF_CONVERT_ROW_B
-                                        End Try
-                                        txtData5(index).BackColor = SystemColors.Window
-                                        txtData5(index).Text = Convert.ToString(val)
-                                        If txtData6(index).Visible = False Then
-                                            GoTo END_OF_CONVERT_ROW_B
-                                        End If
-                                        ms = Trim(txtData6(index).Text)
-                                        If ms.Length Then
-                                            Try
-                                                val = Convert.ToUInt32(ms, 16)
-                                                If val > 255 Then
-                                                    txtData6(index).BackColor = Color.Yellow
-                                                    result = True
-                                                    GoTo END_OF_CONVERT_ROW_B
-                                                End If
-                                            Catch ex As Exception
-                                                txtData6(index).BackColor = Color.Yellow
-                                                result = True
-                                                GoTo END_OF_CONVERT_ROW_B
-                                            End Try
-                                            txtData6(index).BackColor = SystemColors.Window
-                                            txtData6(index).Text = Convert.ToString(val)
-                                            If txtData7(index).Visible = False Then
-                                                GoTo END_OF_CONVERT_ROW_B
-                                            End If
-                                            ms = Trim(txtData7(index).Text)
-                                            If ms.Length Then
-                                                Try
-                                                    val = Convert.ToUInt32(ms, 16)
-                                                    If val > 255 Then
-                                                        txtData7(index).BackColor = Color.Yellow
-                                                        result = True
-                                                        GoTo END_OF_CONVERT_ROW_B
-                                                    End If
-                                                Catch ex As Exception
-                                                    txtData7(index).BackColor = Color.Yellow
-                                                    result = True
-                                                    GoTo END_OF_CONVERT_ROW_B
-                                                End Try
-                                                txtData7(index).BackColor = SystemColors.Window
-                                                txtData7(index).Text = Convert.ToString(val)
-                                                If txtData8(index).Visible = False Then
-                                                    GoTo END_OF_CONVERT_ROW_B
-                                                End If
-                                                ms = Trim(txtData8(index).Text)
-                                                If ms.Length Then
-                                                    Try
-                                                        val = Convert.ToUInt32(ms, 16)
-                                                        If val > 255 Then
-                                                            txtData8(index).BackColor = Color.Yellow
-                                                            result = True
-                                                            GoTo END_OF_CONVERT_ROW_B
-                                                        End If
-                                                    Catch ex As Exception
-                                                        txtData8(index).BackColor = Color.Yellow
-                                                        result = True
-                                                        GoTo END_OF_CONVERT_ROW_B
-                                                    End Try
-                                                    txtData8(index).BackColor = SystemColors.Window
-                                                    txtData8(index).Text = Convert.ToString(val)
-                                                End If
-                                            End If
-                                        End If
-                                    End If
-                                End If
+                        Catch ex As Exception
+                            txtData3(index).BackColor = Color.Yellow
+                            result = True
+                            GoTo END_OF_CONVERT_ROW_B
+                        End Try
+                        txtData3(index).BackColor = SystemColors.Window
+                        txtData3(index).Text = Convert.ToString(val)
+                    End If
+                    ms = Trim(txtData4(index).Text)
+                    If ms.Length Then
+                        Try
+                            val = Convert.ToUInt32(ms, 16)
+                            If val > 255 Then
+                                txtData4(index).BackColor = Color.Yellow
+                                result = True
+                                GoTo END_OF_CONVERT_ROW_B
                             End If
-                        End If
+                        Catch ex As Exception
+                            txtData4(index).BackColor = Color.Yellow
+                            result = True
+                            GoTo END_OF_CONVERT_ROW_B
+                        End Try
+                        txtData4(index).BackColor = SystemColors.Window
+                        txtData4(index).Text = Convert.ToString(val)
+                    End If
+                    ms = Trim(txtData5(index).Text)
+                    If ms.Length Then
+                        Try
+                            val = Convert.ToUInt32(ms, 16)
+                            If val > 255 Then
+                                txtData5(index).BackColor = Color.Yellow
+                                result = True
+                                GoTo END_OF_CONVERT_ROW_B
+                            End If
+                        Catch ex As Exception
+                            txtData5(index).BackColor = Color.Yellow
+                            result = True
+                            GoTo END_OF_CONVERT_ROW_B
+                        End Try
+                        txtData5(index).BackColor = SystemColors.Window
+                        txtData5(index).Text = Convert.ToString(val)
+                    End If
+                    ms = Trim(txtData6(index).Text)
+                    If ms.Length Then
+                        Try
+                            val = Convert.ToUInt32(ms, 16)
+                            If val > 255 Then
+                                txtData6(index).BackColor = Color.Yellow
+                                result = True
+                                GoTo END_OF_CONVERT_ROW_B
+                            End If
+                        Catch ex As Exception
+                            txtData6(index).BackColor = Color.Yellow
+                            result = True
+                            GoTo END_OF_CONVERT_ROW_B
+                        End Try
+                        txtData6(index).BackColor = SystemColors.Window
+                        txtData6(index).Text = Convert.ToString(val)
+                    End If
+                    ms = Trim(txtData7(index).Text)
+                    If ms.Length Then
+                        Try
+                            val = Convert.ToUInt32(ms, 16)
+                            If val > 255 Then
+                                txtData7(index).BackColor = Color.Yellow
+                                result = True
+                                GoTo END_OF_CONVERT_ROW_B
+                            End If
+                        Catch ex As Exception
+                            txtData7(index).BackColor = Color.Yellow
+                            result = True
+                            GoTo END_OF_CONVERT_ROW_B
+                        End Try
+                        txtData7(index).BackColor = SystemColors.Window
+                        txtData7(index).Text = Convert.ToString(val)
+                    End If
+                    ms = Trim(txtData8(index).Text)
+                    If ms.Length Then
+                        Try
+                            val = Convert.ToUInt32(ms, 16)
+                            If val > 255 Then
+                                txtData8(index).BackColor = Color.Yellow
+                                result = True
+                                GoTo END_OF_CONVERT_ROW_B
+                            End If
+                        Catch ex As Exception
+                            txtData8(index).BackColor = Color.Yellow
+                            result = True
+                            GoTo END_OF_CONVERT_ROW_B
+                        End Try
+                        txtData8(index).BackColor = SystemColors.Window
+                        txtData8(index).Text = Convert.ToString(val)
                     End If
 END_OF_CONVERT_ROW_B:
                 Next
@@ -1653,53 +1604,53 @@ END_OF_CONVERT_ROW_B:
         ' Base-16 ToByte accepts the 0x prefix.
         If DataUseHex Then
             If dlc > 0 Then
-                Data(0) = Convert.ToByte(txtData1(indx).Text, 16)
+                Data(0) = Convert.ToByte(Trim(txtData1(indx).Text), 16)
             End If
             If dlc > 1 Then
-                Data(1) = Convert.ToByte(txtData2(indx).Text, 16)
+                Data(1) = Convert.ToByte(Trim(txtData2(indx).Text), 16)
             End If
             If dlc > 2 Then
-                Data(2) = Convert.ToByte(txtData3(indx).Text, 16)
+                Data(2) = Convert.ToByte(Trim(txtData3(indx).Text), 16)
             End If
             If dlc > 3 Then
-                Data(3) = Convert.ToByte(txtData4(indx).Text, 16)
+                Data(3) = Convert.ToByte(Trim(txtData4(indx).Text), 16)
             End If
             If dlc > 4 Then
-                Data(4) = Convert.ToByte(txtData5(indx).Text, 16)
+                Data(4) = Convert.ToByte(Trim(txtData5(indx).Text), 16)
             End If
             If dlc > 5 Then
-                Data(5) = Convert.ToByte(txtData6(indx).Text, 16)
+                Data(5) = Convert.ToByte(Trim(txtData6(indx).Text), 16)
             End If
             If dlc > 6 Then
-                Data(6) = Convert.ToByte(txtData7(indx).Text, 16)
+                Data(6) = Convert.ToByte(Trim(txtData7(indx).Text), 16)
             End If
             If dlc > 7 Then
-                Data(7) = Convert.ToByte(txtData8(indx).Text, 16)
+                Data(7) = Convert.ToByte(Trim(txtData8(indx).Text), 16)
             End If
         Else
             If dlc > 0 Then
-                Data(0) = Convert.ToByte(txtData1(indx).Text)
+                Data(0) = Convert.ToByte(Trim(txtData1(indx).Text))
             End If
             If dlc > 1 Then
-                Data(1) = Convert.ToByte(txtData2(indx).Text)
+                Data(1) = Convert.ToByte(Trim(txtData2(indx).Text))
             End If
             If dlc > 2 Then
-                Data(2) = Convert.ToByte(txtData3(indx).Text)
+                Data(2) = Convert.ToByte(Trim(txtData3(indx).Text))
             End If
             If dlc > 3 Then
-                Data(3) = Convert.ToByte(txtData4(indx).Text)
+                Data(3) = Convert.ToByte(Trim(txtData4(indx).Text))
             End If
             If dlc > 4 Then
-                Data(4) = Convert.ToByte(txtData5(indx).Text)
+                Data(4) = Convert.ToByte(Trim(txtData5(indx).Text))
             End If
             If dlc > 5 Then
-                Data(5) = Convert.ToByte(txtData6(indx).Text)
+                Data(5) = Convert.ToByte(Trim(txtData6(indx).Text))
             End If
             If dlc > 6 Then
-                Data(6) = Convert.ToByte(txtData7(indx).Text)
+                Data(6) = Convert.ToByte(Trim(txtData7(indx).Text))
             End If
             If dlc > 7 Then
-                Data(7) = Convert.ToByte(txtData8(indx).Text)
+                Data(7) = Convert.ToByte(Trim(txtData8(indx).Text))
             End If
         End If
         ' Data stays 8 bytes long, and entries past dlc remain 0.
@@ -1707,8 +1658,8 @@ END_OF_CONVERT_ROW_B:
 
     End Sub
     ''' <summary>
-    ''' Shows data boxes 1 to N for DLC N and hides the rest. verifyRowHEXDecimal and setHEXDecimal
-    ''' use this visibility to find the end of the data. Any DLC above 0 unchecks RTR. DLC 0 leaves
+    ''' Shows data boxes 1 to N for DLC N and hides the rest. verifyRowHEXDecimal uses this
+    ''' visibility to find the end of the data. Any DLC above 0 unchecks RTR. DLC 0 leaves
     ''' RTR as it is, so RTR_CheckedChanged can set DLC 0 without undoing its own check.
     ''' </summary>
     Private Sub CmbDLC_SelectedIndexChanged(sender As Object, e As EventArgs)
@@ -1840,6 +1791,8 @@ END_OF_CONVERT_ROW_B:
         ElseIf tloData.Controls.Contains(txtCS_State(index)) Then   ' remove 1.5 state
             tloData.Controls.Remove(txtCS_State(index))
         End If
+        ' Only NMT locks Data1, through cmbCS_State_SelectedIndexChanged.
+        txtData1(index).Enabled = (cmbObjType(index).SelectedIndex <> 0)
         Select Case cmbObjType(index).SelectedIndex
             ' NMT has no node ID of its own. The node ID and COB-ID are fixed at 0, and the DLC at
             ' 2: the command byte and the destination node.
@@ -1847,6 +1800,7 @@ END_OF_CONVERT_ROW_B:
                 chkRTR(index).Enabled = False
                 chkRTR(index).Visible = False
                 txtNodeID(index).Text = "0"
+                txtNodeID(index).BackColor = SystemColors.Window
                 txtNodeID(index).Enabled = False
                 txtNodeID(index).Visible = False
                 txtCOBID(index).Text = "0"
@@ -1885,6 +1839,7 @@ END_OF_CONVERT_ROW_B:
                 txtCOBID(index).Visible = True
                 txtCOBID(index).Enabled = False
                 txtNodeID(index).Text = "0"
+                txtNodeID(index).BackColor = SystemColors.Window
                 txtNodeID(index).Enabled = False
                 txtNodeID(index).Visible = False
                 cmbDLC(index).Enabled = False

@@ -1167,7 +1167,7 @@ Public Class frmTransmitOnceJ1939
                                 Continue For
                             End If
                             If (tempUInt And &HFFFFUI) < &HF000UI Then
-                                frmMain.TransmitPriodJ1939_closedWin_Value(i).PGN = tempUInt And &H3FF00UI
+                                frmMain.TransmitOnceJ1939_closedWin_Value(i).PGN = tempUInt And &H3FF00UI
                                 ' The same test as a nonzero low byte. Such a PGN is flagged and
                                 ' left as it is.
                                 If tempUInt Mod 256 <> 0 Then
@@ -1271,7 +1271,7 @@ Public Class frmTransmitOnceJ1939
                                 Continue For
                             End If
                             If (tempUInt And &HFFFFUI) < &HF000UI Then
-                                frmMain.TransmitPriodJ1939_closedWin_Value(i).PGN = tempUInt And &H3FF00UI
+                                frmMain.TransmitOnceJ1939_closedWin_Value(i).PGN = tempUInt And &H3FF00UI
                                 If tempUInt Mod 256 <> 0 Then
                                     txtPGN(i).BackColor = Color.Yellow
                                     invalidData = True
@@ -1356,11 +1356,8 @@ Public Class frmTransmitOnceJ1939
         If DataUseHex <> DataUseHexParameter Then
             If DataUseHexParameter Then
                 For i = 0 To 9
-                    ' Continue For moves on to the next row. Hidden boxes start at the DLC, so
-                    ' stopping at the first one covers the rest of the row. An empty or bad byte
-                    ' also leaves the later bytes of that row unconverted.
-                    If Not txtData1(i).Visible Then Continue For
-                    If Not txtData1(i).Enabled Then Continue For
+                    ' Hidden and empty boxes are converted or passed over too. Continue For moves
+                    ' on to the next row, so a bad byte leaves the later bytes unconverted.
                     tempString = Trim(txtData1(i).Text)
                     If tempString.Length <> 0 Then
                         Try
@@ -1379,154 +1376,138 @@ Public Class frmTransmitOnceJ1939
                         End Try
                         txtData1(i).BackColor = SystemColors.Window
                         txtData1(i).Text = "0x" + tempUInt.ToString("X2")
+                    End If
 
-                        If Not txtData2(i).Visible Then Continue For
-                        If Not txtData2(i).Enabled Then Continue For
-                        tempString = Trim(txtData2(i).Text)
-                        If tempString.Length <> 0 Then
-                            Try
-                                tempUInt = Convert.ToUInt32(tempString)
-                                If tempUInt > 255 Then
-                                    txtData2(i).BackColor = Color.Yellow
-                                    invalidData = True
-                                    Continue For
-                                End If
-                            Catch ex As Exception
+                    tempString = Trim(txtData2(i).Text)
+                    If tempString.Length <> 0 Then
+                        Try
+                            tempUInt = Convert.ToUInt32(tempString)
+                            If tempUInt > 255 Then
                                 txtData2(i).BackColor = Color.Yellow
                                 invalidData = True
                                 Continue For
-                            End Try
-                            txtData2(i).BackColor = SystemColors.Window
-                            txtData2(i).Text = "0x" + tempUInt.ToString("X2")
-
-                            If Not txtData3(i).Visible Then Continue For
-                            If Not txtData3(i).Enabled Then Continue For
-                            tempString = Trim(txtData3(i).Text)
-                            If tempString.Length <> 0 Then
-                                Try
-                                    tempUInt = Convert.ToUInt32(tempString)
-                                    If tempUInt > 255 Then
-                                        txtData3(i).BackColor = Color.Yellow
-                                        invalidData = True
-                                        Continue For
-                                    End If
-                                Catch ex As Exception
-                                    txtData3(i).BackColor = Color.Yellow
-                                    invalidData = True
-                                    Continue For
-                                End Try
-                                txtData3(i).BackColor = SystemColors.Window
-                                txtData3(i).Text = "0x" + tempUInt.ToString("X2")
-
-                                If Not txtData4(i).Visible Then Continue For
-                                If Not txtData4(i).Enabled Then Continue For
-                                tempString = Trim(txtData4(i).Text)
-                                If tempString.Length <> 0 Then
-                                    Try
-                                        tempUInt = Convert.ToUInt32(tempString)
-                                        If tempUInt > 255 Then
-                                            txtData4(i).BackColor = Color.Yellow
-                                            invalidData = True
-                                            Continue For
-                                        End If
-                                    Catch ex As Exception
-                                        txtData4(i).BackColor = Color.Yellow
-                                        invalidData = True
-                                        Continue For
-                                    End Try
-                                    txtData4(i).BackColor = SystemColors.Window
-                                    txtData4(i).Text = "0x" + tempUInt.ToString("X2")
-
-                                    If Not txtData5(i).Visible Then Continue For
-                                    If Not txtData5(i).Enabled Then Continue For
-                                    tempString = Trim(txtData5(i).Text)
-                                    If tempString.Length <> 0 Then
-                                        Try
-                                            tempUInt = Convert.ToUInt32(tempString)
-                                            If tempUInt > 255 Then
-                                                txtData5(i).BackColor = Color.Yellow
-                                                invalidData = True
-                                                Continue For
-                                            End If
-                                        Catch ex As Exception
-                                            txtData5(i).BackColor = Color.Yellow
-                                            invalidData = True
-                                            Continue For
-                                        End Try
-                                        txtData5(i).BackColor = SystemColors.Window
-                                        txtData5(i).Text = "0x" + tempUInt.ToString("X2")
-
-                                        If Not txtData6(i).Visible Then Continue For
-                                        If Not txtData6(i).Enabled Then Continue For
-                                        tempString = Trim(txtData6(i).Text)
-                                        If tempString.Length <> 0 Then
-                                            Try
-                                                tempUInt = Convert.ToUInt32(tempString)
-                                                If tempUInt > 255 Then
-                                                    txtData6(i).BackColor = Color.Yellow
-                                                    invalidData = True
-                                                    Continue For
-                                                End If
-                                            Catch ex As Exception
-                                                txtData6(i).BackColor = Color.Yellow
-                                                invalidData = True
-                                                Continue For
-                                            End Try
-                                            txtData6(i).BackColor = SystemColors.Window
-                                            txtData6(i).Text = "0x" + tempUInt.ToString("X2")
-
-                                            If Not txtData7(i).Visible Then Continue For
-                                            If Not txtData7(i).Enabled Then Continue For
-                                            tempString = Trim(txtData7(i).Text)
-                                            If tempString.Length <> 0 Then
-                                                Try
-                                                    tempUInt = Convert.ToUInt32(tempString)
-                                                    If tempUInt > 255 Then
-                                                        txtData7(i).BackColor = Color.Yellow
-                                                        invalidData = True
-                                                        Continue For
-                                                    End If
-                                                Catch ex As Exception
-                                                    txtData7(i).BackColor = Color.Yellow
-                                                    invalidData = True
-                                                    Continue For
-                                                End Try
-                                                txtData7(i).BackColor = SystemColors.Window
-                                                txtData7(i).Text = "0x" + tempUInt.ToString("X2")
-
-                                                If Not txtData8(i).Visible Then Continue For
-                                                If Not txtData8(i).Enabled Then Continue For
-                                                tempString = Trim(txtData8(i).Text)
-                                                If tempString.Length <> 0 Then
-                                                    Try
-                                                        tempUInt = Convert.ToUInt32(tempString)
-                                                        If tempUInt > 255 Then
-                                                            txtData8(i).BackColor = Color.Yellow
-                                                            invalidData = True
-                                                            Continue For
-                                                        End If
-                                                    Catch ex As Exception
-                                                        txtData8(i).BackColor = Color.Yellow
-                                                        invalidData = True
-                                                        Continue For
-                                                    End Try
-                                                    txtData8(i).BackColor = SystemColors.Window
-                                                    txtData8(i).Text = "0x" + tempUInt.ToString("X2")
-                                                End If
-                                            End If
-                                        End If
-                                    End If
-                                End If
                             End If
-                        End If
-
+                        Catch ex As Exception
+                            txtData2(i).BackColor = Color.Yellow
+                            invalidData = True
+                            Continue For
+                        End Try
+                        txtData2(i).BackColor = SystemColors.Window
+                        txtData2(i).Text = "0x" + tempUInt.ToString("X2")
                     End If
+
+                    tempString = Trim(txtData3(i).Text)
+                    If tempString.Length <> 0 Then
+                        Try
+                            tempUInt = Convert.ToUInt32(tempString)
+                            If tempUInt > 255 Then
+                                txtData3(i).BackColor = Color.Yellow
+                                invalidData = True
+                                Continue For
+                            End If
+                        Catch ex As Exception
+                            txtData3(i).BackColor = Color.Yellow
+                            invalidData = True
+                            Continue For
+                        End Try
+                        txtData3(i).BackColor = SystemColors.Window
+                        txtData3(i).Text = "0x" + tempUInt.ToString("X2")
+                    End If
+
+                    tempString = Trim(txtData4(i).Text)
+                    If tempString.Length <> 0 Then
+                        Try
+                            tempUInt = Convert.ToUInt32(tempString)
+                            If tempUInt > 255 Then
+                                txtData4(i).BackColor = Color.Yellow
+                                invalidData = True
+                                Continue For
+                            End If
+                        Catch ex As Exception
+                            txtData4(i).BackColor = Color.Yellow
+                            invalidData = True
+                            Continue For
+                        End Try
+                        txtData4(i).BackColor = SystemColors.Window
+                        txtData4(i).Text = "0x" + tempUInt.ToString("X2")
+                    End If
+
+                    tempString = Trim(txtData5(i).Text)
+                    If tempString.Length <> 0 Then
+                        Try
+                            tempUInt = Convert.ToUInt32(tempString)
+                            If tempUInt > 255 Then
+                                txtData5(i).BackColor = Color.Yellow
+                                invalidData = True
+                                Continue For
+                            End If
+                        Catch ex As Exception
+                            txtData5(i).BackColor = Color.Yellow
+                            invalidData = True
+                            Continue For
+                        End Try
+                        txtData5(i).BackColor = SystemColors.Window
+                        txtData5(i).Text = "0x" + tempUInt.ToString("X2")
+                    End If
+
+                    tempString = Trim(txtData6(i).Text)
+                    If tempString.Length <> 0 Then
+                        Try
+                            tempUInt = Convert.ToUInt32(tempString)
+                            If tempUInt > 255 Then
+                                txtData6(i).BackColor = Color.Yellow
+                                invalidData = True
+                                Continue For
+                            End If
+                        Catch ex As Exception
+                            txtData6(i).BackColor = Color.Yellow
+                            invalidData = True
+                            Continue For
+                        End Try
+                        txtData6(i).BackColor = SystemColors.Window
+                        txtData6(i).Text = "0x" + tempUInt.ToString("X2")
+                    End If
+
+                    tempString = Trim(txtData7(i).Text)
+                    If tempString.Length <> 0 Then
+                        Try
+                            tempUInt = Convert.ToUInt32(tempString)
+                            If tempUInt > 255 Then
+                                txtData7(i).BackColor = Color.Yellow
+                                invalidData = True
+                                Continue For
+                            End If
+                        Catch ex As Exception
+                            txtData7(i).BackColor = Color.Yellow
+                            invalidData = True
+                            Continue For
+                        End Try
+                        txtData7(i).BackColor = SystemColors.Window
+                        txtData7(i).Text = "0x" + tempUInt.ToString("X2")
+                    End If
+
+                    tempString = Trim(txtData8(i).Text)
+                    If tempString.Length <> 0 Then
+                        Try
+                            tempUInt = Convert.ToUInt32(tempString)
+                            If tempUInt > 255 Then
+                                txtData8(i).BackColor = Color.Yellow
+                                invalidData = True
+                                Continue For
+                            End If
+                        Catch ex As Exception
+                            txtData8(i).BackColor = Color.Yellow
+                            invalidData = True
+                            Continue For
+                        End Try
+                        txtData8(i).BackColor = SystemColors.Window
+                        txtData8(i).Text = "0x" + tempUInt.ToString("X2")
+                    End If
+
                 Next
             Else
 
                 For i = 0 To 9
-                    If Not txtData1(i).Visible Then Continue For
-                    If Not txtData1(i).Enabled Then Continue For
                     tempString = Trim(txtData1(i).Text)
                     If tempString.Length <> 0 Then
                         Try
@@ -1544,148 +1525,134 @@ Public Class frmTransmitOnceJ1939
                         End Try
                         txtData1(i).BackColor = SystemColors.Window
                         txtData1(i).Text = Convert.ToString(tempUInt)
+                    End If
 
-                        If Not txtData2(i).Visible Then Continue For
-                        If Not txtData2(i).Enabled Then Continue For
-                        tempString = Trim(txtData2(i).Text)
-                        If tempString.Length <> 0 Then
-                            Try
-                                tempUInt = Convert.ToUInt32(tempString, 16)
-                                If tempUInt > 255 Then
-                                    txtData2(i).BackColor = Color.Yellow
-                                    invalidData = True
-                                    Continue For
-                                End If
-                            Catch ex As Exception
+                    tempString = Trim(txtData2(i).Text)
+                    If tempString.Length <> 0 Then
+                        Try
+                            tempUInt = Convert.ToUInt32(tempString, 16)
+                            If tempUInt > 255 Then
                                 txtData2(i).BackColor = Color.Yellow
                                 invalidData = True
                                 Continue For
-                            End Try
-                            txtData2(i).BackColor = SystemColors.Window
-                            txtData2(i).Text = Convert.ToString(tempUInt)
-
-                            If Not txtData3(i).Visible Then Continue For
-                            If Not txtData3(i).Enabled Then Continue For
-                            tempString = Trim(txtData3(i).Text)
-                            If tempString.Length <> 0 Then
-                                Try
-                                    tempUInt = Convert.ToUInt32(tempString, 16)
-                                    If tempUInt > 255 Then
-                                        txtData3(i).BackColor = Color.Yellow
-                                        invalidData = True
-                                        Continue For
-                                    End If
-                                Catch ex As Exception
-                                    txtData3(i).BackColor = Color.Yellow
-                                    invalidData = True
-                                    Continue For
-                                End Try
-                                txtData3(i).BackColor = SystemColors.Window
-                                txtData3(i).Text = Convert.ToString(tempUInt)
-
-                                If Not txtData4(i).Visible Then Continue For
-                                If Not txtData4(i).Enabled Then Continue For
-                                tempString = Trim(txtData4(i).Text)
-                                If tempString.Length <> 0 Then
-                                    Try
-                                        tempUInt = Convert.ToUInt32(tempString, 16)
-                                        If tempUInt > 255 Then
-                                            txtData4(i).BackColor = Color.Yellow
-                                            invalidData = True
-                                            Continue For
-                                        End If
-                                    Catch ex As Exception
-                                        txtData4(i).BackColor = Color.Yellow
-                                        invalidData = True
-                                        Continue For
-                                    End Try
-                                    txtData4(i).BackColor = SystemColors.Window
-                                    txtData4(i).Text = Convert.ToString(tempUInt)
-
-                                    If Not txtData5(i).Visible Then Continue For
-                                    If Not txtData5(i).Enabled Then Continue For
-                                    tempString = Trim(txtData5(i).Text)
-                                    If tempString.Length <> 0 Then
-                                        Try
-                                            tempUInt = Convert.ToUInt32(tempString, 16)
-                                            If tempUInt > 255 Then
-                                                txtData5(i).BackColor = Color.Yellow
-                                                invalidData = True
-                                                Continue For
-                                            End If
-                                        Catch ex As Exception
-                                            txtData5(i).BackColor = Color.Yellow
-                                            invalidData = True
-                                            Continue For
-                                        End Try
-                                        txtData5(i).BackColor = SystemColors.Window
-                                        txtData5(i).Text = Convert.ToString(tempUInt)
-
-                                        If Not txtData6(i).Visible Then Continue For
-                                        If Not txtData6(i).Enabled Then Continue For
-                                        tempString = Trim(txtData6(i).Text)
-                                        If tempString.Length <> 0 Then
-                                            Try
-                                                tempUInt = Convert.ToUInt32(tempString, 16)
-                                                If tempUInt > 255 Then
-                                                    txtData6(i).BackColor = Color.Yellow
-                                                    invalidData = True
-                                                    Continue For
-                                                End If
-                                            Catch ex As Exception
-                                                txtData6(i).BackColor = Color.Yellow
-                                                invalidData = True
-                                                Continue For
-                                            End Try
-                                            txtData6(i).BackColor = SystemColors.Window
-                                            txtData6(i).Text = Convert.ToString(tempUInt)
-
-                                            If Not txtData7(i).Visible Then Continue For
-                                            If Not txtData7(i).Enabled Then Continue For
-                                            tempString = Trim(txtData7(i).Text)
-                                            If tempString.Length <> 0 Then
-                                                Try
-                                                    tempUInt = Convert.ToUInt32(tempString, 16)
-                                                    If tempUInt > 255 Then
-                                                        txtData7(i).BackColor = Color.Yellow
-                                                        invalidData = True
-                                                        Continue For
-                                                    End If
-                                                Catch ex As Exception
-                                                    txtData7(i).BackColor = Color.Yellow
-                                                    invalidData = True
-                                                    Continue For
-                                                End Try
-                                                txtData7(i).BackColor = SystemColors.Window
-                                                txtData7(i).Text = Convert.ToString(tempUInt)
-
-                                                If Not txtData8(i).Visible Then Continue For
-                                                If Not txtData8(i).Enabled Then Continue For
-                                                tempString = Trim(txtData8(i).Text)
-                                                If tempString.Length <> 0 Then
-                                                    Try
-                                                        tempUInt = Convert.ToUInt32(tempString, 16)
-                                                        If tempUInt > 255 Then
-                                                            txtData8(i).BackColor = Color.Yellow
-                                                            invalidData = True
-                                                            Continue For
-                                                        End If
-                                                    Catch ex As Exception
-                                                        txtData8(i).BackColor = Color.Yellow
-                                                        invalidData = True
-                                                        Continue For
-                                                    End Try
-                                                    txtData8(i).BackColor = SystemColors.Window
-                                                    txtData8(i).Text = Convert.ToString(tempUInt)
-                                                End If
-                                            End If
-                                        End If
-                                    End If
-                                End If
                             End If
-                        End If
-
+                        Catch ex As Exception
+                            txtData2(i).BackColor = Color.Yellow
+                            invalidData = True
+                            Continue For
+                        End Try
+                        txtData2(i).BackColor = SystemColors.Window
+                        txtData2(i).Text = Convert.ToString(tempUInt)
                     End If
+
+                    tempString = Trim(txtData3(i).Text)
+                    If tempString.Length <> 0 Then
+                        Try
+                            tempUInt = Convert.ToUInt32(tempString, 16)
+                            If tempUInt > 255 Then
+                                txtData3(i).BackColor = Color.Yellow
+                                invalidData = True
+                                Continue For
+                            End If
+                        Catch ex As Exception
+                            txtData3(i).BackColor = Color.Yellow
+                            invalidData = True
+                            Continue For
+                        End Try
+                        txtData3(i).BackColor = SystemColors.Window
+                        txtData3(i).Text = Convert.ToString(tempUInt)
+                    End If
+
+                    tempString = Trim(txtData4(i).Text)
+                    If tempString.Length <> 0 Then
+                        Try
+                            tempUInt = Convert.ToUInt32(tempString, 16)
+                            If tempUInt > 255 Then
+                                txtData4(i).BackColor = Color.Yellow
+                                invalidData = True
+                                Continue For
+                            End If
+                        Catch ex As Exception
+                            txtData4(i).BackColor = Color.Yellow
+                            invalidData = True
+                            Continue For
+                        End Try
+                        txtData4(i).BackColor = SystemColors.Window
+                        txtData4(i).Text = Convert.ToString(tempUInt)
+                    End If
+
+                    tempString = Trim(txtData5(i).Text)
+                    If tempString.Length <> 0 Then
+                        Try
+                            tempUInt = Convert.ToUInt32(tempString, 16)
+                            If tempUInt > 255 Then
+                                txtData5(i).BackColor = Color.Yellow
+                                invalidData = True
+                                Continue For
+                            End If
+                        Catch ex As Exception
+                            txtData5(i).BackColor = Color.Yellow
+                            invalidData = True
+                            Continue For
+                        End Try
+                        txtData5(i).BackColor = SystemColors.Window
+                        txtData5(i).Text = Convert.ToString(tempUInt)
+                    End If
+
+                    tempString = Trim(txtData6(i).Text)
+                    If tempString.Length <> 0 Then
+                        Try
+                            tempUInt = Convert.ToUInt32(tempString, 16)
+                            If tempUInt > 255 Then
+                                txtData6(i).BackColor = Color.Yellow
+                                invalidData = True
+                                Continue For
+                            End If
+                        Catch ex As Exception
+                            txtData6(i).BackColor = Color.Yellow
+                            invalidData = True
+                            Continue For
+                        End Try
+                        txtData6(i).BackColor = SystemColors.Window
+                        txtData6(i).Text = Convert.ToString(tempUInt)
+                    End If
+
+                    tempString = Trim(txtData7(i).Text)
+                    If tempString.Length <> 0 Then
+                        Try
+                            tempUInt = Convert.ToUInt32(tempString, 16)
+                            If tempUInt > 255 Then
+                                txtData7(i).BackColor = Color.Yellow
+                                invalidData = True
+                                Continue For
+                            End If
+                        Catch ex As Exception
+                            txtData7(i).BackColor = Color.Yellow
+                            invalidData = True
+                            Continue For
+                        End Try
+                        txtData7(i).BackColor = SystemColors.Window
+                        txtData7(i).Text = Convert.ToString(tempUInt)
+                    End If
+
+                    tempString = Trim(txtData8(i).Text)
+                    If tempString.Length <> 0 Then
+                        Try
+                            tempUInt = Convert.ToUInt32(tempString, 16)
+                            If tempUInt > 255 Then
+                                txtData8(i).BackColor = Color.Yellow
+                                invalidData = True
+                                Continue For
+                            End If
+                        Catch ex As Exception
+                            txtData8(i).BackColor = Color.Yellow
+                            invalidData = True
+                            Continue For
+                        End Try
+                        txtData8(i).BackColor = SystemColors.Window
+                        txtData8(i).Text = Convert.ToString(tempUInt)
+                    End If
+
                 Next
             End If
         End If
@@ -1740,21 +1707,21 @@ Public Class frmTransmitOnceJ1939
             ' PGN's low byte to be zero, so the addition cannot carry. Example: PGN &HEA00, PS
             ' &H21, priority 6 and SA &HF9 give &HEA21, then &H18EA21F9, then &H58EA21F9.
             If (CANID And &HFFFF) < &HF000 Then
-                CANID += Convert.ToUInt32(txtPS(index).Text, 16)
+                CANID += Convert.ToUInt32(Trim(txtPS(index).Text), 16)
             End If
         Else
             CANID = Convert.ToUInt32(strVal)
             If (CANID And &HFFFF) < &HF000 Then
-                CANID += Convert.ToUInt32(txtPS(index).Text)
+                CANID += Convert.ToUInt32(Trim(txtPS(index).Text))
             End If
         End If ' end of get PGN PF PS SA Res Page
 
         ' Or only sets bits, so a page or res bit already in the PGN text stays set whatever these
         ' boxes hold. The Leave handlers keep the boxes and the PGN text in step.
-        If txtPage(index).Text = "1" Then
+        If Trim(txtPage(index).Text) = "1" Then
             CANID = CANID Or &H10000 ' set the 17th bit (page) from right
         End If
-        If txtRes(index).Text = "1" Then
+        If Trim(txtRes(index).Text) = "1" Then
             CANID = CANID Or &H20000 ' set the 18th bit (res) from right
         End If
 
@@ -1765,9 +1732,9 @@ Public Class frmTransmitOnceJ1939
         CANID += cmbPri(index).SelectedIndex << 18
 
         If IDUseHex Then
-            tempByte = Convert.ToByte(txtSA(index).Text, 16)
+            tempByte = Convert.ToByte(Trim(txtSA(index).Text), 16)
         Else
-            tempByte = Convert.ToByte(txtSA(index).Text)
+            tempByte = Convert.ToByte(Trim(txtSA(index).Text))
         End If
 
         ' Shifts the identifier up one byte to make room for the source address. The largest value
@@ -1786,23 +1753,23 @@ Public Class frmTransmitOnceJ1939
         ' Only the first DLC bytes are read. The rest of the array stays 0 and is passed along
         ' anyway, so Data always holds 8 elements.
         If DataUseHex Then
-            If DLC > 0 Then data(0) = Convert.ToByte(txtData1(index).Text, 16)
-            If DLC > 1 Then data(1) = Convert.ToByte(txtData2(index).Text, 16)
-            If DLC > 2 Then data(2) = Convert.ToByte(txtData3(index).Text, 16)
-            If DLC > 3 Then data(3) = Convert.ToByte(txtData4(index).Text, 16)
-            If DLC > 4 Then data(4) = Convert.ToByte(txtData5(index).Text, 16)
-            If DLC > 5 Then data(5) = Convert.ToByte(txtData6(index).Text, 16)
-            If DLC > 6 Then data(6) = Convert.ToByte(txtData7(index).Text, 16)
-            If DLC > 7 Then data(7) = Convert.ToByte(txtData8(index).Text, 16)
+            If DLC > 0 Then data(0) = Convert.ToByte(Trim(txtData1(index).Text), 16)
+            If DLC > 1 Then data(1) = Convert.ToByte(Trim(txtData2(index).Text), 16)
+            If DLC > 2 Then data(2) = Convert.ToByte(Trim(txtData3(index).Text), 16)
+            If DLC > 3 Then data(3) = Convert.ToByte(Trim(txtData4(index).Text), 16)
+            If DLC > 4 Then data(4) = Convert.ToByte(Trim(txtData5(index).Text), 16)
+            If DLC > 5 Then data(5) = Convert.ToByte(Trim(txtData6(index).Text), 16)
+            If DLC > 6 Then data(6) = Convert.ToByte(Trim(txtData7(index).Text), 16)
+            If DLC > 7 Then data(7) = Convert.ToByte(Trim(txtData8(index).Text), 16)
         Else
-            If DLC > 0 Then data(0) = Convert.ToByte(txtData1(index).Text)
-            If DLC > 1 Then data(1) = Convert.ToByte(txtData2(index).Text)
-            If DLC > 2 Then data(2) = Convert.ToByte(txtData3(index).Text)
-            If DLC > 3 Then data(3) = Convert.ToByte(txtData4(index).Text)
-            If DLC > 4 Then data(4) = Convert.ToByte(txtData5(index).Text)
-            If DLC > 5 Then data(5) = Convert.ToByte(txtData6(index).Text)
-            If DLC > 6 Then data(6) = Convert.ToByte(txtData7(index).Text)
-            If DLC > 7 Then data(7) = Convert.ToByte(txtData8(index).Text)
+            If DLC > 0 Then data(0) = Convert.ToByte(Trim(txtData1(index).Text))
+            If DLC > 1 Then data(1) = Convert.ToByte(Trim(txtData2(index).Text))
+            If DLC > 2 Then data(2) = Convert.ToByte(Trim(txtData3(index).Text))
+            If DLC > 3 Then data(3) = Convert.ToByte(Trim(txtData4(index).Text))
+            If DLC > 4 Then data(4) = Convert.ToByte(Trim(txtData5(index).Text))
+            If DLC > 5 Then data(5) = Convert.ToByte(Trim(txtData6(index).Text))
+            If DLC > 6 Then data(6) = Convert.ToByte(Trim(txtData7(index).Text))
+            If DLC > 7 Then data(7) = Convert.ToByte(Trim(txtData8(index).Text))
         End If
 
         RaiseEvent SentTransmitDataPacket(CANID, DLC, data, False)

@@ -1129,8 +1129,6 @@ goOnCheckData4:
         If (DataUseHex <> DataUseHexParameter) Then
             If (DataUseHexParameter = True) Then
                 For index = 0 To 9
-                    ' A row with DLC 0 has every data box hidden and is skipped whole.
-                    If (txtData1(index).Visible = False) Then Continue For
                     MSGvar_S = Trim(txtData1(index).Text)
                     If (MSGvar_S.Length <> 0) Then
                         Try
@@ -1148,141 +1146,134 @@ goOnCheckData4:
                             foundWrongFormat = True
                             GoTo goOnCheckData5
                         End Try
-                        ' Conversion of a row stops at the first hidden, empty or failing box, so
-                        ' bytes past that point keep their old-base text.
-                        If (txtData2(index).Visible = False) Then GoTo goOnCheckData5
-                        MSGvar_S = Trim(txtData2(index).Text)
-                        If (MSGvar_S.Length <> 0) Then
-                            Try
-                                MSGvar = Convert.ToUInt32(MSGvar_S)
-                                If (MSGvar > 255) Then
-                                    Me.txtData2(index).BackColor = Color.Yellow
-                                    foundWrongFormat = True
-                                    GoTo goOnCheckData5
-                                Else
-                                    Me.txtData2(index).BackColor = SystemColors.Window
-                                    txtData2(index).Text = "0x" + MSGvar.ToString("X2")
-                                End If
-                            Catch ex As Exception
+                    End If
+                    ' Hidden and empty boxes are converted or passed over too. A failing box
+                    ' stops the row, so bytes past it keep their old-base text.
+                    MSGvar_S = Trim(txtData2(index).Text)
+                    If (MSGvar_S.Length <> 0) Then
+                        Try
+                            MSGvar = Convert.ToUInt32(MSGvar_S)
+                            If (MSGvar > 255) Then
                                 Me.txtData2(index).BackColor = Color.Yellow
                                 foundWrongFormat = True
                                 GoTo goOnCheckData5
-                            End Try
-                            If (txtData3(index).Visible = False) Then GoTo goOnCheckData5
-                            MSGvar_S = Trim(txtData3(index).Text)
-                            If (MSGvar_S.Length <> 0) Then
-                                Try
-                                    MSGvar = Convert.ToUInt32(MSGvar_S)
-                                    If (MSGvar > 255) Then
-                                        Me.txtData3(index).BackColor = Color.Yellow
-                                        foundWrongFormat = True
-                                        GoTo goOnCheckData5
-                                    Else
-                                        Me.txtData3(index).BackColor = SystemColors.Window
-                                        txtData3(index).Text = "0x" + MSGvar.ToString("X2")
-                                    End If
-                                Catch ex As Exception
-                                    Me.txtData3(index).BackColor = Color.Yellow
-                                    foundWrongFormat = True
-                                    GoTo goOnCheckData5
-                                End Try
-                                If (txtData4(index).Visible = False) Then GoTo goOnCheckData5
-                                MSGvar_S = Trim(txtData4(index).Text)
-                                If (MSGvar_S.Length <> 0) Then
-                                    Try
-                                        MSGvar = Convert.ToUInt32(MSGvar_S)
-                                        If (MSGvar > 255) Then
-                                            Me.txtData4(index).BackColor = Color.Yellow
-                                            foundWrongFormat = True
-                                            GoTo goOnCheckData5
-                                        Else
-                                            Me.txtData4(index).BackColor = SystemColors.Window
-                                            txtData4(index).Text = "0x" + MSGvar.ToString("X2")
-                                        End If
-                                    Catch ex As Exception
-                                        Me.txtData4(index).BackColor = Color.Yellow
-                                        foundWrongFormat = True
-                                        GoTo goOnCheckData5
-                                    End Try
-                                    If (txtData5(index).Visible = False) Then GoTo goOnCheckData5
-                                    MSGvar_S = Trim(txtData5(index).Text)
-                                    If (MSGvar_S.Length <> 0) Then
-                                        Try
-                                            MSGvar = Convert.ToUInt32(MSGvar_S)
-                                            If (MSGvar > 255) Then
-                                                Me.txtData5(index).BackColor = Color.Yellow
-                                                foundWrongFormat = True
-                                                GoTo goOnCheckData5
-                                            Else
-                                                Me.txtData5(index).BackColor = SystemColors.Window
-                                                txtData5(index).Text = "0x" + MSGvar.ToString("X2")
-                                            End If
-                                        Catch ex As Exception
-                                            Me.txtData5(index).BackColor = Color.Yellow
-                                            foundWrongFormat = True
-                                            GoTo goOnCheckData5
-                                        End Try
-                                        If (txtData6(index).Visible = False) Then GoTo goOnCheckData5
-                                        MSGvar_S = Trim(txtData6(index).Text)
-                                        If (MSGvar_S.Length <> 0) Then
-                                            Try
-                                                MSGvar = Convert.ToUInt32(MSGvar_S)
-                                                If (MSGvar > 255) Then
-                                                    Me.txtData6(index).BackColor = Color.Yellow
-                                                    foundWrongFormat = True
-                                                    GoTo goOnCheckData5
-                                                Else
-                                                    Me.txtData6(index).BackColor = SystemColors.Window
-                                                    txtData6(index).Text = "0x" + MSGvar.ToString("X2")
-                                                End If
-                                            Catch ex As Exception
-                                                Me.txtData6(index).BackColor = Color.Yellow
-                                                foundWrongFormat = True
-                                                GoTo goOnCheckData5
-                                            End Try
-                                            If (txtData7(index).Visible = False) Then GoTo goOnCheckData5
-                                            MSGvar_S = Trim(txtData7(index).Text)
-                                            If (MSGvar_S.Length <> 0) Then
-                                                Try
-                                                    MSGvar = Convert.ToUInt32(MSGvar_S)
-                                                    If (MSGvar > 255) Then
-                                                        Me.txtData7(index).BackColor = Color.Yellow
-                                                        foundWrongFormat = True
-                                                        GoTo goOnCheckData5
-                                                    Else
-                                                        Me.txtData7(index).BackColor = SystemColors.Window
-                                                        txtData7(index).Text = "0x" + MSGvar.ToString("X2")
-                                                    End If
-                                                Catch ex As Exception
-                                                    Me.txtData7(index).BackColor = Color.Yellow
-                                                    foundWrongFormat = True
-                                                    GoTo goOnCheckData5
-                                                End Try
-                                                If (txtData8(index).Visible = False) Then GoTo goOnCheckData5
-                                                MSGvar_S = Trim(txtData8(index).Text)
-                                                If (MSGvar_S.Length <> 0) Then
-                                                    Try
-                                                        MSGvar = Convert.ToUInt32(MSGvar_S)
-                                                        If (MSGvar > 255) Then
-                                                            Me.txtData8(index).BackColor = Color.Yellow
-                                                            foundWrongFormat = True
-                                                            GoTo goOnCheckData5
-                                                        Else
-                                                            Me.txtData8(index).BackColor = SystemColors.Window
-                                                            txtData8(index).Text = "0x" + MSGvar.ToString("X2")
-                                                        End If
-                                                    Catch ex As Exception
-                                                        Me.txtData8(index).BackColor = Color.Yellow
-                                                        foundWrongFormat = True
-                                                        GoTo goOnCheckData5
-                                                    End Try
-                                                End If
-                                            End If
-                                        End If
-                                    End If
-                                End If
+                            Else
+                                Me.txtData2(index).BackColor = SystemColors.Window
+                                txtData2(index).Text = "0x" + MSGvar.ToString("X2")
                             End If
-                        End If
+                        Catch ex As Exception
+                            Me.txtData2(index).BackColor = Color.Yellow
+                            foundWrongFormat = True
+                            GoTo goOnCheckData5
+                        End Try
+                    End If
+                    MSGvar_S = Trim(txtData3(index).Text)
+                    If (MSGvar_S.Length <> 0) Then
+                        Try
+                            MSGvar = Convert.ToUInt32(MSGvar_S)
+                            If (MSGvar > 255) Then
+                                Me.txtData3(index).BackColor = Color.Yellow
+                                foundWrongFormat = True
+                                GoTo goOnCheckData5
+                            Else
+                                Me.txtData3(index).BackColor = SystemColors.Window
+                                txtData3(index).Text = "0x" + MSGvar.ToString("X2")
+                            End If
+                        Catch ex As Exception
+                            Me.txtData3(index).BackColor = Color.Yellow
+                            foundWrongFormat = True
+                            GoTo goOnCheckData5
+                        End Try
+                    End If
+                    MSGvar_S = Trim(txtData4(index).Text)
+                    If (MSGvar_S.Length <> 0) Then
+                        Try
+                            MSGvar = Convert.ToUInt32(MSGvar_S)
+                            If (MSGvar > 255) Then
+                                Me.txtData4(index).BackColor = Color.Yellow
+                                foundWrongFormat = True
+                                GoTo goOnCheckData5
+                            Else
+                                Me.txtData4(index).BackColor = SystemColors.Window
+                                txtData4(index).Text = "0x" + MSGvar.ToString("X2")
+                            End If
+                        Catch ex As Exception
+                            Me.txtData4(index).BackColor = Color.Yellow
+                            foundWrongFormat = True
+                            GoTo goOnCheckData5
+                        End Try
+                    End If
+                    MSGvar_S = Trim(txtData5(index).Text)
+                    If (MSGvar_S.Length <> 0) Then
+                        Try
+                            MSGvar = Convert.ToUInt32(MSGvar_S)
+                            If (MSGvar > 255) Then
+                                Me.txtData5(index).BackColor = Color.Yellow
+                                foundWrongFormat = True
+                                GoTo goOnCheckData5
+                            Else
+                                Me.txtData5(index).BackColor = SystemColors.Window
+                                txtData5(index).Text = "0x" + MSGvar.ToString("X2")
+                            End If
+                        Catch ex As Exception
+                            Me.txtData5(index).BackColor = Color.Yellow
+                            foundWrongFormat = True
+                            GoTo goOnCheckData5
+                        End Try
+                    End If
+                    MSGvar_S = Trim(txtData6(index).Text)
+                    If (MSGvar_S.Length <> 0) Then
+                        Try
+                            MSGvar = Convert.ToUInt32(MSGvar_S)
+                            If (MSGvar > 255) Then
+                                Me.txtData6(index).BackColor = Color.Yellow
+                                foundWrongFormat = True
+                                GoTo goOnCheckData5
+                            Else
+                                Me.txtData6(index).BackColor = SystemColors.Window
+                                txtData6(index).Text = "0x" + MSGvar.ToString("X2")
+                            End If
+                        Catch ex As Exception
+                            Me.txtData6(index).BackColor = Color.Yellow
+                            foundWrongFormat = True
+                            GoTo goOnCheckData5
+                        End Try
+                    End If
+                    MSGvar_S = Trim(txtData7(index).Text)
+                    If (MSGvar_S.Length <> 0) Then
+                        Try
+                            MSGvar = Convert.ToUInt32(MSGvar_S)
+                            If (MSGvar > 255) Then
+                                Me.txtData7(index).BackColor = Color.Yellow
+                                foundWrongFormat = True
+                                GoTo goOnCheckData5
+                            Else
+                                Me.txtData7(index).BackColor = SystemColors.Window
+                                txtData7(index).Text = "0x" + MSGvar.ToString("X2")
+                            End If
+                        Catch ex As Exception
+                            Me.txtData7(index).BackColor = Color.Yellow
+                            foundWrongFormat = True
+                            GoTo goOnCheckData5
+                        End Try
+                    End If
+                    MSGvar_S = Trim(txtData8(index).Text)
+                    If (MSGvar_S.Length <> 0) Then
+                        Try
+                            MSGvar = Convert.ToUInt32(MSGvar_S)
+                            If (MSGvar > 255) Then
+                                Me.txtData8(index).BackColor = Color.Yellow
+                                foundWrongFormat = True
+                                GoTo goOnCheckData5
+                            Else
+                                Me.txtData8(index).BackColor = SystemColors.Window
+                                txtData8(index).Text = "0x" + MSGvar.ToString("X2")
+                            End If
+                        Catch ex As Exception
+                            Me.txtData8(index).BackColor = Color.Yellow
+                            foundWrongFormat = True
+                            GoTo goOnCheckData5
+                        End Try
                     End If
 goOnCheckData5:
                 Next
@@ -1290,7 +1281,6 @@ goOnCheckData5:
                 ' Reverse direction: bytes are read as hex and written as decimal, so "0x0A"
                 ' becomes "10".
                 For index = 0 To 9
-                    If (txtData1(index).Visible = False) Then Continue For
                     MSGvar_S = Trim(txtData1(index).Text)
                     If (MSGvar_S.Length <> 0) Then
                         Try
@@ -1308,139 +1298,132 @@ goOnCheckData5:
                             foundWrongFormat = True
                             GoTo goOnCheckData6
                         End Try
-                        If (txtData2(index).Visible = False) Then GoTo goOnCheckData6
-                        MSGvar_S = Trim(txtData2(index).Text)
-                        If (MSGvar_S.Length <> 0) Then
-                            Try
-                                MSGvar = Convert.ToUInt32(MSGvar_S, 16)
-                                If (MSGvar > 255) Then
-                                    Me.txtData2(index).BackColor = Color.Yellow
-                                    foundWrongFormat = True
-                                    GoTo goOnCheckData6
-                                Else
-                                    Me.txtData2(index).BackColor = SystemColors.Window
-                                    txtData2(index).Text = Convert.ToString(MSGvar)
-                                End If
-                            Catch ex As Exception
+                    End If
+                    MSGvar_S = Trim(txtData2(index).Text)
+                    If (MSGvar_S.Length <> 0) Then
+                        Try
+                            MSGvar = Convert.ToUInt32(MSGvar_S, 16)
+                            If (MSGvar > 255) Then
                                 Me.txtData2(index).BackColor = Color.Yellow
                                 foundWrongFormat = True
                                 GoTo goOnCheckData6
-                            End Try
-                            If (txtData3(index).Visible = False) Then GoTo goOnCheckData6
-                            MSGvar_S = Trim(txtData3(index).Text)
-                            If (MSGvar_S.Length <> 0) Then
-                                Try
-                                    MSGvar = Convert.ToUInt32(MSGvar_S, 16)
-                                    If (MSGvar > 255) Then
-                                        Me.txtData3(index).BackColor = Color.Yellow
-                                        foundWrongFormat = True
-                                        GoTo goOnCheckData6
-                                    Else
-                                        Me.txtData3(index).BackColor = SystemColors.Window
-                                        txtData3(index).Text = Convert.ToString(MSGvar)
-                                    End If
-                                Catch ex As Exception
-                                    Me.txtData3(index).BackColor = Color.Yellow
-                                    foundWrongFormat = True
-                                    GoTo goOnCheckData6
-                                End Try
-                                If (txtData4(index).Visible = False) Then GoTo goOnCheckData6
-                                MSGvar_S = Trim(txtData4(index).Text)
-                                If (MSGvar_S.Length <> 0) Then
-                                    Try
-                                        MSGvar = Convert.ToUInt32(MSGvar_S, 16)
-                                        If (MSGvar > 255) Then
-                                            Me.txtData4(index).BackColor = Color.Yellow
-                                            foundWrongFormat = True
-                                            GoTo goOnCheckData6
-                                        Else
-                                            Me.txtData4(index).BackColor = SystemColors.Window
-                                            txtData4(index).Text = Convert.ToString(MSGvar)
-                                        End If
-                                    Catch ex As Exception
-                                        Me.txtData4(index).BackColor = Color.Yellow
-                                        foundWrongFormat = True
-                                        GoTo goOnCheckData6
-                                    End Try
-                                    If (txtData5(index).Visible = False) Then GoTo goOnCheckData6
-                                    MSGvar_S = Trim(txtData5(index).Text)
-                                    If (MSGvar_S.Length <> 0) Then
-                                        Try
-                                            MSGvar = Convert.ToUInt32(MSGvar_S, 16)
-                                            If (MSGvar > 255) Then
-                                                Me.txtData5(index).BackColor = Color.Yellow
-                                                foundWrongFormat = True
-                                                GoTo goOnCheckData6
-                                            Else
-                                                Me.txtData5(index).BackColor = SystemColors.Window
-                                                txtData5(index).Text = Convert.ToString(MSGvar)
-                                            End If
-                                        Catch ex As Exception
-                                            Me.txtData5(index).BackColor = Color.Yellow
-                                            foundWrongFormat = True
-                                            GoTo goOnCheckData6
-                                        End Try
-                                        If (txtData6(index).Visible = False) Then GoTo goOnCheckData6
-                                        MSGvar_S = Trim(txtData6(index).Text)
-                                        If (MSGvar_S.Length <> 0) Then
-                                            Try
-                                                MSGvar = Convert.ToUInt32(MSGvar_S, 16)
-                                                If (MSGvar > 255) Then
-                                                    Me.txtData6(index).BackColor = Color.Yellow
-                                                    foundWrongFormat = True
-                                                    GoTo goOnCheckData6
-                                                Else
-                                                    Me.txtData6(index).BackColor = SystemColors.Window
-                                                    txtData6(index).Text = Convert.ToString(MSGvar)
-                                                End If
-                                            Catch ex As Exception
-                                                Me.txtData6(index).BackColor = Color.Yellow
-                                                foundWrongFormat = True
-                                                GoTo goOnCheckData6
-                                            End Try
-                                            If (txtData7(index).Visible = False) Then GoTo goOnCheckData6
-                                            MSGvar_S = Trim(txtData7(index).Text)
-                                            If (MSGvar_S.Length <> 0) Then
-                                                Try
-                                                    MSGvar = Convert.ToUInt32(MSGvar_S, 16)
-                                                    If (MSGvar > 255) Then
-                                                        Me.txtData7(index).BackColor = Color.Yellow
-                                                        foundWrongFormat = True
-                                                        GoTo goOnCheckData6
-                                                    Else
-                                                        Me.txtData7(index).BackColor = SystemColors.Window
-                                                        txtData7(index).Text = Convert.ToString(MSGvar)
-                                                    End If
-                                                Catch ex As Exception
-                                                    Me.txtData7(index).BackColor = Color.Yellow
-                                                    foundWrongFormat = True
-                                                    GoTo goOnCheckData6
-                                                End Try
-                                                If (txtData8(index).Visible = False) Then GoTo goOnCheckData6
-                                                MSGvar_S = Trim(txtData8(index).Text)
-                                                If (MSGvar_S.Length <> 0) Then
-                                                    Try
-                                                        MSGvar = Convert.ToUInt32(MSGvar_S, 16)
-                                                        If (MSGvar > 255) Then
-                                                            Me.txtData8(index).BackColor = Color.Yellow
-                                                            foundWrongFormat = True
-                                                            GoTo goOnCheckData6
-                                                        Else
-                                                            Me.txtData8(index).BackColor = SystemColors.Window
-                                                            txtData8(index).Text = Convert.ToString(MSGvar)
-                                                        End If
-                                                    Catch ex As Exception
-                                                        Me.txtData8(index).BackColor = Color.Yellow
-                                                        foundWrongFormat = True
-                                                        GoTo goOnCheckData6
-                                                    End Try
-                                                End If
-                                            End If
-                                        End If
-                                    End If
-                                End If
+                            Else
+                                Me.txtData2(index).BackColor = SystemColors.Window
+                                txtData2(index).Text = Convert.ToString(MSGvar)
                             End If
-                        End If
+                        Catch ex As Exception
+                            Me.txtData2(index).BackColor = Color.Yellow
+                            foundWrongFormat = True
+                            GoTo goOnCheckData6
+                        End Try
+                    End If
+                    MSGvar_S = Trim(txtData3(index).Text)
+                    If (MSGvar_S.Length <> 0) Then
+                        Try
+                            MSGvar = Convert.ToUInt32(MSGvar_S, 16)
+                            If (MSGvar > 255) Then
+                                Me.txtData3(index).BackColor = Color.Yellow
+                                foundWrongFormat = True
+                                GoTo goOnCheckData6
+                            Else
+                                Me.txtData3(index).BackColor = SystemColors.Window
+                                txtData3(index).Text = Convert.ToString(MSGvar)
+                            End If
+                        Catch ex As Exception
+                            Me.txtData3(index).BackColor = Color.Yellow
+                            foundWrongFormat = True
+                            GoTo goOnCheckData6
+                        End Try
+                    End If
+                    MSGvar_S = Trim(txtData4(index).Text)
+                    If (MSGvar_S.Length <> 0) Then
+                        Try
+                            MSGvar = Convert.ToUInt32(MSGvar_S, 16)
+                            If (MSGvar > 255) Then
+                                Me.txtData4(index).BackColor = Color.Yellow
+                                foundWrongFormat = True
+                                GoTo goOnCheckData6
+                            Else
+                                Me.txtData4(index).BackColor = SystemColors.Window
+                                txtData4(index).Text = Convert.ToString(MSGvar)
+                            End If
+                        Catch ex As Exception
+                            Me.txtData4(index).BackColor = Color.Yellow
+                            foundWrongFormat = True
+                            GoTo goOnCheckData6
+                        End Try
+                    End If
+                    MSGvar_S = Trim(txtData5(index).Text)
+                    If (MSGvar_S.Length <> 0) Then
+                        Try
+                            MSGvar = Convert.ToUInt32(MSGvar_S, 16)
+                            If (MSGvar > 255) Then
+                                Me.txtData5(index).BackColor = Color.Yellow
+                                foundWrongFormat = True
+                                GoTo goOnCheckData6
+                            Else
+                                Me.txtData5(index).BackColor = SystemColors.Window
+                                txtData5(index).Text = Convert.ToString(MSGvar)
+                            End If
+                        Catch ex As Exception
+                            Me.txtData5(index).BackColor = Color.Yellow
+                            foundWrongFormat = True
+                            GoTo goOnCheckData6
+                        End Try
+                    End If
+                    MSGvar_S = Trim(txtData6(index).Text)
+                    If (MSGvar_S.Length <> 0) Then
+                        Try
+                            MSGvar = Convert.ToUInt32(MSGvar_S, 16)
+                            If (MSGvar > 255) Then
+                                Me.txtData6(index).BackColor = Color.Yellow
+                                foundWrongFormat = True
+                                GoTo goOnCheckData6
+                            Else
+                                Me.txtData6(index).BackColor = SystemColors.Window
+                                txtData6(index).Text = Convert.ToString(MSGvar)
+                            End If
+                        Catch ex As Exception
+                            Me.txtData6(index).BackColor = Color.Yellow
+                            foundWrongFormat = True
+                            GoTo goOnCheckData6
+                        End Try
+                    End If
+                    MSGvar_S = Trim(txtData7(index).Text)
+                    If (MSGvar_S.Length <> 0) Then
+                        Try
+                            MSGvar = Convert.ToUInt32(MSGvar_S, 16)
+                            If (MSGvar > 255) Then
+                                Me.txtData7(index).BackColor = Color.Yellow
+                                foundWrongFormat = True
+                                GoTo goOnCheckData6
+                            Else
+                                Me.txtData7(index).BackColor = SystemColors.Window
+                                txtData7(index).Text = Convert.ToString(MSGvar)
+                            End If
+                        Catch ex As Exception
+                            Me.txtData7(index).BackColor = Color.Yellow
+                            foundWrongFormat = True
+                            GoTo goOnCheckData6
+                        End Try
+                    End If
+                    MSGvar_S = Trim(txtData8(index).Text)
+                    If (MSGvar_S.Length <> 0) Then
+                        Try
+                            MSGvar = Convert.ToUInt32(MSGvar_S, 16)
+                            If (MSGvar > 255) Then
+                                Me.txtData8(index).BackColor = Color.Yellow
+                                foundWrongFormat = True
+                                GoTo goOnCheckData6
+                            Else
+                                Me.txtData8(index).BackColor = SystemColors.Window
+                                txtData8(index).Text = Convert.ToString(MSGvar)
+                            End If
+                        Catch ex As Exception
+                            Me.txtData8(index).BackColor = Color.Yellow
+                            foundWrongFormat = True
+                            GoTo goOnCheckData6
+                        End Try
                     End If
 goOnCheckData6:
                 Next
@@ -1515,53 +1498,53 @@ goOnCheckData6:
         ' Example: DLC 2 fills Data(0) and Data(1) and leaves the other six at zero.
         If DataUseHex Then
             If (DLC > 0) Then
-                Data(0) = Convert.ToByte(txtData1(index).Text, 16)
+                Data(0) = Convert.ToByte(Trim(txtData1(index).Text), 16)
             End If
             If (DLC > 1) Then
-                Data(1) = Convert.ToByte(txtData2(index).Text, 16)
+                Data(1) = Convert.ToByte(Trim(txtData2(index).Text), 16)
             End If
             If (DLC > 2) Then
-                Data(2) = Convert.ToByte(txtData3(index).Text, 16)
+                Data(2) = Convert.ToByte(Trim(txtData3(index).Text), 16)
             End If
             If (DLC > 3) Then
-                Data(3) = Convert.ToByte(txtData4(index).Text, 16)
+                Data(3) = Convert.ToByte(Trim(txtData4(index).Text), 16)
             End If
             If (DLC > 4) Then
-                Data(4) = Convert.ToByte(txtData5(index).Text, 16)
+                Data(4) = Convert.ToByte(Trim(txtData5(index).Text), 16)
             End If
             If (DLC > 5) Then
-                Data(5) = Convert.ToByte(txtData6(index).Text, 16)
+                Data(5) = Convert.ToByte(Trim(txtData6(index).Text), 16)
             End If
             If (DLC > 6) Then
-                Data(6) = Convert.ToByte(txtData7(index).Text, 16)
+                Data(6) = Convert.ToByte(Trim(txtData7(index).Text), 16)
             End If
             If (DLC > 7) Then
-                Data(7) = Convert.ToByte(txtData8(index).Text, 16)
+                Data(7) = Convert.ToByte(Trim(txtData8(index).Text), 16)
             End If
         Else
             If (DLC > 0) Then
-                Data(0) = Convert.ToByte(txtData1(index).Text)
+                Data(0) = Convert.ToByte(Trim(txtData1(index).Text))
             End If
             If (DLC > 1) Then
-                Data(1) = Convert.ToByte(txtData2(index).Text)
+                Data(1) = Convert.ToByte(Trim(txtData2(index).Text))
             End If
             If (DLC > 2) Then
-                Data(2) = Convert.ToByte(txtData3(index).Text)
+                Data(2) = Convert.ToByte(Trim(txtData3(index).Text))
             End If
             If (DLC > 3) Then
-                Data(3) = Convert.ToByte(txtData4(index).Text)
+                Data(3) = Convert.ToByte(Trim(txtData4(index).Text))
             End If
             If (DLC > 4) Then
-                Data(4) = Convert.ToByte(txtData5(index).Text)
+                Data(4) = Convert.ToByte(Trim(txtData5(index).Text))
             End If
             If (DLC > 5) Then
-                Data(5) = Convert.ToByte(txtData6(index).Text)
+                Data(5) = Convert.ToByte(Trim(txtData6(index).Text))
             End If
             If (DLC > 6) Then
-                Data(6) = Convert.ToByte(txtData7(index).Text)
+                Data(6) = Convert.ToByte(Trim(txtData7(index).Text))
             End If
             If (DLC > 7) Then
-                Data(7) = Convert.ToByte(txtData8(index).Text)
+                Data(7) = Convert.ToByte(Trim(txtData8(index).Text))
             End If
         End If
         ' Data is the eight-byte array built above. DLC, not the array length, tells how many
@@ -1580,9 +1563,9 @@ goOnCheckData6:
         ' sender is typed Object, so .name and .selectedindex are late bound.
         selectedIndexDLC = Convert.ToInt32(sender.selectedindex)
         ' Shows the first N data boxes for DLC N and hides the rest. Hidden boxes keep their text,
-        ' so choosing a larger DLC again brings the old bytes back. Verification and hex/decimal
-        ' conversion both stop at the first hidden box, so this visibility is what limits them to
-        ' the DLC.
+        ' so choosing a larger DLC again brings the old bytes back. Verification stops at the
+        ' first hidden box, so this visibility is what limits it to the DLC. Hex/decimal
+        ' conversion covers the hidden boxes too, so they come back in the current base.
         Select Case selectedIndexDLC
             Case 0
                 txtData1(index).Visible = False

@@ -175,23 +175,19 @@ EndParameterDetection2:
                 For j As Integer = 0 To 7
 
 
-                    ' Hidden or disabled byte boxes are not converted. The checks come before the
-                    ' text is read, so such a box keeps whatever it holds, and a hidden or
-                    ' disabled first byte leaves the whole row unconverted.
-                    If txtData1(j).Visible = False Then GoTo EndParameterDetection_Record
-                    If txtData1(j).Enabled = False Then GoTo EndParameterDetection_Record
+                    ' Hidden or disabled byte boxes are not converted and keep whatever they hold.
+                    ' The bytes after them are still converted.
 
 
                     'Data(0)
                     Dim s As String
+                    Dim val_Parameter As UInt32
 
                     s = Trim(txtData1(j).Text)
 
-                    ' The byte fields are nested. An empty box, a hidden or disabled box, or a
-                    ' failed byte ends the row, and the bytes after it keep their current text.
-                    ' Only a contiguous run of filled bytes starting at Data(0) is converted.
-                    If s.Length <> 0 Then
-                        Dim val_Parameter As UInt32
+                    ' An empty box is passed over too. A failed byte ends the row, and the bytes
+                    ' after it keep their current text.
+                    If s.Length <> 0 AndAlso txtData1(j).Visible AndAlso txtData1(j).Enabled Then
                         Try
                             ' The source is decimal, from 0 to 255 per byte. A box already showing
                             ' "0x" throws and is flagged instead of being reinterpreted.
@@ -212,194 +208,178 @@ EndParameterDetection2:
                         txtData1(j).BackColor = SystemColors.Window
                         ' X2 pads to two digits, so 10 becomes "0x0A" and 255 becomes "0xFF".
                         txtData1(j).Text = "0x" + val_Parameter.ToString("X2")
+                    End If
 
 
-                        'Data(1)
-                        If txtData2(j).Visible = False Then GoTo EndParameterDetection_Record
-                        If txtData2(j).Enabled = False Then GoTo EndParameterDetection_Record
+                    'Data(1)
 
-                        s = Trim(txtData2(j).Text)
+                    s = Trim(txtData2(j).Text)
 
-                        If s.Length <> 0 Then
-                            Try
-                                val_Parameter = Convert.ToUInt32(s)
-                                'MOst lean to the range of the smallest Integer
-                                If val_Parameter > &HFF Then
-                                    'Error Handling Code
-                                    txtData2(j).BackColor = Color.Yellow
-                                    err_found = True
-                                    GoTo EndParameterDetection_Record
-                                End If
-                            Catch excpt As Exception
+                    If s.Length <> 0 AndAlso txtData2(j).Visible AndAlso txtData2(j).Enabled Then
+                        Try
+                            val_Parameter = Convert.ToUInt32(s)
+                            'MOst lean to the range of the smallest Integer
+                            If val_Parameter > &HFF Then
                                 'Error Handling Code
                                 txtData2(j).BackColor = Color.Yellow
                                 err_found = True
                                 GoTo EndParameterDetection_Record
-                            End Try
-                            txtData2(j).BackColor = SystemColors.Window
-                            txtData2(j).Text = "0x" + val_Parameter.ToString("X2")
-
-
-
-                            'Data(2)
-                            If txtData3(j).Visible = False Then GoTo EndParameterDetection_Record
-                            If txtData3(j).Enabled = False Then GoTo EndParameterDetection_Record
-
-                            s = Trim(txtData3(j).Text)
-                            If s.Length <> 0 Then
-                                Try
-                                    val_Parameter = Convert.ToUInt32(s)
-                                    'MOst lean to the range of the smallest Integer
-                                    If val_Parameter > &HFF Then
-                                        'Error Handling Code
-                                        txtData3(j).BackColor = Color.Yellow
-                                        err_found = True
-                                        GoTo EndParameterDetection_Record
-                                    End If
-                                Catch excpt As Exception
-                                    'Error Handling Code
-                                    txtData3(j).BackColor = Color.Yellow
-                                    err_found = True
-                                    GoTo EndParameterDetection_Record
-                                End Try
-                                txtData3(j).BackColor = SystemColors.Window
-                                txtData3(j).Text = "0x" + val_Parameter.ToString("X2")
-
-
-
-
-                                'Data(3)
-                                If txtData4(j).Visible = False Then GoTo EndParameterDetection_Record
-                                If txtData4(j).Enabled = False Then GoTo EndParameterDetection_Record
-
-                                s = Trim(txtData4(j).Text)
-                                If s.Length <> 0 Then
-                                    Try
-                                        val_Parameter = Convert.ToUInt32(s)
-                                        'MOst lean to the range of the smallest Integer
-                                        If val_Parameter > &HFF Then
-                                            'Error Handling Code
-                                            txtData4(j).BackColor = Color.Yellow
-                                            err_found = True
-                                            GoTo EndParameterDetection_Record
-                                        End If
-                                    Catch excpt As Exception
-                                        'Error Handling Code
-                                        txtData4(j).BackColor = Color.Yellow
-                                        err_found = True
-                                        GoTo EndParameterDetection_Record
-                                    End Try
-                                    txtData4(j).BackColor = SystemColors.Window
-                                    txtData4(j).Text = "0x" + val_Parameter.ToString("X2")
-
-
-                                    'Data(4)
-                                    If txtData5(j).Visible = False Then GoTo EndParameterDetection_Record
-                                    If txtData5(j).Enabled = False Then GoTo EndParameterDetection_Record
-
-                                    s = Trim(txtData5(j).Text)
-                                    If s.Length <> 0 Then
-                                        Try
-                                            val_Parameter = Convert.ToUInt32(s)
-                                            'MOst lean to the range of the smallest Integer
-                                            If val_Parameter > &HFF Then
-                                                'Error Handling Code
-                                                txtData5(j).BackColor = Color.Yellow
-                                                err_found = True
-                                                GoTo EndParameterDetection_Record
-                                            End If
-                                        Catch excpt As Exception
-                                            'Error Handling Code
-                                            txtData5(j).BackColor = Color.Yellow
-                                            err_found = True
-                                            GoTo EndParameterDetection_Record
-                                        End Try
-                                        txtData5(j).BackColor = SystemColors.Window
-                                        txtData5(j).Text = "0x" + val_Parameter.ToString("X2")
-
-
-                                        'Data(5)
-                                        If txtData6(j).Visible = False Then GoTo EndParameterDetection_Record
-                                        If txtData6(j).Enabled = False Then GoTo EndParameterDetection_Record
-
-                                        s = Trim(txtData6(j).Text)
-                                        If s.Length <> 0 Then
-                                            Try
-                                                val_Parameter = Convert.ToUInt32(s)
-                                                'MOst lean to the range of the smallest Integer
-                                                If val_Parameter > &HFF Then
-                                                    'Error Handling Code
-                                                    txtData6(j).BackColor = Color.Yellow
-                                                    err_found = True
-                                                    GoTo EndParameterDetection_Record
-                                                End If
-                                            Catch excpt As Exception
-                                                'Error Handling Code
-                                                txtData6(j).BackColor = Color.Yellow
-                                                err_found = True
-                                                GoTo EndParameterDetection_Record
-                                            End Try
-                                            txtData6(j).BackColor = SystemColors.Window
-                                            txtData6(j).Text = "0x" + val_Parameter.ToString("X2")
-
-                                            'Data(6)
-                                            If txtData7(j).Visible = False Then GoTo EndParameterDetection_Record
-                                            If txtData7(j).Enabled = False Then GoTo EndParameterDetection_Record
-                                            s = Trim(txtData7(j).Text)
-                                            If s.Length <> 0 Then
-                                                Try
-                                                    val_Parameter = Convert.ToUInt32(s)
-                                                    'MOst lean to the range of the smallest Integer
-                                                    If val_Parameter > &HFF Then
-                                                        'Error Handling Code
-                                                        txtData7(j).BackColor = Color.Yellow
-                                                        err_found = True
-                                                        GoTo EndParameterDetection_Record
-                                                    End If
-                                                Catch excpt As Exception
-                                                    'Error Handling Code
-                                                    txtData7(j).BackColor = Color.Yellow
-                                                    err_found = True
-                                                    GoTo EndParameterDetection_Record
-                                                End Try
-                                                txtData7(j).BackColor = SystemColors.Window
-                                                txtData7(j).Text = "0x" + val_Parameter.ToString("X2")
-
-                                                'Data(7)
-                                                If txtData8(j).Visible = False Then GoTo EndParameterDetection_Record
-                                                If txtData8(j).Enabled = False Then GoTo EndParameterDetection_Record
-                                                s = Trim(txtData8(j).Text)
-                                                If s.Length <> 0 Then
-                                                    Try
-                                                        val_Parameter = Convert.ToUInt32(s)
-                                                        'MOst lean to the range of the smallest Integer
-                                                        If val_Parameter > &HFF Then
-                                                            'Error Handling Code
-                                                            txtData8(j).BackColor = Color.Yellow
-                                                            err_found = True
-                                                            GoTo EndParameterDetection_Record
-                                                        End If
-                                                    Catch excpt As Exception
-                                                        'Error Handling Code
-                                                        txtData8(j).BackColor = Color.Yellow
-                                                        err_found = True
-                                                        GoTo EndParameterDetection_Record
-                                                    End Try
-                                                    txtData8(j).BackColor = SystemColors.Window
-                                                    txtData8(j).Text = "0x" + val_Parameter.ToString("X2")
-                                                End If
-                                            End If
-                                        End If
-
-                                    End If
-                                End If
                             End If
-                        End If
-
+                        Catch excpt As Exception
+                            'Error Handling Code
+                            txtData2(j).BackColor = Color.Yellow
+                            err_found = True
+                            GoTo EndParameterDetection_Record
+                        End Try
+                        txtData2(j).BackColor = SystemColors.Window
+                        txtData2(j).Text = "0x" + val_Parameter.ToString("X2")
                     End If
 
-' Every skip and every failure in the row jumps here, so the remaining bytes of this row are
-' passed over and the next row starts.
+
+
+                    'Data(2)
+
+                    s = Trim(txtData3(j).Text)
+                    If s.Length <> 0 AndAlso txtData3(j).Visible AndAlso txtData3(j).Enabled Then
+                        Try
+                            val_Parameter = Convert.ToUInt32(s)
+                            'MOst lean to the range of the smallest Integer
+                            If val_Parameter > &HFF Then
+                                'Error Handling Code
+                                txtData3(j).BackColor = Color.Yellow
+                                err_found = True
+                                GoTo EndParameterDetection_Record
+                            End If
+                        Catch excpt As Exception
+                            'Error Handling Code
+                            txtData3(j).BackColor = Color.Yellow
+                            err_found = True
+                            GoTo EndParameterDetection_Record
+                        End Try
+                        txtData3(j).BackColor = SystemColors.Window
+                        txtData3(j).Text = "0x" + val_Parameter.ToString("X2")
+                    End If
+
+
+
+
+                    'Data(3)
+
+                    s = Trim(txtData4(j).Text)
+                    If s.Length <> 0 AndAlso txtData4(j).Visible AndAlso txtData4(j).Enabled Then
+                        Try
+                            val_Parameter = Convert.ToUInt32(s)
+                            'MOst lean to the range of the smallest Integer
+                            If val_Parameter > &HFF Then
+                                'Error Handling Code
+                                txtData4(j).BackColor = Color.Yellow
+                                err_found = True
+                                GoTo EndParameterDetection_Record
+                            End If
+                        Catch excpt As Exception
+                            'Error Handling Code
+                            txtData4(j).BackColor = Color.Yellow
+                            err_found = True
+                            GoTo EndParameterDetection_Record
+                        End Try
+                        txtData4(j).BackColor = SystemColors.Window
+                        txtData4(j).Text = "0x" + val_Parameter.ToString("X2")
+                    End If
+
+
+                    'Data(4)
+
+                    s = Trim(txtData5(j).Text)
+                    If s.Length <> 0 AndAlso txtData5(j).Visible AndAlso txtData5(j).Enabled Then
+                        Try
+                            val_Parameter = Convert.ToUInt32(s)
+                            'MOst lean to the range of the smallest Integer
+                            If val_Parameter > &HFF Then
+                                'Error Handling Code
+                                txtData5(j).BackColor = Color.Yellow
+                                err_found = True
+                                GoTo EndParameterDetection_Record
+                            End If
+                        Catch excpt As Exception
+                            'Error Handling Code
+                            txtData5(j).BackColor = Color.Yellow
+                            err_found = True
+                            GoTo EndParameterDetection_Record
+                        End Try
+                        txtData5(j).BackColor = SystemColors.Window
+                        txtData5(j).Text = "0x" + val_Parameter.ToString("X2")
+                    End If
+
+
+                    'Data(5)
+
+                    s = Trim(txtData6(j).Text)
+                    If s.Length <> 0 AndAlso txtData6(j).Visible AndAlso txtData6(j).Enabled Then
+                        Try
+                            val_Parameter = Convert.ToUInt32(s)
+                            'MOst lean to the range of the smallest Integer
+                            If val_Parameter > &HFF Then
+                                'Error Handling Code
+                                txtData6(j).BackColor = Color.Yellow
+                                err_found = True
+                                GoTo EndParameterDetection_Record
+                            End If
+                        Catch excpt As Exception
+                            'Error Handling Code
+                            txtData6(j).BackColor = Color.Yellow
+                            err_found = True
+                            GoTo EndParameterDetection_Record
+                        End Try
+                        txtData6(j).BackColor = SystemColors.Window
+                        txtData6(j).Text = "0x" + val_Parameter.ToString("X2")
+                    End If
+
+                    'Data(6)
+                    s = Trim(txtData7(j).Text)
+                    If s.Length <> 0 AndAlso txtData7(j).Visible AndAlso txtData7(j).Enabled Then
+                        Try
+                            val_Parameter = Convert.ToUInt32(s)
+                            'MOst lean to the range of the smallest Integer
+                            If val_Parameter > &HFF Then
+                                'Error Handling Code
+                                txtData7(j).BackColor = Color.Yellow
+                                err_found = True
+                                GoTo EndParameterDetection_Record
+                            End If
+                        Catch excpt As Exception
+                            'Error Handling Code
+                            txtData7(j).BackColor = Color.Yellow
+                            err_found = True
+                            GoTo EndParameterDetection_Record
+                        End Try
+                        txtData7(j).BackColor = SystemColors.Window
+                        txtData7(j).Text = "0x" + val_Parameter.ToString("X2")
+                    End If
+
+                    'Data(7)
+                    s = Trim(txtData8(j).Text)
+                    If s.Length <> 0 AndAlso txtData8(j).Visible AndAlso txtData8(j).Enabled Then
+                        Try
+                            val_Parameter = Convert.ToUInt32(s)
+                            'MOst lean to the range of the smallest Integer
+                            If val_Parameter > &HFF Then
+                                'Error Handling Code
+                                txtData8(j).BackColor = Color.Yellow
+                                err_found = True
+                                GoTo EndParameterDetection_Record
+                            End If
+                        Catch excpt As Exception
+                            'Error Handling Code
+                            txtData8(j).BackColor = Color.Yellow
+                            err_found = True
+                            GoTo EndParameterDetection_Record
+                        End Try
+                        txtData8(j).BackColor = SystemColors.Window
+                        txtData8(j).Text = "0x" + val_Parameter.ToString("X2")
+                    End If
+
+' Every failure in the row jumps here, so the remaining bytes of this row are passed over and
+' the next row starts.
 EndParameterDetection_Record:
                 Next
 
@@ -409,15 +389,13 @@ EndParameterDetection_Record:
 
                     ' These checks mirror the hex pass, so hidden or disabled bytes are left out
                     ' in both directions.
-                    If txtData1(j).Visible = False Then GoTo EndParameterDetection_Record2
-                    If txtData1(j).Enabled = False Then GoTo EndParameterDetection_Record2
                     'Data(0)
                     Dim s As String
+                    Dim val_Parameter As UInt32
 
                     s = Trim(txtData1(j).Text)
 
-                    If s.Length <> 0 Then
-                        Dim val_Parameter As UInt32
+                    If s.Length <> 0 AndAlso txtData1(j).Visible AndAlso txtData1(j).Enabled Then
                         Try
                             ' This is base 16 with an optional 0x prefix, so "0x0A" and "0A" both
                             ' give 10. Text above 32 bits throws, and anything above &HFF is
@@ -439,189 +417,175 @@ EndParameterDetection_Record:
                         txtData1(j).BackColor = SystemColors.Window
                         ' Decimal output has no padding, so "0x0A" becomes "10".
                         txtData1(j).Text = Convert.ToString(val_Parameter)
+                    End If
 
 
-                        'Data(1)
-                        If txtData2(j).Visible = False Then GoTo EndParameterDetection_Record2
-                        If txtData2(j).Enabled = False Then GoTo EndParameterDetection_Record2
-                        s = Trim(txtData2(j).Text)
-                        If s.Length <> 0 Then
+                    'Data(1)
+                    s = Trim(txtData2(j).Text)
+                    If s.Length <> 0 AndAlso txtData2(j).Visible AndAlso txtData2(j).Enabled Then
 
-                            Try
-                                val_Parameter = Convert.ToUInt32(s, 16)
-                                'MOst lean to the range of the smallest Integer
-                                If val_Parameter > &HFF Then
-                                    'Error Handling Code
-                                    txtData2(j).BackColor = Color.Yellow
-                                    err_found = True
-                                    GoTo EndParameterDetection_Record2
-                                End If
-                            Catch excpt As Exception
+                        Try
+                            val_Parameter = Convert.ToUInt32(s, 16)
+                            'MOst lean to the range of the smallest Integer
+                            If val_Parameter > &HFF Then
                                 'Error Handling Code
                                 txtData2(j).BackColor = Color.Yellow
                                 err_found = True
                                 GoTo EndParameterDetection_Record2
-                            End Try
-                            txtData2(j).BackColor = SystemColors.Window
-                            txtData2(j).Text = Convert.ToString(val_Parameter)
-
-
-                            'Data(2)
-                            If txtData3(j).Visible = False Then GoTo EndParameterDetection_Record2
-                            If txtData3(j).Enabled = False Then GoTo EndParameterDetection_Record2
-                            s = Trim(txtData3(j).Text)
-                            If s.Length <> 0 Then
-
-                                Try
-                                    val_Parameter = Convert.ToUInt32(s, 16)
-                                    'MOst lean to the range of the smallest Integer
-                                    If val_Parameter > &HFF Then
-                                        'Error Handling Code
-                                        txtData3(j).BackColor = Color.Yellow
-                                        err_found = True
-                                        GoTo EndParameterDetection_Record2
-                                    End If
-                                Catch excpt As Exception
-                                    'Error Handling Code
-                                    txtData3(j).BackColor = Color.Yellow
-                                    err_found = True
-                                    GoTo EndParameterDetection_Record2
-                                End Try
-                                txtData3(j).BackColor = SystemColors.Window
-                                txtData3(j).Text = Convert.ToString(val_Parameter)
-
-
-                                'Data(3)
-                                If txtData4(j).Visible = False Then GoTo EndParameterDetection_Record2
-                                If txtData4(j).Enabled = False Then GoTo EndParameterDetection_Record2
-                                s = Trim(txtData4(j).Text)
-                                If s.Length <> 0 Then
-
-                                    Try
-                                        val_Parameter = Convert.ToUInt32(s, 16)
-                                        'MOst lean to the range of the smallest Integer
-                                        If val_Parameter > &HFF Then
-                                            'Error Handling Code
-                                            txtData4(j).BackColor = Color.Yellow
-                                            err_found = True
-                                            GoTo EndParameterDetection_Record2
-                                        End If
-                                    Catch excpt As Exception
-                                        'Error Handling Code
-                                        txtData4(j).BackColor = Color.Yellow
-                                        err_found = True
-                                        GoTo EndParameterDetection_Record2
-                                    End Try
-                                    txtData4(j).BackColor = SystemColors.Window
-                                    txtData4(j).Text = Convert.ToString(val_Parameter)
-
-
-                                    'Data(4)
-                                    If txtData5(j).Visible = False Then GoTo EndParameterDetection_Record2
-                                    If txtData5(j).Enabled = False Then GoTo EndParameterDetection_Record2
-                                    s = Trim(txtData5(j).Text)
-                                    If s.Length <> 0 Then
-
-                                        Try
-                                            val_Parameter = Convert.ToUInt32(s, 16)
-                                            'MOst lean to the range of the smallest Integer
-                                            If val_Parameter > &HFF Then
-                                                'Error Handling Code
-                                                txtData5(j).BackColor = Color.Yellow
-                                                err_found = True
-                                                GoTo EndParameterDetection_Record2
-                                            End If
-                                        Catch excpt As Exception
-                                            'Error Handling Code
-                                            txtData5(j).BackColor = Color.Yellow
-                                            err_found = True
-                                            GoTo EndParameterDetection_Record2
-                                        End Try
-                                        txtData5(j).BackColor = SystemColors.Window
-                                        txtData5(j).Text = Convert.ToString(val_Parameter)
-
-
-                                        'Data(5)
-                                        If txtData6(j).Visible = False Then GoTo EndParameterDetection_Record2
-                                        If txtData6(j).Enabled = False Then GoTo EndParameterDetection_Record2
-                                        s = Trim(txtData6(j).Text)
-                                        If s.Length <> 0 Then
-
-                                            Try
-                                                val_Parameter = Convert.ToUInt32(s, 16)
-                                                'MOst lean to the range of the smallest Integer
-                                                If val_Parameter > &HFF Then
-                                                    'Error Handling Code
-                                                    txtData6(j).BackColor = Color.Yellow
-                                                    err_found = True
-                                                    GoTo EndParameterDetection_Record2
-                                                End If
-                                            Catch excpt As Exception
-                                                'Error Handling Code
-                                                txtData6(j).BackColor = Color.Yellow
-                                                err_found = True
-                                                GoTo EndParameterDetection_Record2
-                                            End Try
-                                            txtData6(j).BackColor = SystemColors.Window
-                                            txtData6(j).Text = Convert.ToString(val_Parameter)
-
-                                            'Data(6)
-                                            If txtData7(j).Visible = False Then GoTo EndParameterDetection_Record2
-                                            If txtData7(j).Enabled = False Then GoTo EndParameterDetection_Record2
-                                            s = Trim(txtData7(j).Text)
-                                            If s.Length <> 0 Then
-
-                                                Try
-                                                    val_Parameter = Convert.ToUInt32(s, 16)
-                                                    'MOst lean to the range of the smallest Integer
-                                                    If val_Parameter > &HFF Then
-                                                        'Error Handling Code
-                                                        txtData7(j).BackColor = Color.Yellow
-                                                        err_found = True
-                                                        GoTo EndParameterDetection_Record2
-                                                    End If
-                                                Catch excpt As Exception
-                                                    'Error Handling Code
-                                                    txtData7(j).BackColor = Color.Yellow
-                                                    err_found = True
-                                                    GoTo EndParameterDetection_Record2
-                                                End Try
-                                                txtData7(j).BackColor = SystemColors.Window
-                                                txtData7(j).Text = Convert.ToString(val_Parameter)
-
-                                                'Data(7)
-                                                If txtData8(j).Visible = False Then GoTo EndParameterDetection_Record2
-                                                If txtData8(j).Enabled = False Then GoTo EndParameterDetection_Record2
-                                                s = Trim(txtData8(j).Text)
-                                                If s.Length <> 0 Then
-
-                                                    Try
-                                                        val_Parameter = Convert.ToUInt32(s, 16)
-                                                        'MOst lean to the range of the smallest Integer
-                                                        If val_Parameter > &HFF Then
-                                                            'Error Handling Code
-                                                            txtData8(j).BackColor = Color.Yellow
-                                                            err_found = True
-                                                            GoTo EndParameterDetection_Record2
-                                                        End If
-                                                    Catch excpt As Exception
-                                                        'Error Handling Code
-                                                        txtData8(j).BackColor = Color.Yellow
-                                                        err_found = True
-                                                        GoTo EndParameterDetection_Record2
-                                                    End Try
-                                                    txtData8(j).BackColor = SystemColors.Window
-                                                    txtData8(j).Text = Convert.ToString(val_Parameter)
-                                                End If
-                                            End If
-
-                                        End If
-                                    End If
-                                End If
                             End If
-                        End If
-
+                        Catch excpt As Exception
+                            'Error Handling Code
+                            txtData2(j).BackColor = Color.Yellow
+                            err_found = True
+                            GoTo EndParameterDetection_Record2
+                        End Try
+                        txtData2(j).BackColor = SystemColors.Window
+                        txtData2(j).Text = Convert.ToString(val_Parameter)
                     End If
+
+
+                    'Data(2)
+                    s = Trim(txtData3(j).Text)
+                    If s.Length <> 0 AndAlso txtData3(j).Visible AndAlso txtData3(j).Enabled Then
+
+                        Try
+                            val_Parameter = Convert.ToUInt32(s, 16)
+                            'MOst lean to the range of the smallest Integer
+                            If val_Parameter > &HFF Then
+                                'Error Handling Code
+                                txtData3(j).BackColor = Color.Yellow
+                                err_found = True
+                                GoTo EndParameterDetection_Record2
+                            End If
+                        Catch excpt As Exception
+                            'Error Handling Code
+                            txtData3(j).BackColor = Color.Yellow
+                            err_found = True
+                            GoTo EndParameterDetection_Record2
+                        End Try
+                        txtData3(j).BackColor = SystemColors.Window
+                        txtData3(j).Text = Convert.ToString(val_Parameter)
+                    End If
+
+
+                    'Data(3)
+                    s = Trim(txtData4(j).Text)
+                    If s.Length <> 0 AndAlso txtData4(j).Visible AndAlso txtData4(j).Enabled Then
+
+                        Try
+                            val_Parameter = Convert.ToUInt32(s, 16)
+                            'MOst lean to the range of the smallest Integer
+                            If val_Parameter > &HFF Then
+                                'Error Handling Code
+                                txtData4(j).BackColor = Color.Yellow
+                                err_found = True
+                                GoTo EndParameterDetection_Record2
+                            End If
+                        Catch excpt As Exception
+                            'Error Handling Code
+                            txtData4(j).BackColor = Color.Yellow
+                            err_found = True
+                            GoTo EndParameterDetection_Record2
+                        End Try
+                        txtData4(j).BackColor = SystemColors.Window
+                        txtData4(j).Text = Convert.ToString(val_Parameter)
+                    End If
+
+
+                    'Data(4)
+                    s = Trim(txtData5(j).Text)
+                    If s.Length <> 0 AndAlso txtData5(j).Visible AndAlso txtData5(j).Enabled Then
+
+                        Try
+                            val_Parameter = Convert.ToUInt32(s, 16)
+                            'MOst lean to the range of the smallest Integer
+                            If val_Parameter > &HFF Then
+                                'Error Handling Code
+                                txtData5(j).BackColor = Color.Yellow
+                                err_found = True
+                                GoTo EndParameterDetection_Record2
+                            End If
+                        Catch excpt As Exception
+                            'Error Handling Code
+                            txtData5(j).BackColor = Color.Yellow
+                            err_found = True
+                            GoTo EndParameterDetection_Record2
+                        End Try
+                        txtData5(j).BackColor = SystemColors.Window
+                        txtData5(j).Text = Convert.ToString(val_Parameter)
+                    End If
+
+
+                    'Data(5)
+                    s = Trim(txtData6(j).Text)
+                    If s.Length <> 0 AndAlso txtData6(j).Visible AndAlso txtData6(j).Enabled Then
+
+                        Try
+                            val_Parameter = Convert.ToUInt32(s, 16)
+                            'MOst lean to the range of the smallest Integer
+                            If val_Parameter > &HFF Then
+                                'Error Handling Code
+                                txtData6(j).BackColor = Color.Yellow
+                                err_found = True
+                                GoTo EndParameterDetection_Record2
+                            End If
+                        Catch excpt As Exception
+                            'Error Handling Code
+                            txtData6(j).BackColor = Color.Yellow
+                            err_found = True
+                            GoTo EndParameterDetection_Record2
+                        End Try
+                        txtData6(j).BackColor = SystemColors.Window
+                        txtData6(j).Text = Convert.ToString(val_Parameter)
+                    End If
+
+                    'Data(6)
+                    s = Trim(txtData7(j).Text)
+                    If s.Length <> 0 AndAlso txtData7(j).Visible AndAlso txtData7(j).Enabled Then
+
+                        Try
+                            val_Parameter = Convert.ToUInt32(s, 16)
+                            'MOst lean to the range of the smallest Integer
+                            If val_Parameter > &HFF Then
+                                'Error Handling Code
+                                txtData7(j).BackColor = Color.Yellow
+                                err_found = True
+                                GoTo EndParameterDetection_Record2
+                            End If
+                        Catch excpt As Exception
+                            'Error Handling Code
+                            txtData7(j).BackColor = Color.Yellow
+                            err_found = True
+                            GoTo EndParameterDetection_Record2
+                        End Try
+                        txtData7(j).BackColor = SystemColors.Window
+                        txtData7(j).Text = Convert.ToString(val_Parameter)
+                    End If
+
+                    'Data(7)
+                    s = Trim(txtData8(j).Text)
+                    If s.Length <> 0 AndAlso txtData8(j).Visible AndAlso txtData8(j).Enabled Then
+
+                        Try
+                            val_Parameter = Convert.ToUInt32(s, 16)
+                            'MOst lean to the range of the smallest Integer
+                            If val_Parameter > &HFF Then
+                                'Error Handling Code
+                                txtData8(j).BackColor = Color.Yellow
+                                err_found = True
+                                GoTo EndParameterDetection_Record2
+                            End If
+                        Catch excpt As Exception
+                            'Error Handling Code
+                            txtData8(j).BackColor = Color.Yellow
+                            err_found = True
+                            GoTo EndParameterDetection_Record2
+                        End Try
+                        txtData8(j).BackColor = SystemColors.Window
+                        txtData8(j).Text = Convert.ToString(val_Parameter)
+                    End If
+
+
 
 ' This is the end-of-row target for the hex-to-decimal data pass.
 EndParameterDetection_Record2:

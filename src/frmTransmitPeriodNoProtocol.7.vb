@@ -156,8 +156,8 @@ Partial Public Class frmTransmitPeriodNoProtocol
             End If
         End If
 
-        ' The data bytes follow the same nested pattern in hex and decimal. Byte n is checked only
-        ' when byte n-1 had text that parsed within range.
+        ' The data bytes follow the same pattern in hex and decimal. A hidden or disabled byte is
+        ' passed over with a GoTo to the next byte's label; a bad byte ends the row.
         If DataUseHexParameter = True Then
             Dim validateString As String
             Dim ID As UInt32
@@ -173,14 +173,12 @@ Partial Public Class frmTransmitPeriodNoProtocol
                 If i = row Then
 
                     ' validation data 1 - [combo box selection or data1 textBox]
-                    If txtData1(i).Visible = False Then Exit For
-                    ' A data field that is hidden or disabled ends the checks for that byte and
-                    ' every byte after it. Those fields keep their current colour.
-                    If txtData1(i).Enabled = False Then Exit For
+                    If txtData1(i).Visible = False Then GoTo HexData2
+                    ' A data field that is hidden or disabled is passed over and keeps its current
+                    ' colour. The checks go on with the next byte.
+                    If txtData1(i).Enabled = False Then GoTo HexData2
                     validateString = Trim(txtData1(i).Text)
-                    ' An empty byte field is flagged only when the DLC selection needs it. Whether
-                    ' flagged or not, an empty field stops the checks here, so later byte fields
-                    ' are neither validated nor re-coloured.
+                    ' An empty byte field is flagged only when the DLC selection needs it.
                     If validateString.Length = 0 Then
                         ' Byte 1 is required once any DLC entry is selected (SelectedIndex 0 or
                         ' more). With no selection (SelectedIndex -1), every empty byte passes.
@@ -211,227 +209,231 @@ Partial Public Class frmTransmitPeriodNoProtocol
                             Continue For
                         End Try
 
-                        ' Byte 1 is cleared only after it parses within range. Only then do the
-                        ' checks move on to byte 2.
+                        ' Byte 1 is cleared only after it parses within range.
                         txtData1(i).BackColor = SystemColors.Window
+                    End If
+HexData2:
 
-                        ' validation data 2 - [combo box selection or data2 textBox]
-                        If txtData2(i).Visible = False Then Exit For
-                        ' The Visible and Enabled tests come before the text is read. A byte slot
-                        ' switched off by the form ends the row without any error.
-                        If txtData2(i).Enabled = False Then Exit For
-                        validateString = Trim(txtData2(i).Text)
-                        If validateString.Length = 0 Then
-                            ' Byte 2 is required when SelectedIndex is at least 1. In general,
-                            ' byte n is required when SelectedIndex is at least n - 1, so
-                            ' SelectedIndex 2 makes bytes 1 to 3 mandatory.
-                            If cmbDLC(i).SelectedIndex >= 1 Then
-                                txtData2(i).BackColor = Color.Yellow
-                                error_ = True
-                            End If
-                        Else
+                    ' validation data 2 - [combo box selection or data2 textBox]
+                    If txtData2(i).Visible = False Then GoTo HexData3
+                    ' The Visible and Enabled tests come before the text is read. A byte slot
+                    ' switched off by the form is passed over without any error.
+                    If txtData2(i).Enabled = False Then GoTo HexData3
+                    validateString = Trim(txtData2(i).Text)
+                    If validateString.Length = 0 Then
+                        ' Byte 2 is required when SelectedIndex is at least 1. In general,
+                        ' byte n is required when SelectedIndex is at least n - 1, so
+                        ' SelectedIndex 2 makes bytes 1 to 3 mandatory.
+                        If cmbDLC(i).SelectedIndex >= 1 Then
+                            txtData2(i).BackColor = Color.Yellow
+                            error_ = True
+                        End If
+                    Else
 
-                            Try
-                                ID = Convert.ToUInt32(validateString, 16)
+                        Try
+                            ID = Convert.ToUInt32(validateString, 16)
 
-                                If ID > &HFF Then
-                                    txtData2(i).BackColor = Color.Yellow
-                                    error_ = True
-                                    Continue For
-                                End If
-
-                            Catch ex As Exception
+                            If ID > &HFF Then
                                 txtData2(i).BackColor = Color.Yellow
                                 error_ = True
                                 Continue For
-                            End Try
-
-                            txtData2(i).BackColor = SystemColors.Window
-
-                            ' validation data 3 - [combo box selection or data3 textBox]
-                            If txtData3(i).Visible = False Then Exit For
-                            If txtData3(i).Enabled = False Then Exit For
-                            validateString = Trim(txtData3(i).Text)
-                            If validateString.Length = 0 Then
-                                ' Byte 3 is required when SelectedIndex is at least 2.
-                                If cmbDLC(i).SelectedIndex >= 2 Then
-                                    txtData3(i).BackColor = Color.Yellow
-                                    error_ = True
-                                End If
-                            Else
-
-                                Try
-                                    ID = Convert.ToUInt32(validateString, 16)
-
-                                    If ID > &HFF Then
-                                        txtData3(i).BackColor = Color.Yellow
-                                        error_ = True
-                                        Continue For
-                                    End If
-
-                                Catch ex As Exception
-                                    txtData3(i).BackColor = Color.Yellow
-                                    error_ = True
-                                    Continue For
-                                End Try
-
-                                txtData3(i).BackColor = SystemColors.Window
-
-                                ' validation data 4 - [combo box selection or data4 textBox]
-                                If txtData4(i).Visible = False Then Exit For
-                                If txtData4(i).Enabled = False Then Exit For
-                                validateString = Trim(txtData4(i).Text)
-                                If validateString.Length = 0 Then
-                                    ' Byte 4 is required when SelectedIndex is at least 3.
-                                    If cmbDLC(i).SelectedIndex >= 3 Then
-                                        txtData4(i).BackColor = Color.Yellow
-                                        error_ = True
-                                    End If
-                                Else
-
-                                    Try
-                                        ID = Convert.ToUInt32(validateString, 16)
-
-                                        If ID > &HFF Then
-                                            txtData4(i).BackColor = Color.Yellow
-                                            error_ = True
-                                            Continue For
-                                        End If
-
-                                    Catch ex As Exception
-                                        txtData4(i).BackColor = Color.Yellow
-                                        error_ = True
-                                        Continue For
-                                    End Try
-
-                                    txtData4(i).BackColor = SystemColors.Window
-
-                                    ' validation data 5 - [combo box selection or data5 textBox]
-                                    If txtData5(i).Visible = False Then Exit For
-                                    If txtData5(i).Enabled = False Then Exit For
-                                    validateString = Trim(txtData5(i).Text)
-                                    If validateString.Length = 0 Then
-                                        ' Byte 5 is required when SelectedIndex is at least 4.
-                                        If cmbDLC(i).SelectedIndex >= 4 Then
-                                            txtData5(i).BackColor = Color.Yellow
-                                            error_ = True
-                                        End If
-                                    Else
-
-                                        Try
-                                            ID = Convert.ToUInt32(validateString, 16)
-
-                                            If ID > &HFF Then
-                                                txtData5(i).BackColor = Color.Yellow
-                                                error_ = True
-                                                Continue For
-                                            End If
-
-                                        Catch ex As Exception
-                                            txtData5(i).BackColor = Color.Yellow
-                                            error_ = True
-                                            Continue For
-                                        End Try
-
-                                        txtData5(i).BackColor = SystemColors.Window
-
-                                        ' validation data 6 - [combo box selection or data6 textBox]
-                                        If txtData6(i).Visible = False Then Exit For
-                                        If txtData6(i).Enabled = False Then Exit For
-                                        validateString = Trim(txtData6(i).Text)
-                                        If validateString.Length = 0 Then
-                                            ' Byte 6 is required when SelectedIndex is at least 5.
-                                            If cmbDLC(i).SelectedIndex >= 5 Then
-                                                txtData6(i).BackColor = Color.Yellow
-                                                error_ = True
-                                            End If
-                                        Else
-
-                                            Try
-                                                ID = Convert.ToUInt32(validateString, 16)
-
-                                                If ID > &HFF Then
-                                                    txtData6(i).BackColor = Color.Yellow
-                                                    error_ = True
-                                                    Continue For
-                                                End If
-
-                                            Catch ex As Exception
-                                                txtData6(i).BackColor = Color.Yellow
-                                                error_ = True
-                                                Continue For
-                                            End Try
-
-                                            txtData6(i).BackColor = SystemColors.Window
-
-                                            ' validation data 7 - [combo box selection or data7 textBox]
-                                            If txtData7(i).Visible = False Then Exit For
-                                            If txtData7(i).Enabled = False Then Exit For
-                                            validateString = Trim(txtData7(i).Text)
-                                            If validateString.Length = 0 Then
-                                                ' Byte 7 is required when SelectedIndex is at least
-                                                ' 6.
-                                                If cmbDLC(i).SelectedIndex >= 6 Then
-                                                    txtData7(i).BackColor = Color.Yellow
-                                                    error_ = True
-                                                End If
-                                            Else
-
-                                                Try
-                                                    ID = Convert.ToUInt32(validateString, 16)
-
-                                                    If ID > &HFF Then
-                                                        txtData7(i).BackColor = Color.Yellow
-                                                        error_ = True
-                                                        Continue For
-                                                    End If
-
-                                                Catch ex As Exception
-                                                    txtData7(i).BackColor = Color.Yellow
-                                                    error_ = True
-                                                    Continue For
-                                                End Try
-
-                                                txtData7(i).BackColor = SystemColors.Window
-
-                                                ' validation data 8 - [combo box selection or data8 textBox]
-                                                If txtData8(i).Visible = False Then Exit For
-                                                If txtData8(i).Enabled = False Then Exit For
-                                                validateString = Trim(txtData8(i).Text)
-                                                If validateString.Length = 0 Then
-                                                    ' Byte 8 is required only at SelectedIndex 7 or
-                                                    ' above.
-                                                    If cmbDLC(i).SelectedIndex >= 7 Then
-                                                        txtData8(i).BackColor = Color.Yellow
-                                                        error_ = True
-                                                    End If
-                                                Else
-
-                                                    Try
-                                                        ID = Convert.ToUInt32(validateString, 16)
-
-                                                        If ID > &HFF Then
-                                                            txtData8(i).BackColor = Color.Yellow
-                                                            error_ = True
-                                                            Continue For
-                                                        End If
-
-                                                    Catch ex As Exception
-                                                        txtData8(i).BackColor = Color.Yellow
-                                                        error_ = True
-                                                        Continue For
-                                                    End Try
-
-                                                    ' The last byte has nothing after it, so the nesting
-                                                    ' ends here.
-                                                    txtData8(i).BackColor = SystemColors.Window
-                                                End If
-                                            End If
-                                        End If
-                                    End If
-                                End If
                             End If
+
+                        Catch ex As Exception
+                            txtData2(i).BackColor = Color.Yellow
+                            error_ = True
+                            Continue For
+                        End Try
+
+                        txtData2(i).BackColor = SystemColors.Window
+                    End If
+HexData3:
+
+                    ' validation data 3 - [combo box selection or data3 textBox]
+                    If txtData3(i).Visible = False Then GoTo HexData4
+                    If txtData3(i).Enabled = False Then GoTo HexData4
+                    validateString = Trim(txtData3(i).Text)
+                    If validateString.Length = 0 Then
+                        ' Byte 3 is required when SelectedIndex is at least 2.
+                        If cmbDLC(i).SelectedIndex >= 2 Then
+                            txtData3(i).BackColor = Color.Yellow
+                            error_ = True
                         End If
+                    Else
+
+                        Try
+                            ID = Convert.ToUInt32(validateString, 16)
+
+                            If ID > &HFF Then
+                                txtData3(i).BackColor = Color.Yellow
+                                error_ = True
+                                Continue For
+                            End If
+
+                        Catch ex As Exception
+                            txtData3(i).BackColor = Color.Yellow
+                            error_ = True
+                            Continue For
+                        End Try
+
+                        txtData3(i).BackColor = SystemColors.Window
+                    End If
+HexData4:
+
+                    ' validation data 4 - [combo box selection or data4 textBox]
+                    If txtData4(i).Visible = False Then GoTo HexData5
+                    If txtData4(i).Enabled = False Then GoTo HexData5
+                    validateString = Trim(txtData4(i).Text)
+                    If validateString.Length = 0 Then
+                        ' Byte 4 is required when SelectedIndex is at least 3.
+                        If cmbDLC(i).SelectedIndex >= 3 Then
+                            txtData4(i).BackColor = Color.Yellow
+                            error_ = True
+                        End If
+                    Else
+
+                        Try
+                            ID = Convert.ToUInt32(validateString, 16)
+
+                            If ID > &HFF Then
+                                txtData4(i).BackColor = Color.Yellow
+                                error_ = True
+                                Continue For
+                            End If
+
+                        Catch ex As Exception
+                            txtData4(i).BackColor = Color.Yellow
+                            error_ = True
+                            Continue For
+                        End Try
+
+                        txtData4(i).BackColor = SystemColors.Window
+                    End If
+HexData5:
+
+                    ' validation data 5 - [combo box selection or data5 textBox]
+                    If txtData5(i).Visible = False Then GoTo HexData6
+                    If txtData5(i).Enabled = False Then GoTo HexData6
+                    validateString = Trim(txtData5(i).Text)
+                    If validateString.Length = 0 Then
+                        ' Byte 5 is required when SelectedIndex is at least 4.
+                        If cmbDLC(i).SelectedIndex >= 4 Then
+                            txtData5(i).BackColor = Color.Yellow
+                            error_ = True
+                        End If
+                    Else
+
+                        Try
+                            ID = Convert.ToUInt32(validateString, 16)
+
+                            If ID > &HFF Then
+                                txtData5(i).BackColor = Color.Yellow
+                                error_ = True
+                                Continue For
+                            End If
+
+                        Catch ex As Exception
+                            txtData5(i).BackColor = Color.Yellow
+                            error_ = True
+                            Continue For
+                        End Try
+
+                        txtData5(i).BackColor = SystemColors.Window
+                    End If
+HexData6:
+
+                    ' validation data 6 - [combo box selection or data6 textBox]
+                    If txtData6(i).Visible = False Then GoTo HexData7
+                    If txtData6(i).Enabled = False Then GoTo HexData7
+                    validateString = Trim(txtData6(i).Text)
+                    If validateString.Length = 0 Then
+                        ' Byte 6 is required when SelectedIndex is at least 5.
+                        If cmbDLC(i).SelectedIndex >= 5 Then
+                            txtData6(i).BackColor = Color.Yellow
+                            error_ = True
+                        End If
+                    Else
+
+                        Try
+                            ID = Convert.ToUInt32(validateString, 16)
+
+                            If ID > &HFF Then
+                                txtData6(i).BackColor = Color.Yellow
+                                error_ = True
+                                Continue For
+                            End If
+
+                        Catch ex As Exception
+                            txtData6(i).BackColor = Color.Yellow
+                            error_ = True
+                            Continue For
+                        End Try
+
+                        txtData6(i).BackColor = SystemColors.Window
+                    End If
+HexData7:
+
+                    ' validation data 7 - [combo box selection or data7 textBox]
+                    If txtData7(i).Visible = False Then GoTo HexData8
+                    If txtData7(i).Enabled = False Then GoTo HexData8
+                    validateString = Trim(txtData7(i).Text)
+                    If validateString.Length = 0 Then
+                        ' Byte 7 is required when SelectedIndex is at least
+                        ' 6.
+                        If cmbDLC(i).SelectedIndex >= 6 Then
+                            txtData7(i).BackColor = Color.Yellow
+                            error_ = True
+                        End If
+                    Else
+
+                        Try
+                            ID = Convert.ToUInt32(validateString, 16)
+
+                            If ID > &HFF Then
+                                txtData7(i).BackColor = Color.Yellow
+                                error_ = True
+                                Continue For
+                            End If
+
+                        Catch ex As Exception
+                            txtData7(i).BackColor = Color.Yellow
+                            error_ = True
+                            Continue For
+                        End Try
+
+                        txtData7(i).BackColor = SystemColors.Window
+                    End If
+HexData8:
+
+                    ' validation data 8 - [combo box selection or data8 textBox]
+                    If txtData8(i).Visible = False Then Exit For
+                    If txtData8(i).Enabled = False Then Exit For
+                    validateString = Trim(txtData8(i).Text)
+                    If validateString.Length = 0 Then
+                        ' Byte 8 is required only at SelectedIndex 7 or
+                        ' above.
+                        If cmbDLC(i).SelectedIndex >= 7 Then
+                            txtData8(i).BackColor = Color.Yellow
+                            error_ = True
+                        End If
+                    Else
+
+                        Try
+                            ID = Convert.ToUInt32(validateString, 16)
+
+                            If ID > &HFF Then
+                                txtData8(i).BackColor = Color.Yellow
+                                error_ = True
+                                Continue For
+                            End If
+
+                        Catch ex As Exception
+                            txtData8(i).BackColor = Color.Yellow
+                            error_ = True
+                            Continue For
+                        End Try
+
+                        txtData8(i).BackColor = SystemColors.Window
                     End If
                 End If
             Next
@@ -446,8 +448,8 @@ Partial Public Class frmTransmitPeriodNoProtocol
                 If i = row Then
 
                     ' validation data 1 - [combo box selection or data1 textBox]
-                    If txtData1(i).Visible = False Then Exit For
-                    If txtData1(i).Enabled = False Then Exit For
+                    If txtData1(i).Visible = False Then GoTo DecimalData2
+                    If txtData1(i).Enabled = False Then GoTo DecimalData2
                     validateString = Trim(txtData1(i).Text)
                     If validateString.Length = 0 Then
                         ' As in hex mode, any DLC selection makes byte 1 mandatory, and no
@@ -479,219 +481,226 @@ Partial Public Class frmTransmitPeriodNoProtocol
                         End Try
 
                         txtData1(i).BackColor = SystemColors.Window
+                    End If
+DecimalData2:
 
-                        ' validation data 2 - [combo box selection or data2 textBox]
-                        If txtData2(i).Visible = False Then Exit For
-                        If txtData2(i).Enabled = False Then Exit For
-                        validateString = Trim(txtData2(i).Text)
-                        If validateString.Length = 0 Then
-                            ' Byte 2 is required when SelectedIndex is at least 1, the same
-                            ' threshold as in hex mode.
-                            If cmbDLC(i).SelectedIndex >= 1 Then
-                                txtData2(i).BackColor = Color.Yellow
-                                error_ = True
-                            End If
-                        Else
+                    ' validation data 2 - [combo box selection or data2 textBox]
+                    If txtData2(i).Visible = False Then GoTo DecimalData3
+                    If txtData2(i).Enabled = False Then GoTo DecimalData3
+                    validateString = Trim(txtData2(i).Text)
+                    If validateString.Length = 0 Then
+                        ' Byte 2 is required when SelectedIndex is at least 1, the same
+                        ' threshold as in hex mode.
+                        If cmbDLC(i).SelectedIndex >= 1 Then
+                            txtData2(i).BackColor = Color.Yellow
+                            error_ = True
+                        End If
+                    Else
 
-                            Try
-                                DataValue = Convert.ToUInt32(validateString)
+                        Try
+                            DataValue = Convert.ToUInt32(validateString)
 
-                                If DataValue > &HFF Then
-                                    txtData2(i).BackColor = Color.Yellow
-                                    error_ = True
-                                    Continue For
-                                End If
-
-                            Catch ex As Exception
+                            If DataValue > &HFF Then
                                 txtData2(i).BackColor = Color.Yellow
                                 error_ = True
                                 Continue For
-                            End Try
-
-                            txtData2(i).BackColor = SystemColors.Window
-
-                            ' validation data 3 - [combo box selection or data3 textBox]
-                            If txtData3(i).Visible = False Then Exit For
-                            If txtData3(i).Enabled = False Then Exit For
-                            validateString = Trim(txtData3(i).Text)
-                            If validateString.Length = 0 Then
-                                ' Byte 3 is required when SelectedIndex is at least 2.
-                                If cmbDLC(i).SelectedIndex >= 2 Then
-                                    txtData3(i).BackColor = Color.Yellow
-                                    error_ = True
-                                End If
-                            Else
-
-                                Try
-                                    DataValue = Convert.ToUInt32(validateString)
-
-                                    If DataValue > &HFF Then
-                                        txtData3(i).BackColor = Color.Yellow
-                                        error_ = True
-                                        Continue For
-                                    End If
-
-                                Catch ex As Exception
-                                    txtData3(i).BackColor = Color.Yellow
-                                    error_ = True
-                                    Continue For
-                                End Try
-
-                                txtData3(i).BackColor = SystemColors.Window
-
-                                ' validation data 4 - [combo box selection or data4 textBox]
-                                If txtData4(i).Visible = False Then Exit For
-                                If txtData4(i).Enabled = False Then Exit For
-                                validateString = Trim(txtData4(i).Text)
-                                If validateString.Length = 0 Then
-                                    ' Byte 4 is required when SelectedIndex is at least 3.
-                                    If cmbDLC(i).SelectedIndex >= 3 Then
-                                        txtData4(i).BackColor = Color.Yellow
-                                        error_ = True
-                                    End If
-                                Else
-
-                                    Try
-                                        DataValue = Convert.ToUInt32(validateString)
-
-                                        If DataValue > &HFF Then
-                                            txtData4(i).BackColor = Color.Yellow
-                                            error_ = True
-                                            Continue For
-                                        End If
-
-                                    Catch ex As Exception
-                                        txtData4(i).BackColor = Color.Yellow
-                                        error_ = True
-                                        Continue For
-                                    End Try
-
-                                    txtData4(i).BackColor = SystemColors.Window
-
-                                    ' validation data 5 - [combo box selection or data5 textBox]
-                                    If txtData5(i).Visible = False Then Exit For
-                                    If txtData5(i).Enabled = False Then Exit For
-                                    validateString = Trim(txtData5(i).Text)
-                                    If validateString.Length = 0 Then
-                                        ' Byte 5 is required when SelectedIndex is at least 4.
-                                        If cmbDLC(i).SelectedIndex >= 4 Then
-                                            txtData5(i).BackColor = Color.Yellow
-                                            error_ = True
-                                        End If
-                                    Else
-
-                                        Try
-                                            DataValue = Convert.ToUInt32(validateString)
-
-                                            If DataValue > &HFF Then
-                                                txtData5(i).BackColor = Color.Yellow
-                                                error_ = True
-                                                Continue For
-                                            End If
-
-                                        Catch ex As Exception
-                                            txtData5(i).BackColor = Color.Yellow
-                                            error_ = True
-                                            Continue For
-                                        End Try
-
-                                        txtData5(i).BackColor = SystemColors.Window
-
-                                        ' validation data 6 - [combo box selection or data6 textBox]
-                                        If txtData6(i).Visible = False Then Exit For
-                                        If txtData6(i).Enabled = False Then Exit For
-                                        validateString = Trim(txtData6(i).Text)
-                                        If validateString.Length = 0 Then
-                                            ' Byte 6 is required when SelectedIndex is at least 5.
-                                            If cmbDLC(i).SelectedIndex >= 5 Then
-                                                txtData6(i).BackColor = Color.Yellow
-                                                error_ = True
-                                            End If
-                                        Else
-
-                                            Try
-                                                DataValue = Convert.ToUInt32(validateString)
-
-                                                If DataValue > &HFF Then
-                                                    txtData6(i).BackColor = Color.Yellow
-                                                    error_ = True
-                                                    Continue For
-                                                End If
-
-                                            Catch ex As Exception
-                                                txtData6(i).BackColor = Color.Yellow
-                                                error_ = True
-                                                Continue For
-                                            End Try
-
-                                            txtData6(i).BackColor = SystemColors.Window
-
-                                            ' validation data 7 - [combo box selection or data7 textBox]
-                                            If txtData7(i).Visible = False Then Exit For
-                                            If txtData7(i).Enabled = False Then Exit For
-                                            validateString = Trim(txtData7(i).Text)
-                                            If validateString.Length = 0 Then
-                                                ' Byte 7 is required when SelectedIndex is at least
-                                                ' 6.
-                                                If cmbDLC(i).SelectedIndex >= 6 Then
-                                                    txtData7(i).BackColor = Color.Yellow
-                                                    error_ = True
-                                                End If
-                                            Else
-
-                                                Try
-                                                    DataValue = Convert.ToUInt32(validateString)
-
-                                                    If DataValue > &HFF Then
-                                                        txtData7(i).BackColor = Color.Yellow
-                                                        error_ = True
-                                                        Continue For
-                                                    End If
-
-                                                Catch ex As Exception
-                                                    txtData7(i).BackColor = Color.Yellow
-                                                    error_ = True
-                                                    Continue For
-                                                End Try
-
-                                                txtData7(i).BackColor = SystemColors.Window
-
-                                                ' validation data 8 - [combo box selection or data8 textBox]
-                                                If txtData8(i).Visible = False Then Exit For
-                                                If txtData8(i).Enabled = False Then Exit For
-                                                validateString = Trim(txtData8(i).Text)
-                                                If validateString.Length = 0 Then
-                                                    ' Byte 8 is required only at SelectedIndex 7 or
-                                                    ' above.
-                                                    If cmbDLC(i).SelectedIndex >= 7 Then
-                                                        txtData8(i).BackColor = Color.Yellow
-                                                        error_ = True
-                                                    End If
-                                                Else
-
-                                                    Try
-                                                        DataValue = Convert.ToUInt32(validateString)
-
-                                                        If DataValue > &HFF Then
-                                                            txtData8(i).BackColor = Color.Yellow
-                                                            error_ = True
-                                                            Continue For
-                                                        End If
-
-                                                    Catch ex As Exception
-                                                        txtData8(i).BackColor = Color.Yellow
-                                                        error_ = True
-                                                        Continue For
-                                                    End Try
-
-                                                    txtData8(i).BackColor = SystemColors.Window
-                                                End If
-                                            End If
-                                        End If
-                                    End If
-                                End If
                             End If
+
+                        Catch ex As Exception
+                            txtData2(i).BackColor = Color.Yellow
+                            error_ = True
+                            Continue For
+                        End Try
+
+                        txtData2(i).BackColor = SystemColors.Window
+                    End If
+DecimalData3:
+
+                    ' validation data 3 - [combo box selection or data3 textBox]
+                    If txtData3(i).Visible = False Then GoTo DecimalData4
+                    If txtData3(i).Enabled = False Then GoTo DecimalData4
+                    validateString = Trim(txtData3(i).Text)
+                    If validateString.Length = 0 Then
+                        ' Byte 3 is required when SelectedIndex is at least 2.
+                        If cmbDLC(i).SelectedIndex >= 2 Then
+                            txtData3(i).BackColor = Color.Yellow
+                            error_ = True
                         End If
+                    Else
+
+                        Try
+                            DataValue = Convert.ToUInt32(validateString)
+
+                            If DataValue > &HFF Then
+                                txtData3(i).BackColor = Color.Yellow
+                                error_ = True
+                                Continue For
+                            End If
+
+                        Catch ex As Exception
+                            txtData3(i).BackColor = Color.Yellow
+                            error_ = True
+                            Continue For
+                        End Try
+
+                        txtData3(i).BackColor = SystemColors.Window
+                    End If
+DecimalData4:
+
+                    ' validation data 4 - [combo box selection or data4 textBox]
+                    If txtData4(i).Visible = False Then GoTo DecimalData5
+                    If txtData4(i).Enabled = False Then GoTo DecimalData5
+                    validateString = Trim(txtData4(i).Text)
+                    If validateString.Length = 0 Then
+                        ' Byte 4 is required when SelectedIndex is at least 3.
+                        If cmbDLC(i).SelectedIndex >= 3 Then
+                            txtData4(i).BackColor = Color.Yellow
+                            error_ = True
+                        End If
+                    Else
+
+                        Try
+                            DataValue = Convert.ToUInt32(validateString)
+
+                            If DataValue > &HFF Then
+                                txtData4(i).BackColor = Color.Yellow
+                                error_ = True
+                                Continue For
+                            End If
+
+                        Catch ex As Exception
+                            txtData4(i).BackColor = Color.Yellow
+                            error_ = True
+                            Continue For
+                        End Try
+
+                        txtData4(i).BackColor = SystemColors.Window
+                    End If
+DecimalData5:
+
+                    ' validation data 5 - [combo box selection or data5 textBox]
+                    If txtData5(i).Visible = False Then GoTo DecimalData6
+                    If txtData5(i).Enabled = False Then GoTo DecimalData6
+                    validateString = Trim(txtData5(i).Text)
+                    If validateString.Length = 0 Then
+                        ' Byte 5 is required when SelectedIndex is at least 4.
+                        If cmbDLC(i).SelectedIndex >= 4 Then
+                            txtData5(i).BackColor = Color.Yellow
+                            error_ = True
+                        End If
+                    Else
+
+                        Try
+                            DataValue = Convert.ToUInt32(validateString)
+
+                            If DataValue > &HFF Then
+                                txtData5(i).BackColor = Color.Yellow
+                                error_ = True
+                                Continue For
+                            End If
+
+                        Catch ex As Exception
+                            txtData5(i).BackColor = Color.Yellow
+                            error_ = True
+                            Continue For
+                        End Try
+
+                        txtData5(i).BackColor = SystemColors.Window
+                    End If
+DecimalData6:
+
+                    ' validation data 6 - [combo box selection or data6 textBox]
+                    If txtData6(i).Visible = False Then GoTo DecimalData7
+                    If txtData6(i).Enabled = False Then GoTo DecimalData7
+                    validateString = Trim(txtData6(i).Text)
+                    If validateString.Length = 0 Then
+                        ' Byte 6 is required when SelectedIndex is at least 5.
+                        If cmbDLC(i).SelectedIndex >= 5 Then
+                            txtData6(i).BackColor = Color.Yellow
+                            error_ = True
+                        End If
+                    Else
+
+                        Try
+                            DataValue = Convert.ToUInt32(validateString)
+
+                            If DataValue > &HFF Then
+                                txtData6(i).BackColor = Color.Yellow
+                                error_ = True
+                                Continue For
+                            End If
+
+                        Catch ex As Exception
+                            txtData6(i).BackColor = Color.Yellow
+                            error_ = True
+                            Continue For
+                        End Try
+
+                        txtData6(i).BackColor = SystemColors.Window
+                    End If
+DecimalData7:
+
+                    ' validation data 7 - [combo box selection or data7 textBox]
+                    If txtData7(i).Visible = False Then GoTo DecimalData8
+                    If txtData7(i).Enabled = False Then GoTo DecimalData8
+                    validateString = Trim(txtData7(i).Text)
+                    If validateString.Length = 0 Then
+                        ' Byte 7 is required when SelectedIndex is at least
+                        ' 6.
+                        If cmbDLC(i).SelectedIndex >= 6 Then
+                            txtData7(i).BackColor = Color.Yellow
+                            error_ = True
+                        End If
+                    Else
+
+                        Try
+                            DataValue = Convert.ToUInt32(validateString)
+
+                            If DataValue > &HFF Then
+                                txtData7(i).BackColor = Color.Yellow
+                                error_ = True
+                                Continue For
+                            End If
+
+                        Catch ex As Exception
+                            txtData7(i).BackColor = Color.Yellow
+                            error_ = True
+                            Continue For
+                        End Try
+
+                        txtData7(i).BackColor = SystemColors.Window
+                    End If
+DecimalData8:
+
+                    ' validation data 8 - [combo box selection or data8 textBox]
+                    If txtData8(i).Visible = False Then Exit For
+                    If txtData8(i).Enabled = False Then Exit For
+                    validateString = Trim(txtData8(i).Text)
+                    If validateString.Length = 0 Then
+                        ' Byte 8 is required only at SelectedIndex 7 or
+                        ' above.
+                        If cmbDLC(i).SelectedIndex >= 7 Then
+                            txtData8(i).BackColor = Color.Yellow
+                            error_ = True
+                        End If
+                    Else
+
+                        Try
+                            DataValue = Convert.ToUInt32(validateString)
+
+                            If DataValue > &HFF Then
+                                txtData8(i).BackColor = Color.Yellow
+                                error_ = True
+                                Continue For
+                            End If
+
+                        Catch ex As Exception
+                            txtData8(i).BackColor = Color.Yellow
+                            error_ = True
+                            Continue For
+                        End Try
+
+                        txtData8(i).BackColor = SystemColors.Window
                     End If
                 End If
             Next
