@@ -261,13 +261,13 @@ Public Class frmFixedTraceCANOpen
         End If
     End Sub
     Delegate Sub LabelSelect_delegate(ByVal Label As Label)
-    ''' <summary>
-    ''' Unlike the other helpers, this one has no Try, so an Invoke failure reaches the caller.
-    ''' </summary>
     Private Sub LabelSelect_threadSafe(ByVal Label As Label)
         If (Label.InvokeRequired) Then
             Dim d As New LabelSelect_delegate(AddressOf LabelSelect_threadSafe)
-            Me.Invoke(d, New Object() {Label})
+            Try
+                Me.Invoke(d, New Object() {Label})
+            Catch ex As Exception
+            End Try
         Else
             Label.Select()
         End If
@@ -383,7 +383,7 @@ Public Class frmFixedTraceCANOpen
                             End If
                             'update the data to new format
                             If DataUseHex Then
-                                FixedDataLabelArray(col, row).Text = tempD.ToString("X2")
+                                FixedDataLabelArray(col, row).Text = "0x" + tempD.ToString("X2")
                             Else
                                 FixedDataLabelArray(col, row).Text = Convert.ToString(tempD)
                             End If
@@ -522,10 +522,9 @@ Public Class frmFixedTraceCANOpen
                 setTablelayoutPannelSize_ThreadSafe(tloData, New System.Drawing.Size(852, 20 * (index(i) + 1)))
             End If
             ' Rows are created lazily. A row number at or beyond index_old builds every missing
-            ' row from index_old up to it, so the table has no gaps. Only row index(i) gets text;
-            ' the rows in between get labels and colour but stay blank until their own number
-            ' arrives. Example: index_old 2 and index(i) 5 build rows 2, 3, 4 and 5, fill only row
-            ' 5, and leave index_old at 6.
+            ' row from index_old up to it, so the table has no gaps, and fills each from the stored
+            ' data. Example: index_old 2 and index(i) 5 build and fill rows 2, 3, 4 and 5, and
+            ' leave index_old at 6.
             If index(i) >= index_old Then
                 Dim MatchIndex As Integer
                 ' ReDim Preserve grows the last dimension only, and it keeps the labels of rows
@@ -563,7 +562,6 @@ Public Class frmFixedTraceCANOpen
                             frmMain.YellowColorCurrent_FixedWin(k) = False
                         End If
                         'Turn RxTx Nmt Emer etc
-                        If k = index(i) Then
                             ' The lookup flags are per row and are set while column 1 is handled.
                             ' Column 2 reads them, so the columns must be filled in ascending
                             ' order.
@@ -889,7 +887,6 @@ Public Class frmFixedTraceCANOpen
                                 Case 17
                                     FixedDataLabelArray(j, k).Text = Convert.ToString(frmMain.MyFixedTraceDataCANOpen(j, k))
                             End Select
-                        End If
                         ' The label is placed at column j and row k, the same layout as the header
                         ' panel's columns.
                         addControlTablelayoutPannel_ThreadSafe(tloData, FixedDataLabelArray(j, k), j, k)
@@ -1196,7 +1193,6 @@ Public Class frmFixedTraceCANOpen
         tablelayoutPannelResumeLayout_ThreadSafe(tloData)
         setVisibleTablelayoutPannel_ThreadSafe(tloData, True)
         ' After layout resumes, the label in column 3 of that yellow row is selected.
-        ' LabelSelect_threadSafe has no Try, so an Invoke failure there reaches this caller.
         If FirstYellowIndex >= 0 Then
             'if yellow row present then select that label.
             LabelSelect_threadSafe(FixedDataLabelArray(3, FirstYellowIndex)) 'label on a yellow row

@@ -264,13 +264,14 @@ Public Class frmFixedTraceJ1939
         End If
     End Sub
 
-    ''' <summary>
-    ''' Unlike the other helpers, this one has no Try, so an Invoke exception reaches the caller.
-    ''' </summary>
     Private Sub LabelSelect_threadSafe(ByVal Label As Label)
         If Label.InvokeRequired Then
             Dim d As New LabelSelect_delegate(AddressOf LabelSelect_threadSafe)
-            Me.Invoke(d, New Object() {Label})
+            Try
+                Me.Invoke(d, New Object() {Label})
+            Catch ex As Exception
+                'Do nothing
+            End Try
         Else
             Label.Select()
         End If
@@ -348,10 +349,8 @@ Public Class frmFixedTraceJ1939
                             frmMain.YellowColorCurrent_FixedWin(k) = False
                         End If
 
-                        ' Only the row for this frame gets text. Gap rows created along the way
-                        ' stay blank until their own index arrives, and that later update goes
-                        ' through the overwrite branch.
-                        If k = index(i) Then
+                        ' Gap rows created along the way get their stored text too, so a row
+                        ' stored while the display was paused is not left blank.
                             Select Case m
                                 Case 0 ' Tx Message
                                     If (frmMain.MyFixedTraceDataJ1939(m, k) = 0) Then
@@ -412,7 +411,6 @@ Public Class frmFixedTraceJ1939
                                 Case 19 ' Count Rec
                                     FixedDataLabelArray(m, k).Text = Convert.ToString(frmMain.MyFixedTraceDataJ1939(m, k))
                             End Select
-                        End If
                         addControlTablelayoutPannel_ThreadSafe(tloData, FixedDataLabelArray(m, k), m, k)
                     Next
 
@@ -593,7 +591,7 @@ Public Class frmFixedTraceJ1939
                                 temp = Convert.ToUInt32(FixedDataLabelArray(k, i).Text)
                             End If
                             If (DataUseHex = True) Then
-                                FixedDataLabelArray(k, i).Text = temp.ToString("X2")
+                                FixedDataLabelArray(k, i).Text = "0x" + temp.ToString("X2")
                             Else
                                 FixedDataLabelArray(k, i).Text = Convert.ToString(temp)
                             End If

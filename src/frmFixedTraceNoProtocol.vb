@@ -290,10 +290,12 @@ Public Class frmFixedTraceNoProtocol
         'InvokeRequire indicate if the code call from other thread.
         If (Label.InvokeRequired = True) Then
             Dim d As New LabelSelect_delegate(AddressOf LabelSelect_threadSafe)
+            Try
+                Me.Invoke(d, New Object() {Label}) 'need to use "Me.Invoke" intead of "Invoke", because invoke only be called inside the same thread.
+                'But here I need to call inside UI thread, and UI thread is another thread, not this one
+            Catch ex As Exception
 
-            Me.Invoke(d, New Object() {Label}) 'need to use "Me.Invoke" intead of "Invoke", because invoke only be called inside the same thread.
-            'But here I need to call inside UI thread, and UI thread is another thread, not this one
-
+            End Try
         Else
             Label.Select()
         End If
@@ -350,8 +352,8 @@ Public Class frmFixedTraceNoProtocol
                 setTablelayoutPannelSize_ThreadSafe(Me.tloData, New System.Drawing.Size(852, 20 * (index(j) + 1)))
             End If
             ' A row index at or past index_old grows the table. Every row from index_old up to
-            ' index(j) is created, but only row index(j) gets text. Rows in between stay as empty
-            ' labels until a frame for them arrives.
+            ' index(j) is created and filled from the stored data, so rows whose frames arrived
+            ' while the display was paused are not left blank.
             If (index(j) >= index_old) Then
                 ' ReDim Preserve can only resize the last dimension, so the array is (column, row)
                 ' with the column bound fixed at 14.
@@ -382,7 +384,6 @@ Public Class frmFixedTraceNoProtocol
                             frmMain.YellowColorCurrent_FixedWin(k) = False
                         End If
 
-                        If (k = index(j)) Then
                             ' Fixed row layout: 0 direction (0 means RX), 1 ID, 2 DLC, 3..10 data,
                             ' 11 remote flag (0 means No), 12 time stamp, 13 time delta, 14
                             ' counter.
@@ -446,7 +447,6 @@ Public Class frmFixedTraceNoProtocol
                                     FixedDataLabelArray(m, k).Text = Convert.ToString(frmMain.MyFixedTraceDataNoProtocol(m, k))
 
                             End Select
-                        End If
 
                         '!!!For Threading!!! Codes which could be outside Me.UI_Thread, access and/or modify UI contrls must be changed as below
                         addControlTablelayoutPannel_ThreadSafe(Me.tloData, FixedDataLabelArray(m, k), m, k)

@@ -78,6 +78,7 @@ Partial Public Class frmMain
             End If
 
             TerminationON = setconfig.TerminationON
+            BusTerminationToolStripMenuItem.Checked = TerminationON
             If TerminationON = True Then
                 ToolStripStatusTerminator.Text = "Terminator Resistor ON"
             Else

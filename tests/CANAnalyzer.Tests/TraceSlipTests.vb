@@ -1,0 +1,105 @@
+Imports System.IO
+
+Public Class TraceSlipTests
+
+    <Fact>
+    Public Sub CANOpenDataToggledBackToHexKeepsItsPrefix()
+        WithMain(Sub(main)
+                     main.CANOpenToolStripMenuItem.PerformClick()
+                     main.FixedTraceToolStripMenuItem.PerformClick()
+                     main.TransmitOnceToolStripMenuItem.PerformClick()
+                     main.StartToolStripMenuItem.PerformClick()
+                     CType(Cell(Child(Of frmTransmitOnceCANOpen)(main).tloData, 14, 0), Button).PerformClick()
+                     Dim trace = Child(Of frmFixedTraceCANOpen)(main)
+                     Assert.True(PumpUntil(Function() Cell(trace.tloData, 6, 0)?.Text = "0x01"), TableText(trace.tloData))
+                     main.CANDataInDECIMALToolStripMenuItem.PerformClick()
+                     main.CANDataInDECIMALToolStripMenuItem.PerformClick()
+                     Assert.Equal("0x01", Cell(trace.tloData, 6, 0).Text)
+                     main.StartToolStripMenuItem.PerformClick()
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub J1939RowOfAnIdStoredWhileDisplayPausedIsFilledAfterResume()
+        WithMain(Sub(main)
+                     main.J1939ToolStripMenuItem.PerformClick()
+                     main.FixedTraceToolStripMenuItem.PerformClick()
+                     main.TransmitOnceToolStripMenuItem.PerformClick()
+                     main.StartToolStripMenuItem.PerformClick()
+                     Dim once = Child(Of frmTransmitOnceJ1939)(main)
+                     Dim trace = Child(Of frmFixedTraceJ1939)(main)
+                     For Each cellText In {(2, "0"), (3, "0"), (4, "FE"), (6, "00"), (8, "11")}
+                         Cell(once.tloData, cellText.Item1, 0).Text = cellText.Item2
+                     Next
+                     CType(Cell(once.tloData, 7, 0), ComboBox).SelectedIndex = 0
+                     Dim send = Sub(ps As String)
+                                    Cell(once.tloData, 0, 0).Text = "FE" & ps
+                                    Cell(once.tloData, 5, 0).Text = ps
+                                    CType(Cell(once.tloData, 16, 0), Button).PerformClick()
+                                End Sub
+                     send("F1")
+                     Assert.True(PumpUntil(Function() TableText(trace.tloData).Contains("0xFEF1")), TableText(trace.tloData))
+                     main.ToolStripPause.PerformClick()
+                     send("F2")
+                     Assert.True(PumpUntil(Function() trace.PauseTraceToolStripMenuItem.Text = "Resume"))
+                     main.ToolStripPause.PerformClick()
+                     send("F3")
+                     Assert.True(PumpUntil(Function() TableText(trace.tloData).Contains("0xFEF3")), TableText(trace.tloData))
+                     main.CANIdInDECIMALToolStripMenuItem.PerformClick()
+                     main.CANIdInDECIMALToolStripMenuItem.PerformClick()
+                     Assert.Equal("0xFEF2", Cell(trace.tloData, 1, 1).Text)
+                     main.StartToolStripMenuItem.PerformClick()
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FixedTraceClosedWhileCapturedFramesArriveUpdatesAgainWhenReopened()
+        WithMain(Sub(main)
+                     OnDialog(Sub(f)
+                                  AnswerInput("7FF")
+                                  Controls(f).OfType(Of TextBox)().First().Text = "321"
+                                  f.AcceptButton.PerformClick()
+                              End Sub)
+                     main.CaptureCANIDToolStripMenuItem.PerformClick()
+                     main.FixedTraceToolStripMenuItem.PerformClick()
+                     main.TransmitPeriodicallyToolStripMenuItem.PerformClick()
+                     Dim period = Child(Of frmTransmitPeriodNoProtocol)(main)
+                     Cell(period.tloData, 0, 0).Text = "321"
+                     Cell(period.tloData, 13, 0).Text = "10"
+                     main.StartToolStripMenuItem.PerformClick()
+                     Assert.True(PumpUntil(Function() RowText(Child(Of frmFixedTraceNoProtocol)(main).tloData, 0).Contains("0x321")))
+                     ' Closed while a batch is being drawn into it; reopened while stopped.
+                     Assert.True(PumpUntil(Function() frmMain.getSignal4fixedWin = 0))
+                     Child(Of frmFixedTraceNoProtocol)(main).Close()
+                     main.StartToolStripMenuItem.PerformClick()
+                     main.FixedTraceToolStripMenuItem.PerformClick()
+                     main.StartToolStripMenuItem.PerformClick()
+                     Dim updated As Boolean = PumpUntil(Function() RowText(Child(Of frmFixedTraceNoProtocol)(main).tloData, 0).Contains("0x321"))
+                     ' Lets a receive thread left waiting for the window go, so Stop can end.
+                     frmMain.getSignal4fixedWin = 1
+                     main.StartToolStripMenuItem.PerformClick()
+                     Assert.True(updated)
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ConfigFileSavedWithTerminationOnChecksTheMenuWhenUsed()
+        Dim answerFile = Sub(name As String)
+                             OnDialog(Sub(f)
+                                          Controls(f).OfType(Of ComboBox)().First(Function(c) c.Text = "").Text = name
+                                          f.AcceptButton.PerformClick()
+                                      End Sub)
+                         End Sub
+        WithMain(Sub(main)
+                     Dim file As String = Path.Combine(Directory.GetCurrentDirectory(), "on.cfg")
+                     main.BusTerminationToolStripMenuItem.PerformClick()
+                     answerFile(file)
+                     main.SaveTransmitFileAsToolStripMenuItem.PerformClick()
+                     main.BusTerminationToolStripMenuItem.PerformClick()
+                     answerFile(file)
+                     main.OpenTransmitFileToolStripMenuItem.PerformClick()
+                     Assert.True(main.BusTerminationToolStripMenuItem.Checked)
+                 End Sub)
+    End Sub
+
+End Class
