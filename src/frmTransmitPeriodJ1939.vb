@@ -48,7 +48,7 @@ Partial Public Class frmTransmitPeriodJ1939
 
         ' Both panels get the same widths, so each header sits over its column. 0 marks the eight
         ' data columns, which share the rest of the width.
-        Dim widths() As Single = {62, 44, 30, 34, 40, 40, 40, 38, 78, 80, 52, 0, 0, 0, 0, 0, 0, 0, 0, 70, 34, 56}
+        Dim widths() As Single = {62, 50, 30, 34, 40, 40, 40, 38, 86, 80, 60, 0, 0, 0, 0, 0, 0, 0, 0, 76, 34, 64}
         Dim headers() As String = {"PGN", "Priority", "Res", "Page", "PF", "PS", "SA", "DLC", "Value Mode", "Start Position", "Byte QTY",
                                    "D1", "D2", "D3", "D4", "D5", "D6", "D7", "D8", "Periods(ms)", "Sync", "Command"}
         For c As Integer = 0 To 21
