@@ -777,21 +777,21 @@ Public Class frmFixedTraceCANOpen
                                         End If
                                         If RPDOxPeriodsFlag Then
                                             If IDUseHex Then
-                                                FixedDataLabelArray(j, k).Text = (frmMain.CANOpenRPDOx_FromPeriods(MatchIndex) >> 16 And &HFF).ToString("X2")
+                                                FixedDataLabelArray(j, k).Text = "0x" + (frmMain.CANOpenRPDOx_FromPeriods(MatchIndex) >> 16 And &HFF).ToString("X2")
                                             Else
                                                 FixedDataLabelArray(j, k).Text = Convert.ToString((frmMain.CANOpenRPDOx_FromPeriods(MatchIndex) >> 16) And &HFF)
                                             End If
                                         End If
                                         If RPDOxOnceFlag Then
                                             If IDUseHex Then
-                                                FixedDataLabelArray(j, k).Text = (frmMain.CANOpenRPDOx_FromOnce(MatchIndex) >> 16 And &HFF).ToString("X2")
+                                                FixedDataLabelArray(j, k).Text = "0x" + (frmMain.CANOpenRPDOx_FromOnce(MatchIndex) >> 16 And &HFF).ToString("X2")
                                             Else
                                                 FixedDataLabelArray(j, k).Text = Convert.ToString((frmMain.CANOpenRPDOx_FromOnce(MatchIndex) >> 16) And &HFF)
                                             End If
                                         End If
                                         If SYNCFlag Then
                                             If IDUseHex Then
-                                                FixedDataLabelArray(j, k).Text = (frmMain.CANOpenSYNC(MatchIndex) >> 16 And &HFF).ToString("X2")
+                                                FixedDataLabelArray(j, k).Text = "0x" + (frmMain.CANOpenSYNC(MatchIndex) >> 16 And &HFF).ToString("X2")
                                             Else
                                                 FixedDataLabelArray(j, k).Text = Convert.ToString((frmMain.CANOpenSYNC(MatchIndex) >> 16) And &HFF)
                                             End If

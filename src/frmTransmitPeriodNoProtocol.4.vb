@@ -365,53 +365,53 @@ Partial Public Class frmTransmitPeriodNoProtocol
                         Select Case j
                             Case 0
                                 If DataUseHex Then
-                                    WDValue(TXwatchDogQTY - 1) = (WDValue(TXwatchDogQTY - 1) << 8) + Convert.ToByte(txtData1(i).Text, 16)
+                                    WDValue(TXwatchDogQTY - 1) = (WDValue(TXwatchDogQTY - 1) << 8) + Convert.ToByte(Trim(txtData1(i).Text), 16)
                                 Else
-                                    WDValue(TXwatchDogQTY - 1) = (WDValue(TXwatchDogQTY - 1) << 8) + Convert.ToByte(txtData1(i).Text)
+                                    WDValue(TXwatchDogQTY - 1) = (WDValue(TXwatchDogQTY - 1) << 8) + Convert.ToByte(Trim(txtData1(i).Text))
                                 End If
 
                             Case 1
                                 If DataUseHex Then
-                                    WDValue(TXwatchDogQTY - 1) = (WDValue(TXwatchDogQTY - 1) << 8) + Convert.ToByte(txtData2(i).Text, 16)
+                                    WDValue(TXwatchDogQTY - 1) = (WDValue(TXwatchDogQTY - 1) << 8) + Convert.ToByte(Trim(txtData2(i).Text), 16)
                                 Else
-                                    WDValue(TXwatchDogQTY - 1) = (WDValue(TXwatchDogQTY - 1) << 8) + Convert.ToByte(txtData2(i).Text)
+                                    WDValue(TXwatchDogQTY - 1) = (WDValue(TXwatchDogQTY - 1) << 8) + Convert.ToByte(Trim(txtData2(i).Text))
                                 End If
                             Case 2
                                 If DataUseHex Then
-                                    WDValue(TXwatchDogQTY - 1) = (WDValue(TXwatchDogQTY - 1) << 8) + Convert.ToByte(txtData3(i).Text, 16)
+                                    WDValue(TXwatchDogQTY - 1) = (WDValue(TXwatchDogQTY - 1) << 8) + Convert.ToByte(Trim(txtData3(i).Text), 16)
                                 Else
-                                    WDValue(TXwatchDogQTY - 1) = (WDValue(TXwatchDogQTY - 1) << 8) + Convert.ToByte(txtData3(i).Text)
+                                    WDValue(TXwatchDogQTY - 1) = (WDValue(TXwatchDogQTY - 1) << 8) + Convert.ToByte(Trim(txtData3(i).Text))
                                 End If
                             Case 3
                                 If DataUseHex Then
-                                    WDValue(TXwatchDogQTY - 1) = (WDValue(TXwatchDogQTY - 1) << 8) + Convert.ToByte(txtData4(i).Text, 16)
+                                    WDValue(TXwatchDogQTY - 1) = (WDValue(TXwatchDogQTY - 1) << 8) + Convert.ToByte(Trim(txtData4(i).Text), 16)
                                 Else
-                                    WDValue(TXwatchDogQTY - 1) = (WDValue(TXwatchDogQTY - 1) << 8) + Convert.ToByte(txtData4(i).Text)
+                                    WDValue(TXwatchDogQTY - 1) = (WDValue(TXwatchDogQTY - 1) << 8) + Convert.ToByte(Trim(txtData4(i).Text))
                                 End If
                             Case 4
                                 If DataUseHex Then
-                                    WDValue(TXwatchDogQTY - 1) = (WDValue(TXwatchDogQTY - 1) << 8) + Convert.ToByte(txtData5(i).Text, 16)
+                                    WDValue(TXwatchDogQTY - 1) = (WDValue(TXwatchDogQTY - 1) << 8) + Convert.ToByte(Trim(txtData5(i).Text), 16)
                                 Else
-                                    WDValue(TXwatchDogQTY - 1) = (WDValue(TXwatchDogQTY - 1) << 8) + Convert.ToByte(txtData5(i).Text)
+                                    WDValue(TXwatchDogQTY - 1) = (WDValue(TXwatchDogQTY - 1) << 8) + Convert.ToByte(Trim(txtData5(i).Text))
                                 End If
                             Case 5
                                 If DataUseHex Then
-                                    WDValue(TXwatchDogQTY - 1) = (WDValue(TXwatchDogQTY - 1) << 8) + Convert.ToByte(txtData6(i).Text, 16)
+                                    WDValue(TXwatchDogQTY - 1) = (WDValue(TXwatchDogQTY - 1) << 8) + Convert.ToByte(Trim(txtData6(i).Text), 16)
                                 Else
-                                    WDValue(TXwatchDogQTY - 1) = (WDValue(TXwatchDogQTY - 1) << 8) + Convert.ToByte(txtData6(i).Text)
+                                    WDValue(TXwatchDogQTY - 1) = (WDValue(TXwatchDogQTY - 1) << 8) + Convert.ToByte(Trim(txtData6(i).Text))
                                 End If
                             Case 6
                                 If DataUseHex Then
-                                    WDValue(TXwatchDogQTY - 1) = (WDValue(TXwatchDogQTY - 1) << 8) + Convert.ToByte(txtData7(i).Text, 16)
+                                    WDValue(TXwatchDogQTY - 1) = (WDValue(TXwatchDogQTY - 1) << 8) + Convert.ToByte(Trim(txtData7(i).Text), 16)
                                 Else
-                                    WDValue(TXwatchDogQTY - 1) = (WDValue(TXwatchDogQTY - 1) << 8) + Convert.ToByte(txtData7(i).Text)
+                                    WDValue(TXwatchDogQTY - 1) = (WDValue(TXwatchDogQTY - 1) << 8) + Convert.ToByte(Trim(txtData7(i).Text))
                                 End If
 
                             Case 7
                                 If DataUseHex Then
-                                    WDValue(TXwatchDogQTY - 1) = (WDValue(TXwatchDogQTY - 1) << 8) + Convert.ToByte(txtData8(i).Text, 16)
+                                    WDValue(TXwatchDogQTY - 1) = (WDValue(TXwatchDogQTY - 1) << 8) + Convert.ToByte(Trim(txtData8(i).Text), 16)
                                 Else
-                                    WDValue(TXwatchDogQTY - 1) = (WDValue(TXwatchDogQTY - 1) << 8) + Convert.ToByte(txtData8(i).Text)
+                                    WDValue(TXwatchDogQTY - 1) = (WDValue(TXwatchDogQTY - 1) << 8) + Convert.ToByte(Trim(txtData8(i).Text))
                                 End If
                         End Select
                     Next

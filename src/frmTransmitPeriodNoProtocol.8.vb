@@ -67,9 +67,9 @@ Partial Public Class frmTransmitPeriodNoProtocol
                 ' when no size is selected, so it reads all eight bytes.
                 If NoOfData = 1 Then
                     If DataUseHex Then
-                        Send_value = Convert.ToByte(txtData1(j).Text, 16)
+                        Send_value = Convert.ToByte(Trim(txtData1(j).Text), 16)
                     Else
-                        Send_value = Convert.ToByte(txtData1(j).Text)
+                        Send_value = Convert.ToByte(Trim(txtData1(j).Text))
                     End If
                     ' Counts the rows from 0 up to this one whose trimmed CAN ID is not empty, "x"
                     ' or "X". cnt starts at 0 and only one branch runs, so each click counts once.
@@ -88,11 +88,11 @@ Partial Public Class frmTransmitPeriodNoProtocol
                     ' byte ends up least significant. For example, Data2 = 12 hex and Data1 = 34
                     ' hex give 1234 hex, which is 4660.
                     If DataUseHex Then
-                        Send_value = Convert.ToByte(txtData2(j).Text, 16)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData1(j).Text, 16)
+                        Send_value = Convert.ToByte(Trim(txtData2(j).Text), 16)
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData1(j).Text), 16)
                     Else
-                        Send_value = Convert.ToByte(txtData2(j).Text)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData1(j).Text)
+                        Send_value = Convert.ToByte(Trim(txtData2(j).Text))
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData1(j).Text))
                     End If
                     For t = 0 To j
                         If Trim(txtCANID(t).Text) <> "" AndAlso Trim(txtCANID(t).Text) <> "x" AndAlso Trim(txtCANID(t).Text) <> "X" Then
@@ -105,15 +105,15 @@ Partial Public Class frmTransmitPeriodNoProtocol
                     If DataUseHex Then
                         ' For four bytes, Data4..Data1 = 01, 02, 03, 04 hex give 01020304 hex,
                         ' which is 16909060.
-                        Send_value = Convert.ToByte(txtData4(j).Text, 16)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData3(j).Text, 16)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData2(j).Text, 16)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData1(j).Text, 16)
+                        Send_value = Convert.ToByte(Trim(txtData4(j).Text), 16)
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData3(j).Text), 16)
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData2(j).Text), 16)
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData1(j).Text), 16)
                     Else
-                        Send_value = Convert.ToByte(txtData4(j).Text)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData3(j).Text)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData2(j).Text)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData1(j).Text)
+                        Send_value = Convert.ToByte(Trim(txtData4(j).Text))
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData3(j).Text))
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData2(j).Text))
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData1(j).Text))
                     End If
                     For t = 0 To j
                         If Trim(txtCANID(t).Text) <> "" AndAlso Trim(txtCANID(t).Text) <> "x" AndAlso Trim(txtCANID(t).Text) <> "X" Then
@@ -126,23 +126,23 @@ Partial Public Class frmTransmitPeriodNoProtocol
                     ' Eight bytes of at most FF each give at most 2^64 - 1, which still fits in
                     ' the ULong Send_value.
                     If DataUseHex Then
-                        Send_value = Convert.ToByte(txtData8(j).Text, 16)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData7(j).Text, 16)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData6(j).Text, 16)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData5(j).Text, 16)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData4(j).Text, 16)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData3(j).Text, 16)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData2(j).Text, 16)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData1(j).Text, 16)
+                        Send_value = Convert.ToByte(Trim(txtData8(j).Text), 16)
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData7(j).Text), 16)
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData6(j).Text), 16)
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData5(j).Text), 16)
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData4(j).Text), 16)
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData3(j).Text), 16)
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData2(j).Text), 16)
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData1(j).Text), 16)
                     Else
-                        Send_value = Convert.ToByte(txtData8(j).Text)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData7(j).Text)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData6(j).Text)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData5(j).Text)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData4(j).Text)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData3(j).Text)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData2(j).Text)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData1(j).Text)
+                        Send_value = Convert.ToByte(Trim(txtData8(j).Text))
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData7(j).Text))
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData6(j).Text))
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData5(j).Text))
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData4(j).Text))
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData3(j).Text))
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData2(j).Text))
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData1(j).Text))
                     End If
                     For t = 0 To j
                         If Trim(txtCANID(t).Text) <> "" AndAlso Trim(txtCANID(t).Text) <> "x" AndAlso Trim(txtCANID(t).Text) <> "X" Then
@@ -157,9 +157,9 @@ Partial Public Class frmTransmitPeriodNoProtocol
             Case 2
                 If NoOfData = 1 Then
                     If DataUseHex Then
-                        Send_value = Convert.ToByte(txtData2(j).Text, 16)
+                        Send_value = Convert.ToByte(Trim(txtData2(j).Text), 16)
                     Else
-                        Send_value = Convert.ToByte(txtData2(j).Text)
+                        Send_value = Convert.ToByte(Trim(txtData2(j).Text))
                     End If
                     For t = 0 To j
                         If Trim(txtCANID(t).Text) <> "" AndAlso Trim(txtCANID(t).Text) <> "x" AndAlso Trim(txtCANID(t).Text) <> "X" Then
@@ -170,11 +170,11 @@ Partial Public Class frmTransmitPeriodNoProtocol
                     RaiseEvent SentTxWatchdogValue(cnt, Send_value)
                 ElseIf NoOfData = 2 Then
                     If DataUseHex Then
-                        Send_value = Convert.ToByte(txtData3(j).Text, 16)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData2(j).Text, 16)
+                        Send_value = Convert.ToByte(Trim(txtData3(j).Text), 16)
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData2(j).Text), 16)
                     Else
-                        Send_value = Convert.ToByte(txtData3(j).Text)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData2(j).Text)
+                        Send_value = Convert.ToByte(Trim(txtData3(j).Text))
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData2(j).Text))
                     End If
                     For t = 0 To j
                         If Trim(txtCANID(t).Text) <> "" AndAlso Trim(txtCANID(t).Text) <> "x" AndAlso Trim(txtCANID(t).Text) <> "X" Then
@@ -187,15 +187,15 @@ Partial Public Class frmTransmitPeriodNoProtocol
                     ' Starting at byte 2, four bytes use Data2 to Data5 with Data2 as the least
                     ' significant.
                     If DataUseHex Then
-                        Send_value = Convert.ToByte(txtData5(j).Text, 16)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData4(j).Text, 16)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData3(j).Text, 16)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData2(j).Text, 16)
+                        Send_value = Convert.ToByte(Trim(txtData5(j).Text), 16)
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData4(j).Text), 16)
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData3(j).Text), 16)
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData2(j).Text), 16)
                     Else
-                        Send_value = Convert.ToByte(txtData5(j).Text)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData4(j).Text)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData3(j).Text)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData2(j).Text)
+                        Send_value = Convert.ToByte(Trim(txtData5(j).Text))
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData4(j).Text))
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData3(j).Text))
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData2(j).Text))
 
                     End If
                     For t = 0 To j
@@ -209,9 +209,9 @@ Partial Public Class frmTransmitPeriodNoProtocol
             Case 3
                 If NoOfData = 1 Then
                     If DataUseHex Then
-                        Send_value = Convert.ToByte(txtData3(j).Text, 16)
+                        Send_value = Convert.ToByte(Trim(txtData3(j).Text), 16)
                     Else
-                        Send_value = Convert.ToByte(txtData3(j).Text)
+                        Send_value = Convert.ToByte(Trim(txtData3(j).Text))
                     End If
                     For t = 0 To j
                         If Trim(txtCANID(t).Text) <> "" AndAlso Trim(txtCANID(t).Text) <> "x" AndAlso Trim(txtCANID(t).Text) <> "X" Then
@@ -222,11 +222,11 @@ Partial Public Class frmTransmitPeriodNoProtocol
                     RaiseEvent SentTxWatchdogValue(cnt, Send_value)
                 ElseIf NoOfData = 2 Then
                     If DataUseHex Then
-                        Send_value = Convert.ToByte(txtData4(j).Text, 16)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData3(j).Text, 16)
+                        Send_value = Convert.ToByte(Trim(txtData4(j).Text), 16)
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData3(j).Text), 16)
                     Else
-                        Send_value = Convert.ToByte(txtData4(j).Text)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData3(j).Text)
+                        Send_value = Convert.ToByte(Trim(txtData4(j).Text))
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData3(j).Text))
                     End If
                     For t = 0 To j
                         If Trim(txtCANID(t).Text) <> "" AndAlso Trim(txtCANID(t).Text) <> "x" AndAlso Trim(txtCANID(t).Text) <> "X" Then
@@ -237,15 +237,15 @@ Partial Public Class frmTransmitPeriodNoProtocol
                     RaiseEvent SentTxWatchdogValue(cnt, Send_value)
                 ElseIf NoOfData = 4 Then
                     If DataUseHex Then
-                        Send_value = Convert.ToByte(txtData6(j).Text, 16)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData5(j).Text, 16)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData4(j).Text, 16)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData3(j).Text, 16)
+                        Send_value = Convert.ToByte(Trim(txtData6(j).Text), 16)
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData5(j).Text), 16)
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData4(j).Text), 16)
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData3(j).Text), 16)
                     Else
-                        Send_value = Convert.ToByte(txtData6(j).Text)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData5(j).Text)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData4(j).Text)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData3(j).Text)
+                        Send_value = Convert.ToByte(Trim(txtData6(j).Text))
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData5(j).Text))
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData4(j).Text))
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData3(j).Text))
                     End If
                     For t = 0 To j
                         If Trim(txtCANID(t).Text) <> "" AndAlso Trim(txtCANID(t).Text) <> "x" AndAlso Trim(txtCANID(t).Text) <> "X" Then
@@ -258,9 +258,9 @@ Partial Public Class frmTransmitPeriodNoProtocol
             Case 4
                 If NoOfData = 1 Then
                     If DataUseHex Then
-                        Send_value = Convert.ToByte(txtData4(j).Text, 16)
+                        Send_value = Convert.ToByte(Trim(txtData4(j).Text), 16)
                     Else
-                        Send_value = Convert.ToByte(txtData4(j).Text)
+                        Send_value = Convert.ToByte(Trim(txtData4(j).Text))
                     End If
                     For t = 0 To j
                         If Trim(txtCANID(t).Text) <> "" AndAlso Trim(txtCANID(t).Text) <> "x" AndAlso Trim(txtCANID(t).Text) <> "X" Then
@@ -271,11 +271,11 @@ Partial Public Class frmTransmitPeriodNoProtocol
                     RaiseEvent SentTxWatchdogValue(cnt, Send_value)
                 ElseIf NoOfData = 2 Then
                     If DataUseHex Then
-                        Send_value = Convert.ToByte(txtData5(j).Text, 16)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData4(j).Text, 16)
+                        Send_value = Convert.ToByte(Trim(txtData5(j).Text), 16)
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData4(j).Text), 16)
                     Else
-                        Send_value = Convert.ToByte(txtData5(j).Text)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData4(j).Text)
+                        Send_value = Convert.ToByte(Trim(txtData5(j).Text))
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData4(j).Text))
                     End If
                     For t = 0 To j
                         If Trim(txtCANID(t).Text) <> "" AndAlso Trim(txtCANID(t).Text) <> "x" AndAlso Trim(txtCANID(t).Text) <> "X" Then
@@ -287,15 +287,15 @@ Partial Public Class frmTransmitPeriodNoProtocol
                 ElseIf NoOfData = 4 Then
                     If DataUseHex Then
                         ' Starting at byte 4, four bytes use Data4 to Data7.
-                        Send_value = Convert.ToByte(txtData7(j).Text, 16)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData6(j).Text, 16)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData5(j).Text, 16)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData4(j).Text, 16)
+                        Send_value = Convert.ToByte(Trim(txtData7(j).Text), 16)
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData6(j).Text), 16)
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData5(j).Text), 16)
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData4(j).Text), 16)
                     Else
-                        Send_value = Convert.ToByte(txtData7(j).Text)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData6(j).Text)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData5(j).Text)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData4(j).Text)
+                        Send_value = Convert.ToByte(Trim(txtData7(j).Text))
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData6(j).Text))
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData5(j).Text))
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData4(j).Text))
                     End If
                     For t = 0 To j
                         If Trim(txtCANID(t).Text) <> "" AndAlso Trim(txtCANID(t).Text) <> "x" AndAlso Trim(txtCANID(t).Text) <> "X" Then
@@ -308,9 +308,9 @@ Partial Public Class frmTransmitPeriodNoProtocol
             Case 5
                 If NoOfData = 1 Then
                     If DataUseHex Then
-                        Send_value = Convert.ToByte(txtData5(j).Text, 16)
+                        Send_value = Convert.ToByte(Trim(txtData5(j).Text), 16)
                     Else
-                        Send_value = Convert.ToByte(txtData5(j).Text)
+                        Send_value = Convert.ToByte(Trim(txtData5(j).Text))
                     End If
                     For t = 0 To j
                         If Trim(txtCANID(t).Text) <> "" AndAlso Trim(txtCANID(t).Text) <> "x" AndAlso Trim(txtCANID(t).Text) <> "X" Then
@@ -321,11 +321,11 @@ Partial Public Class frmTransmitPeriodNoProtocol
                     RaiseEvent SentTxWatchdogValue(cnt, Send_value)
                 ElseIf NoOfData = 2 Then
                     If DataUseHex Then
-                        Send_value = Convert.ToByte(txtData6(j).Text, 16)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData5(j).Text, 16)
+                        Send_value = Convert.ToByte(Trim(txtData6(j).Text), 16)
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData5(j).Text), 16)
                     Else
-                        Send_value = Convert.ToByte(txtData6(j).Text)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData5(j).Text)
+                        Send_value = Convert.ToByte(Trim(txtData6(j).Text))
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData5(j).Text))
                     End If
                     For t = 0 To j
                         If Trim(txtCANID(t).Text) <> "" AndAlso Trim(txtCANID(t).Text) <> "x" AndAlso Trim(txtCANID(t).Text) <> "X" Then
@@ -338,15 +338,15 @@ Partial Public Class frmTransmitPeriodNoProtocol
                     ' Starting at byte 5, four bytes reach exactly to Data8. This is the last
                     ' start position with a 4-byte branch.
                     If DataUseHex Then
-                        Send_value = Convert.ToByte(txtData8(j).Text, 16)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData7(j).Text, 16)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData6(j).Text, 16)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData5(j).Text, 16)
+                        Send_value = Convert.ToByte(Trim(txtData8(j).Text), 16)
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData7(j).Text), 16)
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData6(j).Text), 16)
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData5(j).Text), 16)
                     Else
-                        Send_value = Convert.ToByte(txtData8(j).Text)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData7(j).Text)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData6(j).Text)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData5(j).Text)
+                        Send_value = Convert.ToByte(Trim(txtData8(j).Text))
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData7(j).Text))
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData6(j).Text))
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData5(j).Text))
                     End If
                     For t = 0 To j
                         If Trim(txtCANID(t).Text) <> "" AndAlso Trim(txtCANID(t).Text) <> "x" AndAlso Trim(txtCANID(t).Text) <> "X" Then
@@ -361,9 +361,9 @@ Partial Public Class frmTransmitPeriodNoProtocol
             Case 6
                 If NoOfData = 1 Then
                     If DataUseHex Then
-                        Send_value = Convert.ToByte(txtData6(j).Text, 16)
+                        Send_value = Convert.ToByte(Trim(txtData6(j).Text), 16)
                     Else
-                        Send_value = Convert.ToByte(txtData6(j).Text)
+                        Send_value = Convert.ToByte(Trim(txtData6(j).Text))
                     End If
                     For t = 0 To j
                         If Trim(txtCANID(t).Text) <> "" AndAlso Trim(txtCANID(t).Text) <> "x" AndAlso Trim(txtCANID(t).Text) <> "X" Then
@@ -374,11 +374,11 @@ Partial Public Class frmTransmitPeriodNoProtocol
                     RaiseEvent SentTxWatchdogValue(cnt, Send_value)
                 ElseIf NoOfData = 2 Then
                     If DataUseHex Then
-                        Send_value = Convert.ToByte(txtData7(j).Text, 16)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData6(j).Text, 16)
+                        Send_value = Convert.ToByte(Trim(txtData7(j).Text), 16)
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData6(j).Text), 16)
                     Else
-                        Send_value = Convert.ToByte(txtData7(j).Text)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData6(j).Text)
+                        Send_value = Convert.ToByte(Trim(txtData7(j).Text))
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData6(j).Text))
                     End If
                     For t = 0 To j
                         If Trim(txtCANID(t).Text) <> "" AndAlso Trim(txtCANID(t).Text) <> "x" AndAlso Trim(txtCANID(t).Text) <> "X" Then
@@ -391,9 +391,9 @@ Partial Public Class frmTransmitPeriodNoProtocol
             Case 7
                 If NoOfData = 1 Then
                     If DataUseHex Then
-                        Send_value = Convert.ToByte(txtData7(j).Text, 16)
+                        Send_value = Convert.ToByte(Trim(txtData7(j).Text), 16)
                     Else
-                        Send_value = Convert.ToByte(txtData7(j).Text)
+                        Send_value = Convert.ToByte(Trim(txtData7(j).Text))
                     End If
                     For t = 0 To j
                         If Trim(txtCANID(t).Text) <> "" AndAlso Trim(txtCANID(t).Text) <> "x" AndAlso Trim(txtCANID(t).Text) <> "X" Then
@@ -405,11 +405,11 @@ Partial Public Class frmTransmitPeriodNoProtocol
                 ElseIf NoOfData = 2 Then
                     ' Starting at byte 7, two bytes use Data7 and Data8, the last pair in the row.
                     If DataUseHex Then
-                        Send_value = Convert.ToByte(txtData8(j).Text, 16)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData7(j).Text, 16)
+                        Send_value = Convert.ToByte(Trim(txtData8(j).Text), 16)
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData7(j).Text), 16)
                     Else
-                        Send_value = Convert.ToByte(txtData8(j).Text)
-                        Send_value = Send_value * 256 + Convert.ToByte(txtData7(j).Text)
+                        Send_value = Convert.ToByte(Trim(txtData8(j).Text))
+                        Send_value = Send_value * 256 + Convert.ToByte(Trim(txtData7(j).Text))
                     End If
                     For t = 0 To j
                         If Trim(txtCANID(t).Text) <> "" AndAlso Trim(txtCANID(t).Text) <> "x" AndAlso Trim(txtCANID(t).Text) <> "X" Then
@@ -423,9 +423,9 @@ Partial Public Class frmTransmitPeriodNoProtocol
             ' alone is sent.
             Case 8
                 If DataUseHex Then
-                    Send_value = Convert.ToByte(txtData8(j).Text, 16)
+                    Send_value = Convert.ToByte(Trim(txtData8(j).Text), 16)
                 Else
-                    Send_value = Convert.ToByte(txtData8(j).Text)
+                    Send_value = Convert.ToByte(Trim(txtData8(j).Text))
                 End If
                 For t = 0 To j
                     If Trim(txtCANID(t).Text) <> "" AndAlso Trim(txtCANID(t).Text) <> "x" AndAlso Trim(txtCANID(t).Text) <> "X" Then

@@ -20,6 +20,31 @@ Public Class TraceSlipTests
     End Sub
 
     <Fact>
+    Public Sub CANOpenRpdoxRowBuiltAfterResumeShowsItsNodeInHex()
+        WithMain(Sub(main)
+                     main.CANOpenToolStripMenuItem.PerformClick()
+                     main.FixedTraceToolStripMenuItem.PerformClick()
+                     main.TransmitPeriodicallyToolStripMenuItem.PerformClick()
+                     Dim period = Child(Of frmTransmitPeriodCANOpen)(main)
+                     CType(Cell(period.tloData, 0, 0), ComboBox).SelectedIndex = 12
+                     Cell(period.tloData, 1, 0).Text = "7"
+                     Cell(period.tloData, 2, 0).Text = "1A0"
+                     Cell(period.tloData, 15, 0).Text = "60000"
+                     CType(Cell(period.tloData, 0, 1), ComboBox).SelectedIndex = 3
+                     Cell(period.tloData, 1, 1).Text = "5"
+                     Cell(period.tloData, 15, 1).Text = "20"
+                     main.ToolStripPause.PerformClick()
+                     main.StartToolStripMenuItem.PerformClick()
+                     Pump(200)
+                     main.ToolStripPause.PerformClick()
+                     Dim trace = Child(Of frmFixedTraceCANOpen)(main)
+                     Assert.True(PumpUntil(Function() TableText(trace.tloData).Contains("0x1A0")), TableText(trace.tloData))
+                     main.StartToolStripMenuItem.PerformClick()
+                     Assert.Contains("RPDOx 0x07 ", TableText(trace.tloData))
+                 End Sub)
+    End Sub
+
+    <Fact>
     Public Sub J1939RowOfAnIdStoredWhileDisplayPausedIsFilledAfterResume()
         WithMain(Sub(main)
                      main.J1939ToolStripMenuItem.PerformClick()

@@ -39,6 +39,24 @@ Public Class TransmitSlipTests
                  End Sub)
     End Sub
 
+    ' Item 2, periodic: Start and Update parsed the data text untrimmed too.
+    <Fact>
+    Public Sub PeriodicStartTrimsDataAsVerificationDoes()
+        WithMain(Sub(main)
+                     main.FixedTraceToolStripMenuItem.PerformClick()
+                     main.TransmitPeriodicallyToolStripMenuItem.PerformClick()
+                     Dim period = Child(Of frmTransmitPeriodNoProtocol)(main)
+                     Cell(period.tloData, 0, 0).Text = "323"
+                     CType(Cell(period.tloData, 2, 0), ComboBox).SelectedIndex = 2
+                     Cell(period.tloData, 5, 0).Text = "12 "
+                     Cell(period.tloData, 13, 0).Text = "20"
+                     main.StartToolStripMenuItem.PerformClick()
+                     Dim trace = Child(Of frmFixedTraceNoProtocol)(main)
+                     Assert.True(PumpUntil(Function() TableText(trace.tloData).Contains("TX 0x323 8 0x12 ")), TableText(trace.tloData))
+                     main.StartToolStripMenuItem.PerformClick()
+                 End Sub)
+    End Sub
+
     ' Item 3, periodic: a disabled D1 ended verification and conversion before D2.
     <Fact>
     Public Sub PeriodicManualRowFromPositionTwoIsCheckedAndConverted()
