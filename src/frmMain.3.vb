@@ -20,6 +20,11 @@ Partial Public Class frmMain
     '===================================================
 
     Private Sub FixedTraceToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FixedTraceToolStripMenuItem.Click
+        ' Frames arriving meanwhile wait for the signal until the window is made and shown.
+        Do While getSignal4fixedWin = 0
+            Application.DoEvents()
+        Loop
+        getSignal4fixedWin = 0
 
         If Protocol = 0 Then
             ' IsDisposed is read without a Nothing check, so this field must already hold a form
@@ -84,6 +89,7 @@ Partial Public Class frmMain
             fixedwinCANOpen.Show()
 
         End If
+        getSignal4fixedWin = 1
     End Sub
     Private Sub NoProtocolToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NoProtocolToolStripMenuItem.Click
         ' The three protocol items act as a single choice: checking this one unchecks the other
@@ -635,6 +641,11 @@ Partial Public Class frmMain
     End Sub
     '=====================================
     Private Sub RollingTraceToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RollingTraceToolStripMenuItem.Click
+        ' As for the fixed trace, frames wait until the window is made and shown.
+        Do While getSignal4RollingWin = 0
+            Application.DoEvents()
+        Loop
+        getSignal4RollingWin = 0
         If Protocol = 0 Then
             If (RollingwinNoProtocol.IsDisposed = True) Then
                 ' A rolling window uses the same form class as the fixed one, built with the
@@ -662,6 +673,7 @@ Partial Public Class frmMain
             RollingwinCANOpen.MdiParent = Me
             RollingwinCANOpen.Show()
         End If
+        getSignal4RollingWin = 1
     End Sub
     '=====================================
     Private Sub TransmitPeriodicallyToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TransmitPeriodicallyToolStripMenuItem.Click

@@ -154,6 +154,27 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub FixedTraceReopenedWhileFramesArriveKeepsUpdating()
+        WithMain(Sub(main)
+                     main.FixedTraceToolStripMenuItem.PerformClick()
+                     main.TransmitPeriodicallyToolStripMenuItem.PerformClick()
+                     Dim period = Child(Of frmTransmitPeriodNoProtocol)(main)
+                     For r As Integer = 0 To 3
+                         Cell(period.tloData, 0, r).Text = CStr(321 + r)
+                         Cell(period.tloData, 13, r).Text = "5"
+                     Next
+                     main.StartToolStripMenuItem.PerformClick()
+                     For n As Integer = 1 To 20
+                         Assert.True(PumpUntil(Function() RowText(Child(Of frmFixedTraceNoProtocol)(main).tloData, 0).Contains("0x32")))
+                         Child(Of frmFixedTraceNoProtocol)(main).Close()
+                         Pump(50)
+                         main.FixedTraceToolStripMenuItem.PerformClick()
+                     Next
+                     main.StartToolStripMenuItem.PerformClick()
+                 End Sub)
+    End Sub
+
+    <Fact>
     Public Sub RollingTraceListsEveryFrameInTurn()
         WithMain(Sub(main)
                      main.RollingTraceToolStripMenuItem.PerformClick()
