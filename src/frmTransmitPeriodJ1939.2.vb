@@ -1,5 +1,5 @@
 Partial Public Class frmTransmitPeriodJ1939
-    Inherits System.Windows.Forms.Form
+    Inherits frmTransmitPeriodProtocol
 
 #Region "J1939 identifier"
 
@@ -11,25 +11,6 @@ Partial Public Class frmTransmitPeriodJ1939
         Return (PGN And &HFFFFUI) < &HF000UI
     End Function
 
-    ''' <summary>Hex (a leading 0x allowed) or decimal text as a number; throws when it is none.</summary>
-    Private Function ToNumber(ByVal text As String, ByVal hex As Boolean) As UInt32
-        Return Convert.ToUInt32(Trim(text), If(hex, 16, 10))
-    End Function
-
-    ''' <summary>False when text is not a number or is above max.</summary>
-    Private Function TryNumber(ByVal text As String, ByVal hex As Boolean, ByVal max As UInt32, ByRef value As UInt32) As Boolean
-        Try
-            value = ToNumber(text, hex)
-        Catch ex As Exception
-            Return False
-        End Try
-        Return value <= max
-    End Function
-
-    Private Function ShowNumber(ByVal value As UInt32, ByVal hex As Boolean, ByVal digits As String) As String
-        Return If(hex, "0x" & value.ToString(digits), Convert.ToString(value))
-    End Function
-
     ''' <summary>Res and Page take only the texts "0" and "1"; anything else gives -1.</summary>
     Private Function BitValue(ByVal box As TextBox) As SByte
         Select Case Trim(box.Text)
@@ -39,12 +20,6 @@ Partial Public Class frmTransmitPeriodJ1939
                 Return 1
         End Select
         Return -1
-    End Function
-
-    ''' <summary>Colours a box yellow when ok is False, else back to the window colour; returns ok.</summary>
-    Private Function Mark(ByVal box As Control, ByVal ok As Boolean) As Boolean
-        box.BackColor = If(ok, SystemColors.Window, Color.Yellow)
-        Return ok
     End Function
 
     ''' <summary>The Leave handlers' check: a failing box turns yellow and the message is shown.</summary>
@@ -107,20 +82,17 @@ Partial Public Class frmTransmitPeriodJ1939
     End Sub
 
     ''' <summary>
-    ''' Checks one row: PGN (at most &H3FFFF, PDU1 rule), Res and Page, PF, PS and SA (0 to 255), and
-    ''' every data box within the DLC that is not greyed. Each field is coloured yellow or back to
-    ''' the window colour; the result is True only when none failed.
+    ''' Checks a row's identifier: PGN (at most &H3FFFF, PDU1 rule), Res and Page, PF, PS and SA (0
+    ''' to 255). Each field is coloured yellow or back to the window colour; the result is True
+    ''' only when none failed.
     ''' </summary>
-    Private Function verifyRowHEXDecimal(ByVal CANIDUseHexParameter As Boolean, ByVal DataUseHexParameter As Boolean, ByVal row As Integer) As Boolean
+    Protected Overrides Function IdentifierValid(ByVal row As Integer) As Boolean
         Dim value As UInt32
-        Dim valid As Boolean = Mark(txtPGN(row), TryNumber(txtPGN(row).Text, CANIDUseHexParameter, &H3FFFFUI, value) AndAlso Not (PDU1(value) AndAlso (value And &HFFUI) <> 0))
+        Dim valid As Boolean = Mark(txtPGN(row), TryNumber(txtPGN(row).Text, IDUseHex, &H3FFFFUI, value) AndAlso Not (PDU1(value) AndAlso (value And &HFFUI) <> 0))
         valid = Mark(txtRes(row), BitValue(txtRes(row)) >= 0) And valid
         valid = Mark(txtPage(row), BitValue(txtPage(row)) >= 0) And valid
         For Each box As TextBox In {txtPF(row), txtPS(row), txtSA(row)}
-            valid = Mark(box, TryNumber(box.Text, CANIDUseHexParameter, &HFFUI, value)) And valid
-        Next
-        For k As Integer = 0 To cmbDLC(row).SelectedIndex
-            If txtData(row, k).Enabled Then valid = Mark(txtData(row, k), TryNumber(txtData(row, k).Text, DataUseHexParameter, &HFFUI, value)) And valid
+            valid = Mark(box, TryNumber(box.Text, IDUseHex, &HFFUI, value)) And valid
         Next
         Return valid
     End Function
@@ -129,9 +101,9 @@ Partial Public Class frmTransmitPeriodJ1939
     ''' The row's 29-bit identifier with the &H40000000 extended-frame flag, built as
     ''' frmTransmitOnceJ1939's Send builds it: PGN, plus PS as destination address below PF 240,
     ''' the Page and Res bits, priority from bit 18, all shifted up a byte for SA. Example: PGN
-    ''' &HFEF1, priority 6, SA 5 give &H58FEF105. The row must have passed verifyRowHEXDecimal.
+    ''' &HFEF1, priority 6, SA 5 give &H58FEF105. The row must have passed CheckRow.
     ''' </summary>
-    Private Function RowID(ByVal row As Integer) As UInt32
+    Protected Overrides Function RowID(ByVal row As Integer) As UInt32
         Dim ID As UInt32 = ToNumber(txtPGN(row).Text, IDUseHex)
         If PDU1(ID) Then ID += ToNumber(txtPS(row).Text, IDUseHex)
         If BitValue(txtPage(row)) = 1 Then ID = ID Or &H10000UI
@@ -165,18 +137,6 @@ Partial Public Class frmTransmitPeriodJ1939
         IDUseHex = CANIDUseHexParameter
         DataUseHex = DataUseHexParameter
     End Sub
-
-    ''' <summary>
-    ''' Rewrites one box's number in the other format (toHex, or else decimal). Empty boxes and the
-    ''' Auto-I / Auto-D markers are left alone.
-    ''' </summary>
-    Private Function Reformat(ByVal box As TextBox, ByVal toHex As Boolean, ByVal max As UInt32, ByVal digits As String) As Boolean
-        Dim value As UInt32
-        If Trim(box.Text) = "" OrElse box.Text = "Auto-I" OrElse box.Text = "Auto-D" Then Return True
-        If Not Mark(box, TryNumber(box.Text, Not toHex, max, value)) Then Return False
-        box.Text = ShowNumber(value, toHex, digits)
-        Return True
-    End Function
 
 #End Region
 
