@@ -41,7 +41,7 @@ Public Class frmFixedTraceCANOpen
     Private FixedDataLabelArray As Label(,)
     ''' <summary>
     ''' The number of rows built in fixed mode, which is also the number of rows updateHexDecFormat
-    ''' converts.
+    ''' converts. In rolling mode updateHexDecFormat4Rolling sets it to the rolling rows.
     ''' </summary>
     Private index_old As Integer = 0
     ''' <summary>
@@ -327,8 +327,8 @@ Public Class frmFixedTraceCANOpen
         'update ID hex/dec format
         If IDUseHex_old <> IDUseHex Then
             Dim row As Integer
-            ' index_old only advances in updateDataDisplay, so rows built by
-            ' updateDataDisplay4Rolling are not converted here.
+            ' index_old counts the rows built by updateDataDisplay, or those built by
+            ' updateDataDisplay4Rolling when updateHexDecFormat4Rolling sets it.
             If index_old > 0 Then
                 For row = 0 To index_old - 1
                     If IDUseHex_old Then
@@ -354,6 +354,20 @@ Public Class frmFixedTraceCANOpen
                         FixedDataLabelArray(4, row).Text = "0x" + tempID.ToString("X")
                     Else
                         FixedDataLabelArray(4, row).Text = Convert.ToString(tempID)
+                    End If
+                    ' Column 3 holds a number, the SDO command byte, only where it is not a state
+                    ' text or blank.
+                    If FixedDataLabelArray(3, row).Text.StartsWith("0x") OrElse IsNumeric(FixedDataLabelArray(3, row).Text) Then
+                        If IDUseHex_old Then
+                            tempID = Convert.ToUInt32(FixedDataLabelArray(3, row).Text, 16)
+                        Else
+                            tempID = Convert.ToUInt32(FixedDataLabelArray(3, row).Text)
+                        End If
+                        If IDUseHex Then
+                            FixedDataLabelArray(3, row).Text = "0x" + tempID.ToString("X2")
+                        Else
+                            FixedDataLabelArray(3, row).Text = Convert.ToString(tempID)
+                        End If
                     End If
                 Next
             End If
@@ -396,6 +410,14 @@ Public Class frmFixedTraceCANOpen
         IDUseHex_old = IDUseHex
         DataUseHex_old = DataUseHex
     End Sub
+    ''' <summary>
+    ''' Rolling rows are written in the fixed rows' formats and counted by myNextIndex, while
+    ''' index_old stays unused in this mode, so the fixed conversion walks the rolling rows.
+    ''' </summary>
+    Public Sub updateHexDecFormat4Rolling(ByVal IDUseHex As Boolean, ByVal DataUseHex As Boolean, Optional ByVal InitStatic As Boolean = False)
+        index_old = myNextIndex
+        updateHexDecFormat(IDUseHex, DataUseHex, InitStatic)
+    End Sub
 
     Private Sub PauseTraceToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PauseTraceToolStripMenuItem.Click
         If Not Pause Then
@@ -416,34 +438,19 @@ Public Class frmFixedTraceCANOpen
     End Sub
 
     Private Sub ClearTraceToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ClearTraceToolStripMenuItem.Click
-        ' The table is emptied first on the UI thread. index_old and myNextIndex go back to 0 so
-        ' the next update rebuilds rows from row 0. Controls.Clear only removes the labels from
-        ' the panel.
-        tloData.SuspendLayout()
-        tloData.Controls.Clear()
-        tloData.Size = New System.Drawing.Size(852, 0)
-        tloData.RowCount = 0
-        tloData.ResumeLayout()
-        index_old = 0
-        myNextIndex = 0
         ' ClearData is True for the whole reset and is set back to False just before the signal is
         ' released.
         ClearData = True
         If Not myRolling Then
             ' This is a handshake with frmMain. The handler waits until getSignal4fixedWin is
-            ' nonzero, holds it at 0 while the shared arrays are cut down, and then sets it back
-            ' to 1 to release it. Application.DoEvents keeps messages pumping during the wait, so
-            ' other UI events, including this menu item again, can run inside this handler.
+            ' nonzero, holds it at 0 while the table is emptied and the shared arrays are cut
+            ' down, and then sets it back to 1 to release it. Application.DoEvents keeps messages
+            ' pumping during the wait, so an update under way ends first, and other UI events,
+            ' including this menu item again, can run inside this handler.
             While frmMain.getSignal4fixedWin = 0
                 Application.DoEvents()
             End While
             frmMain.getSignal4fixedWin = 0
-            frmMain.index4MyFixedTraceDataCANOpen = 0
-            'reset the arry to '1'
-            ReDim Preserve frmMain.MyFixedTraceDataCANOpen(17, 0)
-            ReDim Preserve frmMain.MyAllFixedTraceDataCANID_order(1, 0)
-            ClearData = False
-            frmMain.getSignal4fixedWin = 1
         Else
             ' The same handshake is used for the rolling buffer, through getSignal4RollingWin.
             Do While frmMain.getSignal4RollingWin = 0
@@ -451,6 +458,25 @@ Public Class frmFixedTraceCANOpen
             Loop
             'do the reset in the primary process
             frmMain.getSignal4RollingWin = 0
+        End If
+        ' The table is emptied on the UI thread. index_old and myNextIndex go back to 0 so the
+        ' next update rebuilds rows from row 0. Controls.Clear only removes the labels from the
+        ' panel.
+        tloData.SuspendLayout()
+        tloData.Controls.Clear()
+        tloData.Size = New System.Drawing.Size(852, 0)
+        tloData.RowCount = 0
+        tloData.ResumeLayout()
+        index_old = 0
+        myNextIndex = 0
+        If Not myRolling Then
+            frmMain.index4MyFixedTraceDataCANOpen = 0
+            'reset the arry to '1'
+            ReDim Preserve frmMain.MyFixedTraceDataCANOpen(17, 0)
+            ReDim Preserve frmMain.MyAllFixedTraceDataCANID_order(1, 0)
+            ClearData = False
+            frmMain.getSignal4fixedWin = 1
+        Else
             ' NewStartLine and Full are reset so the next rolling batch appends rows from row 0
             ' again instead of scrolling.
             NewStartLine = 0
@@ -1542,7 +1568,7 @@ Start:
                                 If frmMain.MyRollingTraceDataCANOpen(1, i) = 11 OrElse frmMain.MyRollingTraceDataCANOpen(1, i) = 12 Then
                                     If frmMain.MyRollingTraceDataCANOpen(2, i) <> 0 Then
                                         If IDUseHex Then
-                                            FixedDataLabelArray(j, myNextIndex).Text = frmMain.MyRollingTraceDataCANOpen(j, i).ToString("X2")
+                                            FixedDataLabelArray(j, myNextIndex).Text = "0x" + frmMain.MyRollingTraceDataCANOpen(j, i).ToString("X2")
                                         Else
                                             FixedDataLabelArray(j, myNextIndex).Text = frmMain.MyRollingTraceDataCANOpen(j, i).ToString("D")
                                         End If
@@ -1878,7 +1904,7 @@ Start:
                                 If frmMain.MyRollingTraceDataCANOpen(1, i) = 11 OrElse frmMain.MyRollingTraceDataCANOpen(1, i) = 12 Then
                                     If frmMain.MyRollingTraceDataCANOpen(2, i) <> 0 Then
                                         If IDUseHex Then
-                                            setLabelText_ThreadSafe(FixedDataLabelArray(j, i + NewStartLine), frmMain.MyRollingTraceDataCANOpen(j, i).ToString("X2"))
+                                            setLabelText_ThreadSafe(FixedDataLabelArray(j, i + NewStartLine), "0x" + frmMain.MyRollingTraceDataCANOpen(j, i).ToString("X2"))
                                         Else
                                             setLabelText_ThreadSafe(FixedDataLabelArray(j, i + NewStartLine), frmMain.MyRollingTraceDataCANOpen(j, i).ToString("D"))
                                         End If

@@ -606,6 +606,10 @@ Public Class frmFixedTraceJ1939
 
 
     Public Sub updateHexDecFormat4Rolling(ByVal IDUseHex As Boolean, ByVal DataUseHex As Boolean, Optional ByVal InitStatic As Boolean = False)
+        ' Rolling rows are written in the fixed rows' formats and counted by myNextIndex, while
+        ' index_old stays unused in this mode, so the fixed conversion walks the rolling rows.
+        index_old = myNextIndex
+        updateHexDecFormat(IDUseHex, DataUseHex, InitStatic)
     End Sub
     Private Sub PauseTraceToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PauseTraceToolStripMenuItem.Click
         ' Pausing here affects only this window.
@@ -624,6 +628,21 @@ Public Class frmFixedTraceJ1939
     End Sub
 
     Private Sub ClearTraceToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClearTraceToolStripMenuItem.Click
+        ' ClearData stays True for the whole clear and is set False before the signal is released.
+        ClearData = True
+        If (myRolling = False) Then
+            ' This is a handshake with frmMain. The code waits until the signal is non-zero,
+            ' claims it by setting it to 0, empties the table and shrinks the shared buffers, then
+            ' releases it with 1. DoEvents keeps the window responsive while waiting, and lets an
+            ' update under way end before the table is emptied.
+            While (frmMain.getSignal4fixedWin = 0) : System.Windows.Forms.Application.DoEvents() : End While
+            frmMain.getSignal4fixedWin = 0
+        Else
+            While (frmMain.getSignal4RollingWin = 0)
+                System.Windows.Forms.Application.DoEvents()
+            End While
+            frmMain.getSignal4RollingWin = 0
+        End If
         tloData.SuspendLayout()
         tloData.Controls.Clear()
         tloData.Size = New Size(852, 0)
@@ -632,14 +651,7 @@ Public Class frmFixedTraceJ1939
         ' Both modes restart from row 0. The label array is regrown by the next update.
         index_old = 0
         myNextIndex = 0
-        ' ClearData stays True for the whole clear and is set False before the signal is released.
-        ClearData = True
         If (myRolling = False) Then
-            ' This is a handshake with frmMain. The code waits until the signal is non-zero,
-            ' claims it by setting it to 0, shrinks the shared buffers, then releases it with 1.
-            ' DoEvents keeps the window responsive while waiting.
-            While (frmMain.getSignal4fixedWin = 0) : System.Windows.Forms.Application.DoEvents() : End While
-            frmMain.getSignal4fixedWin = 0
             frmMain.index4MyFixedTraceDataJ1939 = 0
             ' ReDim Preserve can change only the last dimension. The field count 19 must stay the
             ' same, and only one entry is kept.
@@ -648,10 +660,6 @@ Public Class frmFixedTraceJ1939
             ClearData = False
             frmMain.getSignal4fixedWin = 1
         Else
-            While (frmMain.getSignal4RollingWin = 0)
-                System.Windows.Forms.Application.DoEvents()
-            End While
-            frmMain.getSignal4RollingWin = 0
             NewStartLine = 0
             Full = False
             ' The rolling buffer keeps its 19 fields (0 to 18) and is cut to one entry.

@@ -557,6 +557,29 @@ Public Class frmFixedTraceNoProtocol
     End Sub
 
     Private Sub ClearTraceToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClearTraceToolStripMenuItem.Click
+        ' ClearData stays True for the whole handshake and is cleared before the signal is
+        ' released.
+        ClearData = True
+
+        If (myRolling = True) Then
+            ' Waits until the flag is nonzero, then holds it at 0 while the table and the shared
+            ' rolling buffer are reset, and sets it back to 1 when done. DoEvents keeps the form
+            ' pumping messages while it waits, so an update under way ends before the reset.
+            Do While (frmMain.getSignal4RollingWin = 0)
+                Application.DoEvents()
+            Loop
+
+            frmMain.getSignal4RollingWin = 0
+        Else
+            ' Same handshake as the rolling branch, using getSignal4fixedWin around the reset of
+            ' the fixed-trace buffers and their index.
+            Do While (frmMain.getSignal4fixedWin = 0)
+                Application.DoEvents()
+            Loop
+
+            frmMain.getSignal4fixedWin = 0
+        End If
+
         Me.tloData.SuspendLayout()
         Me.tloData.Controls.Clear()
         Me.tloData.Size = New System.Drawing.Size(852, 0)
@@ -567,20 +590,7 @@ Public Class frmFixedTraceNoProtocol
 
         myNextIndex = 0
 
-        ' ClearData stays True for the whole handshake and is cleared before the signal is
-        ' released.
-        ClearData = True
-
         If (myRolling = True) Then
-            ' Waits until the flag is nonzero, then holds it at 0 while the shared rolling buffer
-            ' is reset, and sets it back to 1 when done. DoEvents keeps the form pumping messages
-            ' while it waits.
-            Do While (frmMain.getSignal4RollingWin = 0)
-                Application.DoEvents()
-            Loop
-
-            frmMain.getSignal4RollingWin = 0
-
             NewStartLine = 0
             Full = False
 
@@ -594,14 +604,6 @@ Public Class frmFixedTraceNoProtocol
 
             frmMain.getSignal4RollingWin = 1
         Else
-            ' Same handshake as the rolling branch, using getSignal4fixedWin around the reset of
-            ' the fixed-trace buffers and their index.
-            Do While (frmMain.getSignal4fixedWin = 0)
-                Application.DoEvents()
-            Loop
-
-            frmMain.getSignal4fixedWin = 0
-
             frmMain.index4MyFixedTraceDataNoProtocol = 0
             ReDim Preserve frmMain.MyFixedTraceDataNoProtocol(14, 0)
             ReDim Preserve frmMain.MyAllFixedTraceDataCANID_order(1, 0)
@@ -900,7 +902,10 @@ Public Class frmFixedTraceNoProtocol
         LastDataHex = DataUseHex
     End Sub
     Public Sub updateHexDecFormat4Rolling(ByVal IDUseHex As Boolean, ByVal DataUseHex As Boolean, Optional ByVal InitStatic As Boolean = False)
-
+        ' Rolling rows are written in the fixed rows' formats and counted by myNextIndex, while
+        ' index_old stays unused in this mode, so the fixed conversion walks the rolling rows.
+        index_old = myNextIndex
+        updateHexDecFormat(IDUseHex, DataUseHex, InitStatic)
     End Sub
 
 End Class

@@ -539,6 +539,7 @@ Partial Public Class frmMain
 
         If (RollingwinNoProtocol.IsDisposed = False) Then
             If (RollingwinNoProtocol.Visible = True) Then
+                RollingwinNoProtocol.updateHexDecFormat4Rolling(Not Me.ID_DisplayInDecimal, Not Me.Data_DisplayInDecimal, False)
             End If
         End If
 
@@ -550,6 +551,7 @@ Partial Public Class frmMain
 
         If (RollingwinJ1939.IsDisposed = False) Then
             If (RollingwinJ1939.Visible = True) Then
+                RollingwinJ1939.updateHexDecFormat4Rolling(Not Me.ID_DisplayInDecimal, Not Me.Data_DisplayInDecimal, False)
             End If
         End If
 
@@ -560,6 +562,7 @@ Partial Public Class frmMain
         End If
         If (RollingwinCANOpen.IsDisposed = False) Then
             If (RollingwinCANOpen.Visible = True) Then
+                RollingwinCANOpen.updateHexDecFormat4Rolling(Not Me.ID_DisplayInDecimal, Not Me.Data_DisplayInDecimal, False)
             End If
         End If
     End Sub
@@ -614,6 +617,7 @@ Partial Public Class frmMain
         End If
         If (RollingwinNoProtocol.IsDisposed = False) Then
             If (RollingwinNoProtocol.Visible = True) Then
+                RollingwinNoProtocol.updateHexDecFormat4Rolling(Not Me.ID_DisplayInDecimal, Not Me.Data_DisplayInDecimal, False)
             End If
         End If
 
@@ -624,6 +628,7 @@ Partial Public Class frmMain
         End If
         If (RollingwinJ1939.IsDisposed = False) Then
             If (RollingwinJ1939.Visible = True) Then
+                RollingwinJ1939.updateHexDecFormat4Rolling(Not Me.ID_DisplayInDecimal, Not Me.Data_DisplayInDecimal, False)
             End If
         End If
 
@@ -635,6 +640,7 @@ Partial Public Class frmMain
         End If
         If (RollingwinCANOpen.IsDisposed = False) Then
             If (RollingwinCANOpen.Visible = True) Then
+                RollingwinCANOpen.updateHexDecFormat4Rolling(Not Me.ID_DisplayInDecimal, Not Me.Data_DisplayInDecimal, False)
             End If
         End If
 
@@ -652,7 +658,7 @@ Partial Public Class frmMain
                 ' constructor that takes True. Creating it leaves the shared fixed trace buffers
                 ' untouched.
                 RollingwinNoProtocol = New frmFixedTraceNoProtocol(True)
-
+                RollingwinNoProtocol.updateHexDecFormat4Rolling(Not Me.ID_DisplayInDecimal, Not Me.Data_DisplayInDecimal, True)
             End If
 
             RollingwinNoProtocol.MdiParent = Me
@@ -660,7 +666,7 @@ Partial Public Class frmMain
         ElseIf Protocol = 1 Then
             If (RollingwinJ1939.IsDisposed = True) Then
                 RollingwinJ1939 = New frmFixedTraceJ1939(True)
-
+                RollingwinJ1939.updateHexDecFormat4Rolling(Not Me.ID_DisplayInDecimal, Not Me.Data_DisplayInDecimal, True)
             End If
 
             RollingwinJ1939.MdiParent = Me
@@ -809,8 +815,8 @@ Partial Public Class frmMain
             For i As Byte = 1 To QTY
                 CanCtrl1.SetTxWatchdog_Sync(i - 1, ID(i - 1), DLC(i - 1), Mode(i - 1), StartNo(i - 1), ByteQTY(i - 1), WDValue(i - 1), Periods(i - 1))
             Next
-            CanCtrl1.Open_Sync()
             CANEnabled = True
+            CanCtrl1.Open_Sync()
         Else
             CANEnabled = False
             CanCtrl1.Close_Sync()

@@ -361,6 +361,9 @@ SetupControls:
         fixedwinNoProtocol.updateHexDecFormat(Not ID_DisplayInDecimal, Not Data_DisplayInDecimal, True)
         fixedwinJ1939.updateHexDecFormat(Not ID_DisplayInDecimal, Not Data_DisplayInDecimal, True)
         fixedwinCANOpen.updateHexDecFormat(Not ID_DisplayInDecimal, Not Data_DisplayInDecimal, True)
+        RollingwinNoProtocol.updateHexDecFormat4Rolling(Not ID_DisplayInDecimal, Not Data_DisplayInDecimal, True)
+        RollingwinJ1939.updateHexDecFormat4Rolling(Not ID_DisplayInDecimal, Not Data_DisplayInDecimal, True)
+        RollingwinCANOpen.updateHexDecFormat4Rolling(Not ID_DisplayInDecimal, Not Data_DisplayInDecimal, True)
 
         transmitWinOnce = New frmTransmitOnceNoProtocol(Not ID_DisplayInDecimal, Not Data_DisplayInDecimal)
         transmitWinPeriod = New frmTransmitPeriodNoProtocol(Not ID_DisplayInDecimal, Not Data_DisplayInDecimal)
@@ -417,6 +420,7 @@ SetupControls:
 
                 If RollingwinNoProtocol.IsDisposed Then
                     RollingwinNoProtocol = New frmFixedTraceNoProtocol(True)
+                    RollingwinNoProtocol.updateHexDecFormat4Rolling(Not ID_DisplayInDecimal, Not Data_DisplayInDecimal, True)
                 End If
                 RollingwinNoProtocol.MdiParent = Me
                 RollingwinNoProtocol.Show()
@@ -444,6 +448,7 @@ SetupControls:
 
                 If RollingwinJ1939.IsDisposed Then
                     RollingwinJ1939 = New frmFixedTraceJ1939(True)
+                    RollingwinJ1939.updateHexDecFormat4Rolling(Not ID_DisplayInDecimal, Not Data_DisplayInDecimal, True)
                 End If
                 RollingwinJ1939.MdiParent = Me
                 RollingwinJ1939.Show()
@@ -527,7 +532,7 @@ SetupControls:
                 Exit Sub
             End Try
             tmp = 1000 * tmp
-            temp = CUInt(tmp + 0.5)
+            temp = CUInt(Fix(tmp + 0.5))
         ElseIf BaudRate_Str.Chars(BaudRate_Str.Length - 1) = "M"c Or BaudRate_Str.Chars(BaudRate_Str.Length - 1) = "m"c Then
             '带有M字符
             BaudRate_Str = BaudRate_Str.Substring(0, BaudRate_Str.Length - 1)
@@ -539,7 +544,7 @@ SetupControls:
                 Exit Sub
             End Try
             tmp = 1000000 * tmp
-            temp = CUInt(tmp + 0.5)
+            temp = CUInt(Fix(tmp + 0.5))
         Else
             '不带K或者M
             Try

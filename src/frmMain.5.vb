@@ -154,6 +154,8 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub SaveTransmitFileAsToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles SaveTransmitFileAsToolStripMenuItem.Click
+        ' The open windows write their rows to the closedWin tables as they close.
+        Call CloseAllToolWindowsToolStripMenuItem_Click(sender, e)
         Dim SaveTransmitFile As SaveFileDialog
         SaveTransmitFile = New SaveFileDialog
         SaveTransmitFile.Filter = "Analyzer Config|*.cfg"
@@ -195,6 +197,8 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub SaveTransmitFileToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles SaveTransmitFileToolStripMenuItem.Click
+        ' The open windows write their rows to the closedWin tables as they close.
+        Call CloseAllToolWindowsToolStripMenuItem_Click(sender, e)
         Dim TransmitSaveBin As BinaryFormatter
         Dim TransmitSaveSt As FileStream
         TransmitSaveSt = New FileStream(SaveMenuFolder, FileMode.Create)

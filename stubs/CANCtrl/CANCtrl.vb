@@ -82,11 +82,12 @@ Namespace CANCtrl
 
         ''' <summary>Opens the adapter on ComPort with BaudRate and Termination and starts the tx watchdogs.</summary>
         Public Sub Open_Sync()
-            clock.Restart()
+            ' The device's timestamp counter runs freely: Start and Stop do not reset it.
+            clock.Start()
             SyncLock gate
                 pending.Clear()
                 For Each w As TxWatchdog In watchdogs
-                    If w IsNot Nothing Then w.NextDue = 0
+                    If w IsNot Nothing Then w.NextDue = clock.ElapsedMilliseconds
                 Next
             End SyncLock
             running = True

@@ -52,6 +52,13 @@ Public Class JobTests
                      Assert.Equal(1000000L, main.CanCtrl1.BaudRate)
                      Assert.True(main.CanCtrl1.Termination)
                      main.StartToolStripMenuItem.PerformClick()
+
+                     Dim refused As New List(Of String)
+                     AnswerInput("46.875k")
+                     Acknowledge(refused)
+                     main.CANBaudRateToolStripMenuItem.PerformClick()
+                     Assert.Empty(refused)
+                     Assert.Equal("   CAN Baud Rate:46875 bps  ", main.ToolStripStatusBaudRate.Text)
                  End Sub)
     End Sub
 
@@ -112,6 +119,48 @@ Public Class JobTests
                      Assert.Equal("291", Cell(trace.tloData, 1, 0).Text)
                      Assert.Equal("17", Cell(trace.tloData, 3, 0).Text)
                      Assert.Equal("CAN id in HEX", main.CANIdInDECIMALToolStripMenuItem.Text)
+                     main.StartToolStripMenuItem.PerformClick()
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ViewFormatTogglesRewriteRollingTraceRows()
+        WithMain(Sub(main)
+                     main.RollingTraceToolStripMenuItem.PerformClick()
+                     main.TransmitOnceToolStripMenuItem.PerformClick()
+                     main.StartToolStripMenuItem.PerformClick()
+                     Dim rolling = Child(Of frmFixedTraceNoProtocol)(main)
+                     SendOnce(main, "123", "A1")
+                     Assert.True(PumpUntil(Function() RowText(rolling.tloData, 0).Contains("0xA1")))
+                     main.CANIdInDECIMALToolStripMenuItem.PerformClick()
+                     main.CANDataInDECIMALToolStripMenuItem.PerformClick()
+                     Assert.StartsWith("TX 291 1 161 ", RowText(rolling.tloData, 0))
+                     SendOnce(main, "291", "161")
+                     Assert.True(PumpUntil(Function() RowText(rolling.tloData, 1).StartsWith("TX 291 1 161 ")), TableText(rolling.tloData))
+                     main.CANIdInDECIMALToolStripMenuItem.PerformClick()
+                     main.CANDataInDECIMALToolStripMenuItem.PerformClick()
+                     Assert.StartsWith("TX 0x123 1 0xA1 ", RowText(rolling.tloData, 0))
+                     Assert.StartsWith("TX 0x123 1 0xA1 ", RowText(rolling.tloData, 1))
+                     main.StartToolStripMenuItem.PerformClick()
+
+                     ' In CANopen the COB-ID, the node and an RSDO row's command byte follow the ID format.
+                     main.CANOpenToolStripMenuItem.PerformClick()
+                     main.RollingTraceToolStripMenuItem.PerformClick()
+                     main.TransmitOnceToolStripMenuItem.PerformClick()
+                     Dim once = Child(Of frmTransmitOnceCANOpen)(main)
+                     Cell(once.tloData, 1, 0).Text = "1"
+                     CType(Cell(once.tloData, 0, 0), ComboBox).SelectedIndex = 14
+                     For c As Integer = 6 To 13
+                         Cell(once.tloData, c, 0).Text = If(c = 6, "40", "0")
+                     Next
+                     main.StartToolStripMenuItem.PerformClick()
+                     CType(Cell(once.tloData, 14, 0), Button).PerformClick()
+                     Dim canopen = Child(Of frmFixedTraceCANOpen)(main)
+                     Assert.True(PumpUntil(Function() RowText(canopen.tloData, 0).StartsWith("TX RSDO 0x01 0x40 0x601 ")), TableText(canopen.tloData))
+                     main.CANIdInDECIMALToolStripMenuItem.PerformClick()
+                     Assert.StartsWith("TX RSDO 1 64 1537 ", RowText(canopen.tloData, 0))
+                     main.CANIdInDECIMALToolStripMenuItem.PerformClick()
+                     Assert.StartsWith("TX RSDO 0x01 0x40 0x601 ", RowText(canopen.tloData, 0))
                      main.StartToolStripMenuItem.PerformClick()
                  End Sub)
     End Sub

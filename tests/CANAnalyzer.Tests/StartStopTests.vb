@@ -84,6 +84,28 @@ Public Class StartStopTests
     End Sub
 
     <Fact>
+    Public Sub LogOfEachRunBeginsWithTheFirstIncrementValue()
+        WithMain(Sub(main)
+                     frmMain.LogFile = "runs.log"
+                     frmMain.EnableLogFile = True
+                     main.TransmitPeriodicallyToolStripMenuItem.PerformClick()
+                     Dim period = Child(Of frmTransmitPeriodNoProtocol)(main)
+                     Cell(period.tloData, 0, 0).Text = "321"
+                     Cell(period.tloData, 13, 0).Text = "20"
+                     Dim before As Integer = 0
+                     For run As Integer = 1 To 5
+                         main.StartToolStripMenuItem.PerformClick()
+                         Pump(100)
+                         main.StartToolStripMenuItem.PerformClick()
+                         Dim log As String = File.ReadAllText("runs.log")
+                         Dim first As Integer = log.IndexOf("Data 1 in Hex:", before)
+                         Assert.Equal("Data 1 in Hex:00", log.Substring(first, 16))
+                         before = log.Length
+                     Next
+                 End Sub)
+    End Sub
+
+    <Fact>
     Public Sub BadPeriodKeepsTheAnalyzerStopped()
         WithMain(Sub(main)
                      main.TransmitPeriodicallyToolStripMenuItem.PerformClick()

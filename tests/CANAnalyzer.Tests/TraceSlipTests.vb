@@ -107,23 +107,40 @@ Public Class TraceSlipTests
                  End Sub)
     End Sub
 
+    ''' <summary>Types a file name into the next file dialog and accepts it.</summary>
+    Private Shared Sub AnswerFile(ByVal name As String)
+        OnDialog(Sub(f)
+                     Controls(f).OfType(Of ComboBox)().First(Function(c) c.Text = "").Text = name
+                     f.AcceptButton.PerformClick()
+                 End Sub)
+    End Sub
+
     <Fact>
     Public Sub ConfigFileSavedWithTerminationOnChecksTheMenuWhenUsed()
-        Dim answerFile = Sub(name As String)
-                             OnDialog(Sub(f)
-                                          Controls(f).OfType(Of ComboBox)().First(Function(c) c.Text = "").Text = name
-                                          f.AcceptButton.PerformClick()
-                                      End Sub)
-                         End Sub
         WithMain(Sub(main)
                      Dim file As String = Path.Combine(Directory.GetCurrentDirectory(), "on.cfg")
                      main.BusTerminationToolStripMenuItem.PerformClick()
-                     answerFile(file)
+                     AnswerFile(file)
                      main.SaveTransmitFileAsToolStripMenuItem.PerformClick()
                      main.BusTerminationToolStripMenuItem.PerformClick()
-                     answerFile(file)
+                     AnswerFile(file)
                      main.OpenTransmitFileToolStripMenuItem.PerformClick()
                      Assert.True(main.BusTerminationToolStripMenuItem.Checked)
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ConfigFileSavedWhileATransmitWindowIsOpenKeepsItsTypedRows()
+        WithMain(Sub(main)
+                     Dim file As String = Path.Combine(Directory.GetCurrentDirectory(), "rows.cfg")
+                     main.TransmitPeriodicallyToolStripMenuItem.PerformClick()
+                     Cell(Child(Of frmTransmitPeriodNoProtocol)(main).tloData, 13, 0).Text = "2000"
+                     AnswerFile(file)
+                     main.SaveTransmitFileAsToolStripMenuItem.PerformClick()
+                     AnswerFile(file)
+                     main.OpenTransmitFileToolStripMenuItem.PerformClick()
+                     main.TransmitPeriodicallyToolStripMenuItem.PerformClick()
+                     Assert.Equal("2000", Cell(Child(Of frmTransmitPeriodNoProtocol)(main).tloData, 13, 0).Text)
                  End Sub)
     End Sub
 
