@@ -46,13 +46,14 @@ Partial Public Class frmMain
                 ReDim YellowColorWillBe_FixedWin(0)
                 YellowColorWillBe_FixedWin(0) = False
                 YellowColorCurrent_FixedWin(0) = False
-                ' The format arguments are True for hex, which is why the decimal flags are
-                ' negated. The last argument is True here on creation and False when an open
-                ' window is only reformatted.
-                fixedwinNoProtocol.updateHexDecFormat(Not Me.ID_DisplayInDecimal, Not Me.Data_DisplayInDecimal, True)
 
             End If
 
+            ' The format arguments are True for hex, which is why the decimal flags are negated.
+            ' The last argument is True here, where the window is shown, because a window made but
+            ' never shown has missed the View toggles; it is False when an open window is only
+            ' reformatted.
+            fixedwinNoProtocol.updateHexDecFormat(Not Me.ID_DisplayInDecimal, Not Me.Data_DisplayInDecimal, True)
             fixedwinNoProtocol.MdiParent = Me
             fixedwinNoProtocol.Show()
         ElseIf Protocol = 1 Then
@@ -65,10 +66,10 @@ Partial Public Class frmMain
                 ReDim YellowColorWillBe_FixedWin(0)
                 YellowColorWillBe_FixedWin(0) = False
                 YellowColorCurrent_FixedWin(0) = False
-                fixedwinJ1939.updateHexDecFormat(Not Me.ID_DisplayInDecimal, Not Me.Data_DisplayInDecimal, True)
 
             End If
 
+            fixedwinJ1939.updateHexDecFormat(Not Me.ID_DisplayInDecimal, Not Me.Data_DisplayInDecimal, True)
             fixedwinJ1939.MdiParent = Me
             fixedwinJ1939.Show()
         Else
@@ -81,10 +82,10 @@ Partial Public Class frmMain
                 ReDim YellowColorWillBe_FixedWin(0)
                 YellowColorWillBe_FixedWin(0) = False
                 YellowColorCurrent_FixedWin(0) = False
-                fixedwinCANOpen.updateHexDecFormat(Not Me.ID_DisplayInDecimal, Not Me.Data_DisplayInDecimal, True)
 
             End If
 
+            fixedwinCANOpen.updateHexDecFormat(Not Me.ID_DisplayInDecimal, Not Me.Data_DisplayInDecimal, True)
             fixedwinCANOpen.MdiParent = Me
             fixedwinCANOpen.Show()
 
@@ -658,24 +659,24 @@ Partial Public Class frmMain
                 ' constructor that takes True. Creating it leaves the shared fixed trace buffers
                 ' untouched.
                 RollingwinNoProtocol = New frmFixedTraceNoProtocol(True)
-                RollingwinNoProtocol.updateHexDecFormat4Rolling(Not Me.ID_DisplayInDecimal, Not Me.Data_DisplayInDecimal, True)
             End If
 
+            RollingwinNoProtocol.updateHexDecFormat4Rolling(Not Me.ID_DisplayInDecimal, Not Me.Data_DisplayInDecimal, True)
             RollingwinNoProtocol.MdiParent = Me
             RollingwinNoProtocol.Show()
         ElseIf Protocol = 1 Then
             If (RollingwinJ1939.IsDisposed = True) Then
                 RollingwinJ1939 = New frmFixedTraceJ1939(True)
-                RollingwinJ1939.updateHexDecFormat4Rolling(Not Me.ID_DisplayInDecimal, Not Me.Data_DisplayInDecimal, True)
             End If
 
+            RollingwinJ1939.updateHexDecFormat4Rolling(Not Me.ID_DisplayInDecimal, Not Me.Data_DisplayInDecimal, True)
             RollingwinJ1939.MdiParent = Me
             RollingwinJ1939.Show()
         Else
             If (RollingwinCANOpen.IsDisposed = True) Then
                 RollingwinCANOpen = New frmFixedTraceCANOpen(True)
-                RollingwinCANOpen.updateHexDecFormat(Not Me.ID_DisplayInDecimal, Not Me.Data_DisplayInDecimal, True)
             End If
+            RollingwinCANOpen.updateHexDecFormat4Rolling(Not Me.ID_DisplayInDecimal, Not Me.Data_DisplayInDecimal, True)
             RollingwinCANOpen.MdiParent = Me
             RollingwinCANOpen.Show()
         End If

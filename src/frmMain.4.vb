@@ -361,9 +361,6 @@ SetupControls:
         fixedwinNoProtocol.updateHexDecFormat(Not ID_DisplayInDecimal, Not Data_DisplayInDecimal, True)
         fixedwinJ1939.updateHexDecFormat(Not ID_DisplayInDecimal, Not Data_DisplayInDecimal, True)
         fixedwinCANOpen.updateHexDecFormat(Not ID_DisplayInDecimal, Not Data_DisplayInDecimal, True)
-        RollingwinNoProtocol.updateHexDecFormat4Rolling(Not ID_DisplayInDecimal, Not Data_DisplayInDecimal, True)
-        RollingwinJ1939.updateHexDecFormat4Rolling(Not ID_DisplayInDecimal, Not Data_DisplayInDecimal, True)
-        RollingwinCANOpen.updateHexDecFormat4Rolling(Not ID_DisplayInDecimal, Not Data_DisplayInDecimal, True)
 
         transmitWinOnce = New frmTransmitOnceNoProtocol(Not ID_DisplayInDecimal, Not Data_DisplayInDecimal)
         transmitWinPeriod = New frmTransmitPeriodNoProtocol(Not ID_DisplayInDecimal, Not Data_DisplayInDecimal)
@@ -413,15 +410,15 @@ SetupControls:
                     YellowColorWillBe_FixedWin = New Boolean(0) {}
                     YellowColorWillBe_FixedWin(0) = False
                     YellowColorCurrent_FixedWin(0) = False
-                    fixedwinNoProtocol.updateHexDecFormat(Not ID_DisplayInDecimal, Not Data_DisplayInDecimal, True)
                 End If
+                fixedwinNoProtocol.updateHexDecFormat(Not ID_DisplayInDecimal, Not Data_DisplayInDecimal, True)
                 fixedwinNoProtocol.MdiParent = Me
                 fixedwinNoProtocol.Show()
 
                 If RollingwinNoProtocol.IsDisposed Then
                     RollingwinNoProtocol = New frmFixedTraceNoProtocol(True)
-                    RollingwinNoProtocol.updateHexDecFormat4Rolling(Not ID_DisplayInDecimal, Not Data_DisplayInDecimal, True)
                 End If
+                RollingwinNoProtocol.updateHexDecFormat4Rolling(Not ID_DisplayInDecimal, Not Data_DisplayInDecimal, True)
                 RollingwinNoProtocol.MdiParent = Me
                 RollingwinNoProtocol.Show()
 
@@ -441,15 +438,15 @@ SetupControls:
                     YellowColorWillBe_FixedWin = New Boolean(0) {}
                     YellowColorWillBe_FixedWin(0) = False
                     YellowColorCurrent_FixedWin(0) = False
-                    fixedwinJ1939.updateHexDecFormat(Not ID_DisplayInDecimal, Not Data_DisplayInDecimal, True)
                 End If
+                fixedwinJ1939.updateHexDecFormat(Not ID_DisplayInDecimal, Not Data_DisplayInDecimal, True)
                 fixedwinJ1939.MdiParent = Me
                 fixedwinJ1939.Show()
 
                 If RollingwinJ1939.IsDisposed Then
                     RollingwinJ1939 = New frmFixedTraceJ1939(True)
-                    RollingwinJ1939.updateHexDecFormat4Rolling(Not ID_DisplayInDecimal, Not Data_DisplayInDecimal, True)
                 End If
+                RollingwinJ1939.updateHexDecFormat4Rolling(Not ID_DisplayInDecimal, Not Data_DisplayInDecimal, True)
                 RollingwinJ1939.MdiParent = Me
                 RollingwinJ1939.Show()
 
@@ -470,15 +467,15 @@ SetupControls:
                     YellowColorWillBe_FixedWin = New Boolean(0) {}
                     YellowColorWillBe_FixedWin(0) = False
                     YellowColorCurrent_FixedWin(0) = False
-                    fixedwinCANOpen.updateHexDecFormat(Not ID_DisplayInDecimal, Not Data_DisplayInDecimal, True)
                 End If
+                fixedwinCANOpen.updateHexDecFormat(Not ID_DisplayInDecimal, Not Data_DisplayInDecimal, True)
                 fixedwinCANOpen.MdiParent = Me
                 fixedwinCANOpen.Show()
 
                 If RollingwinCANOpen.IsDisposed Then
                     RollingwinCANOpen = New frmFixedTraceCANOpen(True)
-                    RollingwinCANOpen.updateHexDecFormat(Not ID_DisplayInDecimal, Not Data_DisplayInDecimal, True)
                 End If
+                RollingwinCANOpen.updateHexDecFormat4Rolling(Not ID_DisplayInDecimal, Not Data_DisplayInDecimal, True)
                 RollingwinCANOpen.MdiParent = Me
                 RollingwinCANOpen.Show()
 

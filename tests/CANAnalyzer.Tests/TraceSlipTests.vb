@@ -107,6 +107,26 @@ Public Class TraceSlipTests
                  End Sub)
     End Sub
 
+    <Fact>
+    Public Sub TraceWindowsFirstShownAfterAToggleFollowTheNextOne()
+        WithMain(Sub(main)
+                     main.CANIdInDECIMALToolStripMenuItem.PerformClick()
+                     main.FixedTraceToolStripMenuItem.PerformClick()
+                     main.RollingTraceToolStripMenuItem.PerformClick()
+                     main.TransmitOnceToolStripMenuItem.PerformClick()
+                     main.StartToolStripMenuItem.PerformClick()
+                     Dim once = Child(Of frmTransmitOnceNoProtocol)(main)
+                     Cell(once.tloData, 0, 0).Text = "291"
+                     CType(Cell(once.tloData, 1, 0), ComboBox).SelectedIndex = 0
+                     CType(Cell(once.tloData, 11, 0), Button).PerformClick()
+                     Dim traces = main.MdiChildren.OfType(Of frmFixedTraceNoProtocol)().ToList()
+                     Assert.True(PumpUntil(Function() traces.All(Function(t) RowText(t.tloData, 0).StartsWith("TX 291 "))))
+                     main.CANIdInDECIMALToolStripMenuItem.PerformClick()
+                     Assert.All(traces, Sub(t) Assert.StartsWith("TX 0x123 ", RowText(t.tloData, 0)))
+                     main.StartToolStripMenuItem.PerformClick()
+                 End Sub)
+    End Sub
+
     ''' <summary>Types a file name into the next file dialog and accepts it.</summary>
     Private Shared Sub AnswerFile(ByVal name As String)
         OnDialog(Sub(f)
