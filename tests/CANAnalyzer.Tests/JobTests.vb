@@ -132,16 +132,19 @@ Public Class JobTests
                      Dim rolling = Child(Of frmFixedTraceNoProtocol)(main)
                      SendOnce(main, "123", "A1")
                      Assert.True(PumpUntil(Function() RowText(rolling.tloData, 0).Contains("0xA1")))
+                     ' Stop lets the update under way end, so every row is built before a toggle.
+                     main.StartToolStripMenuItem.PerformClick()
                      main.CANIdInDECIMALToolStripMenuItem.PerformClick()
                      main.CANDataInDECIMALToolStripMenuItem.PerformClick()
                      Assert.StartsWith("TX 291 1 161 ", RowText(rolling.tloData, 0))
+                     main.StartToolStripMenuItem.PerformClick()
                      SendOnce(main, "291", "161")
                      Assert.True(PumpUntil(Function() RowText(rolling.tloData, 1).StartsWith("TX 291 1 161 ")), TableText(rolling.tloData))
+                     main.StartToolStripMenuItem.PerformClick()
                      main.CANIdInDECIMALToolStripMenuItem.PerformClick()
                      main.CANDataInDECIMALToolStripMenuItem.PerformClick()
                      Assert.StartsWith("TX 0x123 1 0xA1 ", RowText(rolling.tloData, 0))
                      Assert.StartsWith("TX 0x123 1 0xA1 ", RowText(rolling.tloData, 1))
-                     main.StartToolStripMenuItem.PerformClick()
 
                      ' In CANopen the COB-ID, the node and an RSDO row's command byte follow the ID format.
                      main.CANOpenToolStripMenuItem.PerformClick()
@@ -157,11 +160,11 @@ Public Class JobTests
                      CType(Cell(once.tloData, 14, 0), Button).PerformClick()
                      Dim canopen = Child(Of frmFixedTraceCANOpen)(main)
                      Assert.True(PumpUntil(Function() RowText(canopen.tloData, 0).StartsWith("TX RSDO 0x01 0x40 0x601 ")), TableText(canopen.tloData))
+                     main.StartToolStripMenuItem.PerformClick()
                      main.CANIdInDECIMALToolStripMenuItem.PerformClick()
                      Assert.StartsWith("TX RSDO 1 64 1537 ", RowText(canopen.tloData, 0))
                      main.CANIdInDECIMALToolStripMenuItem.PerformClick()
                      Assert.StartsWith("TX RSDO 0x01 0x40 0x601 ", RowText(canopen.tloData, 0))
-                     main.StartToolStripMenuItem.PerformClick()
                  End Sub)
     End Sub
 

@@ -77,8 +77,7 @@ Public Class StartStopTests
                                                If row.Contains("0x321") Then seen.Add(Cell(trace.tloData, 3, 0).Text)
                                                Return seen.Count >= 3
                                            End Function), String.Join(",", seen))
-                     Dim count As Integer = CInt(Cell(trace.tloData, trace.tloData.ColumnCount - 1, 0).Text)
-                     Assert.True(count >= 3, "count " & count)
+                     Assert.True(PumpUntil(Function() CInt(Cell(trace.tloData, trace.tloData.ColumnCount - 1, 0).Text) >= 3))
                      main.StartToolStripMenuItem.PerformClick()
                  End Sub)
     End Sub

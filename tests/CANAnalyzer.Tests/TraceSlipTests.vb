@@ -121,9 +121,9 @@ Public Class TraceSlipTests
                      CType(Cell(once.tloData, 11, 0), Button).PerformClick()
                      Dim traces = main.MdiChildren.OfType(Of frmFixedTraceNoProtocol)().ToList()
                      Assert.True(PumpUntil(Function() traces.All(Function(t) RowText(t.tloData, 0).StartsWith("TX 291 "))))
+                     main.StartToolStripMenuItem.PerformClick()
                      main.CANIdInDECIMALToolStripMenuItem.PerformClick()
                      Assert.All(traces, Sub(t) Assert.StartsWith("TX 0x123 ", RowText(t.tloData, 0)))
-                     main.StartToolStripMenuItem.PerformClick()
                  End Sub)
     End Sub
 
