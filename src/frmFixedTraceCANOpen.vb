@@ -41,7 +41,7 @@ Public Class frmFixedTraceCANOpen
     Private FixedDataLabelArray As Label(,)
     ''' <summary>
     ''' The number of rows built in fixed mode, which is also the number of rows updateHexDecFormat
-    ''' converts. In rolling mode updateHexDecFormat4Rolling sets it to the rolling rows.
+    ''' converts.
     ''' </summary>
     Private index_old As Integer = 0
     ''' <summary>
@@ -324,13 +324,13 @@ Public Class frmFixedTraceCANOpen
             DataUseHex_old = DataUseHex
             Exit Sub
         End If
+        ' Fixed rows are counted by index_old and rolling rows by myNextIndex.
+        Dim rowsShown As Integer = If(myRolling, myNextIndex, index_old)
         'update ID hex/dec format
         If IDUseHex_old <> IDUseHex Then
             Dim row As Integer
-            ' index_old counts the rows built by updateDataDisplay, or those built by
-            ' updateDataDisplay4Rolling when updateHexDecFormat4Rolling sets it.
-            If index_old > 0 Then
-                For row = 0 To index_old - 1
+            If rowsShown > 0 Then
+                For row = 0 To rowsShown - 1
                     If IDUseHex_old Then
                         ' Convert.ToUInt32 with base 16 accepts the "0x" prefix the display code
                         ' writes, so "0x05" parses to 5.
@@ -376,8 +376,8 @@ Public Class frmFixedTraceCANOpen
         'update data hex/dec format
         If DataUseHex_old <> DataUseHex Then
             Dim row As Integer
-            If index_old > 0 Then
-                For row = 0 To index_old - 1
+            If rowsShown > 0 Then
+                For row = 0 To rowsShown - 1
                     'get Dlc from display label
                     If DataUseHex_old Then
                         tempDlc = Convert.ToUInt32(FixedDataLabelArray(5, row).Text, 16)
@@ -411,11 +411,9 @@ Public Class frmFixedTraceCANOpen
         DataUseHex_old = DataUseHex
     End Sub
     ''' <summary>
-    ''' Rolling rows are written in the fixed rows' formats and counted by myNextIndex, while
-    ''' index_old stays unused in this mode, so the fixed conversion walks the rolling rows.
+    ''' Rolling rows are written in the fixed rows' formats, so updateHexDecFormat converts them.
     ''' </summary>
     Public Sub updateHexDecFormat4Rolling(ByVal IDUseHex As Boolean, ByVal DataUseHex As Boolean, Optional ByVal InitStatic As Boolean = False)
-        index_old = myNextIndex
         updateHexDecFormat(IDUseHex, DataUseHex, InitStatic)
     End Sub
 

@@ -518,10 +518,12 @@ Public Class frmFixedTraceJ1939
             PreviousDataHexFlg = DataUseHex
             Return
         End If
+        ' Fixed rows are counted by index_old and rolling rows by myNextIndex.
+        Dim rowsShown As Integer = If(myRolling, myNextIndex, index_old)
         Dim temp As UInt32
         If (PreviousIDHexFlg <> IDUseHex) Then 'Hex -> Dec
-            If index_old > 0 Then
-                For i = 0 To index_old - 1
+            If rowsShown > 0 Then
+                For i = 0 To rowsShown - 1
                     If (PreviousIDHexFlg = True) Then 'Hex -> Dec
                         ' Convert.ToUInt32 with base 16 accepts the "0x" prefix that the labels
                         ' carry, so hex text can be parsed straight back.
@@ -572,8 +574,8 @@ Public Class frmFixedTraceJ1939
         If (PreviousDataHexFlg <> DataUseHex) Then ' Hex -> Dec
             Dim k As Integer
             Dim length As Integer
-            If index_old > 0 Then
-                For i = 0 To index_old - 1
+            If rowsShown > 0 Then
+                For i = 0 To rowsShown - 1
                     If (PreviousDataHexFlg = True) Then 'Hex -> Dec
                         ' The DLC column is always written in decimal. Its values 0 to 8 read the
                         ' same in base 10 and base 16, so parsing with the old data base still
@@ -606,9 +608,7 @@ Public Class frmFixedTraceJ1939
 
 
     Public Sub updateHexDecFormat4Rolling(ByVal IDUseHex As Boolean, ByVal DataUseHex As Boolean, Optional ByVal InitStatic As Boolean = False)
-        ' Rolling rows are written in the fixed rows' formats and counted by myNextIndex, while
-        ' index_old stays unused in this mode, so the fixed conversion walks the rolling rows.
-        index_old = myNextIndex
+        ' Rolling rows are written in the fixed rows' formats, so updateHexDecFormat converts them.
         updateHexDecFormat(IDUseHex, DataUseHex, InitStatic)
     End Sub
     Private Sub PauseTraceToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PauseTraceToolStripMenuItem.Click

@@ -819,11 +819,13 @@ Public Class frmFixedTraceNoProtocol
             LastDataHex = DataUseHex
             Exit Sub
         End If
+        ' Fixed rows are counted by index_old and rolling rows by myNextIndex.
+        Dim rowsShown As Integer = If(myRolling, myNextIndex, index_old)
 
         ' The existing label text is parsed back and rewritten in place. These labels are touched
         ' directly, so this must run on the UI thread.
-        If ((LastCANIDHex <> IDUseHex) AndAlso (index_old > 0)) Then
-            For i = 0 To index_old - 1
+        If ((LastCANIDHex <> IDUseHex) AndAlso (rowsShown > 0)) Then
+            For i = 0 To rowsShown - 1
                 Dim myID As UInt32
                 Dim myLen As Integer
                 If (LastCANIDHex = True) Then
@@ -867,8 +869,8 @@ Public Class frmFixedTraceNoProtocol
 
         End If
 
-        If ((LastDataHex <> DataUseHex) AndAlso (index_old > 0)) Then
-            For i = 0 To index_old - 1
+        If ((LastDataHex <> DataUseHex) AndAlso (rowsShown > 0)) Then
+            For i = 0 To rowsShown - 1
                 Dim myDataLen As Integer
                 Dim myData As UInt32
                 If (LastDataHex = True) Then
@@ -902,9 +904,7 @@ Public Class frmFixedTraceNoProtocol
         LastDataHex = DataUseHex
     End Sub
     Public Sub updateHexDecFormat4Rolling(ByVal IDUseHex As Boolean, ByVal DataUseHex As Boolean, Optional ByVal InitStatic As Boolean = False)
-        ' Rolling rows are written in the fixed rows' formats and counted by myNextIndex, while
-        ' index_old stays unused in this mode, so the fixed conversion walks the rolling rows.
-        index_old = myNextIndex
+        ' Rolling rows are written in the fixed rows' formats, so updateHexDecFormat converts them.
         updateHexDecFormat(IDUseHex, DataUseHex, InitStatic)
     End Sub
 
