@@ -40,7 +40,7 @@ Namespace CANCtrl
             Dim Remote As Boolean
             Dim DLC As Byte
             Dim Data() As Byte
-            Dim timestamp As UInt32
+            Dim timestamp As Long
         End Structure
 
         Private Class TxWatchdog
@@ -103,7 +103,7 @@ Namespace CANCtrl
                 ' The reporting thread may be waiting on this (UI) thread through Invoke.
                 Do While worker.IsAlive
                     Application.DoEvents()
-                    Thread.Sleep(1)
+                    Thread.Yield()
                 Loop
                 worker = Nothing
             End If
@@ -113,29 +113,31 @@ Namespace CANCtrl
             End SyncLock
         End Sub
 
-        Private Sub Queue(ByVal CANID As UInt32, ByVal Remote As Boolean, ByVal DLC As Byte, ByVal Data() As Byte)
+        ''' <summary>Queues a frame stamped ticks (125 us each), by default the time it is sent.</summary>
+        Private Sub Queue(ByVal CANID As UInt32, ByVal Remote As Boolean, ByVal DLC As Byte, ByVal Data() As Byte, Optional ByVal ticks As Long = -1)
             If Not running Then Exit Sub
             SyncLock gate
-                ' Timestamps count 125 us ticks and wrap at 2^27.
-                Dim ticks As UInt32 = CUInt((clock.ElapsedTicks * 8000L \ Stopwatch.Frequency) Mod 134217728L)
+                If ticks < 0 Then ticks = clock.ElapsedTicks * 8000L \ Stopwatch.Frequency
                 pending.Add(New Frame With {.CANID = CANID Or &H20000000UI, .Remote = Remote, .DLC = DLC, .Data = Data, .timestamp = ticks})
             End SyncLock
         End Sub
 
+        ''' <summary>Queues every frame of each tx watchdog that has fallen due, stamped when it fell due.</summary>
         Private Sub SendDue()
             For Each w As TxWatchdog In watchdogs
-                If w Is Nothing OrElse clock.ElapsedMilliseconds < w.NextDue Then Continue For
-                w.NextDue += w.Period
-                Dim bytes(7) As Byte
-                Dim v As UInt64 = w.Value
-                For k As Integer = CInt(w.StartNo) - 1 To Math.Min(CInt(w.StartNo + w.ByteQTY) - 2, 7)
-                    bytes(k) = CByte(v And &HFFUL)
-                    v >>= 8
-                Next
-                Queue(w.CANID, False, CByte(w.DLC), bytes)
-                Dim mask As UInt64 = If(w.ByteQTY >= 8, UInt64.MaxValue, (1UL << CInt(8 * w.ByteQTY)) - 1UL)
-                If w.Mode = 1 Then w.Value = If(w.Value >= mask, 0UL, w.Value + 1UL)
-                If w.Mode = 2 Then w.Value = If(w.Value = 0UL, mask, w.Value - 1UL)
+                Do While w IsNot Nothing AndAlso clock.ElapsedMilliseconds >= w.NextDue
+                    Dim bytes(7) As Byte
+                    Dim v As UInt64 = w.Value
+                    For k As Integer = CInt(w.StartNo) - 1 To Math.Min(CInt(w.StartNo + w.ByteQTY) - 2, 7)
+                        bytes(k) = CByte(v And &HFFUL)
+                        v >>= 8
+                    Next
+                    Queue(w.CANID, False, CByte(w.DLC), bytes, w.NextDue * 8L)
+                    w.NextDue += w.Period
+                    Dim mask As UInt64 = If(w.ByteQTY >= 8, UInt64.MaxValue, (1UL << CInt(8 * w.ByteQTY)) - 1UL)
+                    If w.Mode = 1 Then w.Value = If(w.Value >= mask, 0UL, w.Value + 1UL)
+                    If w.Mode = 2 Then w.Value = If(w.Value = 0UL, mask, w.Value - 1UL)
+                Loop
             Next
         End Sub
 
@@ -144,6 +146,7 @@ Namespace CANCtrl
                 Dim batch() As Frame
                 SyncLock gate
                     SendDue()
+                    pending.Sort(Function(a, b) a.timestamp.CompareTo(b.timestamp))
                     batch = pending.ToArray()
                     pending.Clear()
                 End SyncLock
@@ -152,7 +155,8 @@ Namespace CANCtrl
                     Dim ids(n - 1) As UInt32, remotes(n - 1) As Boolean, dlcs(n - 1) As Byte, datas(n - 1)() As Byte, stamps(n - 1) As UInt32
                     For i As Integer = 0 To n - 1
                         ids(i) = batch(i).CANID : remotes(i) = batch(i).Remote : dlcs(i) = batch(i).DLC
-                        datas(i) = batch(i).Data : stamps(i) = batch(i).timestamp
+                        ' Timestamps count 125 us ticks and wrap at 2^27.
+                        datas(i) = batch(i).Data : stamps(i) = CUInt(batch(i).timestamp Mod 134217728L)
                     Next
                     RaiseEvent Receive_CANBUS_Frames(CUShort(n), ids, remotes, dlcs, datas, stamps)
                 End If
