@@ -35,6 +35,9 @@ Public Module Harness
                     Try
                         main.Close()
                         main.Dispose()
+                        ' Finalize what the closed windows leave here, not on Mono's finalizer thread while the next test draws.
+                        GC.Collect()
+                        GC.WaitForPendingFinalizers()
                     Catch ex As Exception
                         If failure Is Nothing Then failure = ExceptionDispatchInfo.Capture(ex)
                     End Try
