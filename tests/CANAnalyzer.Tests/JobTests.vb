@@ -257,7 +257,7 @@ Public Class JobTests
                      main.StartToolStripMenuItem.PerformClick()
                      SendOnce(main, "123", "11")
                      Dim trace = Child(Of frmFixedTraceNoProtocol)(main)
-                     Assert.True(PumpUntil(Function() Cell(trace.tloData, 1, 0)?.BackColor = Color.Yellow), RowText(trace.tloData, 0))
+                     Assert.True(PumpUntil(Function() If(Cell(trace.tloData, 1, 0)?.BackColor = Color.Yellow, False)), RowText(trace.tloData, 0))
                      SendOnce(main, "456", "11")
                      Assert.True(PumpUntil(Function() RowText(trace.tloData, 1).Contains("0x456")))
                      Assert.NotEqual(Color.Yellow, Cell(trace.tloData, 1, 1).BackColor)
