@@ -109,7 +109,7 @@ Public Class JobTests
                      main.StartToolStripMenuItem.PerformClick()
                      SendOnce(main, "123", "11")
                      Dim trace = Child(Of frmFixedTraceNoProtocol)(main)
-                     Assert.True(PumpUntil(Function() RowText(trace.tloData, 0).Contains("0x123")))
+                     Assert.True(PumpUntil(Function() RowText(trace.tloData, 0).Contains("TX 0x123 1 0x11 ")))
 
                      main.CANIdInDECIMALToolStripMenuItem.PerformClick()
                      main.CANDataInDECIMALToolStripMenuItem.PerformClick()

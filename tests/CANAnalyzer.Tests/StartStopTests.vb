@@ -42,10 +42,7 @@ Public Class StartStopTests
                      CType(Cell(once.tloData, 11, 0), Button).PerformClick()
 
                      Dim trace = Child(Of frmFixedTraceNoProtocol)(main)
-                     Assert.True(PumpUntil(Function() TableText(trace.tloData).Contains("0x123")), TableText(trace.tloData))
-                     Dim row As String = TableText(trace.tloData)
-                     Assert.Contains("0x11", row)
-                     Assert.Contains("0x22", row)
+                     Assert.True(PumpUntil(Function() TableText(trace.tloData).Contains("TX 0x123 2 0x11 0x22 ")), TableText(trace.tloData))
 
                      main.StartToolStripMenuItem.PerformClick()
                      Assert.Equal("Start", main.StartToolStripMenuItem.Text)
@@ -74,7 +71,7 @@ Public Class StartStopTests
                      Dim seen As New HashSet(Of String)
                      Assert.True(PumpUntil(Function()
                                                Dim row As String = RowText(trace.tloData, 0)
-                                               If row.Contains("0x321") Then seen.Add(Cell(trace.tloData, 3, 0).Text)
+                                               If row.Contains("0x321") AndAlso Cell(trace.tloData, 3, 0) IsNot Nothing Then seen.Add(Cell(trace.tloData, 3, 0).Text)
                                                Return seen.Count >= 3
                                            End Function), String.Join(",", seen))
                      Assert.True(PumpUntil(Function() CInt(Cell(trace.tloData, trace.tloData.ColumnCount - 1, 0).Text) >= 3))

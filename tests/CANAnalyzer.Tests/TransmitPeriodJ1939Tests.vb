@@ -35,7 +35,7 @@ Public Class TransmitPeriodJ1939Tests
                      Dim seen As New HashSet(Of String)
                      Assert.True(PumpUntil(Function()
                                                Dim r As Integer = TraceRow(trace, "0xFEF1")
-                                               If r >= 0 Then seen.Add(Cell(trace.tloData, 9, r).Text)
+                                               If r >= 0 AndAlso Cell(trace.tloData, 9, r) IsNot Nothing Then seen.Add(Cell(trace.tloData, 9, r).Text)
                                                Return seen.Count >= 3
                                            End Function), TableText(trace.tloData))
                      Dim row As Integer = TraceRow(trace, "0xFEF1")
@@ -59,7 +59,7 @@ Public Class TransmitPeriodJ1939Tests
                      main.StartToolStripMenuItem.PerformClick()
 
                      Dim trace = Child(Of frmFixedTraceJ1939)(main)
-                     Assert.True(PumpUntil(Function() TraceRow(trace, "0xFEF2") >= 0 AndAlso Cell(trace.tloData, 9, TraceRow(trace, "0xFEF2")).Text = "0x11"), TableText(trace.tloData))
+                     Assert.True(PumpUntil(Function() TraceRow(trace, "0xFEF2") >= 0 AndAlso Cell(trace.tloData, 9, TraceRow(trace, "0xFEF2"))?.Text = "0x11"), TableText(trace.tloData))
                      Cell(window.tloData, D1, 2).Text = "22"
                      CType(Cell(window.tloData, Update, 2), Button).PerformClick()
                      Assert.True(PumpUntil(Function() Cell(trace.tloData, 9, TraceRow(trace, "0xFEF2")).Text = "0x22"), TableText(trace.tloData))

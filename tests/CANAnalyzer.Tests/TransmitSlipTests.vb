@@ -33,8 +33,7 @@ Public Class TransmitSlipTests
                      Cell(once.tloData, 3, 0).Text = "12 "
                      CType(Cell(once.tloData, 11, 0), Button).PerformClick()
                      Dim trace = Child(Of frmFixedTraceNoProtocol)(main)
-                     Assert.True(PumpUntil(Function() TableText(trace.tloData).Contains("0x124")), TableText(trace.tloData))
-                     Assert.Contains("TX 0x124 1 0x12 ", TableText(trace.tloData))
+                     Assert.True(PumpUntil(Function() TableText(trace.tloData).Contains("TX 0x124 1 0x12 ")), TableText(trace.tloData))
                      main.StartToolStripMenuItem.PerformClick()
                  End Sub)
     End Sub
@@ -80,8 +79,7 @@ Public Class TransmitSlipTests
                      Assert.Equal("0x0A", Cell(period.tloData, 6, 0).Text)
                      main.StartToolStripMenuItem.PerformClick()
                      Dim trace = Child(Of frmFixedTraceNoProtocol)(main)
-                     Assert.True(PumpUntil(Function() TableText(trace.tloData).Contains("0x322")), TableText(trace.tloData))
-                     Assert.Contains("TX 0x322 8 0x00 0x0A ", TableText(trace.tloData))
+                     Assert.True(PumpUntil(Function() TableText(trace.tloData).Contains("TX 0x322 8 0x00 0x0A ")), TableText(trace.tloData))
                      main.StartToolStripMenuItem.PerformClick()
                  End Sub)
     End Sub
@@ -104,8 +102,7 @@ Public Class TransmitSlipTests
                      main.StartToolStripMenuItem.PerformClick()
                      CType(Cell(once.tloData, 11, 0), Button).PerformClick()
                      Dim trace = Child(Of frmFixedTraceNoProtocol)(main)
-                     Assert.True(PumpUntil(Function() TableText(trace.tloData).Contains("0x125")), TableText(trace.tloData))
-                     Assert.Contains("TX 0x125 2 0x01 0x0A ", TableText(trace.tloData))
+                     Assert.True(PumpUntil(Function() TableText(trace.tloData).Contains("TX 0x125 2 0x01 0x0A ")), TableText(trace.tloData))
                      main.StartToolStripMenuItem.PerformClick()
                  End Sub)
     End Sub
