@@ -16,16 +16,18 @@ Public Module Harness
         Dim failure As ExceptionDispatchInfo = Nothing
         Dim t As New Thread(
             Sub()
-                Directory.SetCurrentDirectory(workDir)
-                ' frmMain's Shared tables start as in a new process: its type initializer runs again.
-                GetType(frmMain).TypeInitializer.Invoke(Nothing, Nothing)
-                frmMain.CANOpenTPDOx_FromOnce = Nothing
-                frmMain.CANOpenTPDOx_FromPeriods = Nothing
-                frmMain.CANOpenRPDOx_FromOnce = Nothing
-                frmMain.CANOpenRPDOx_FromPeriods = Nothing
-                frmMain.CANOpenSYNC = Nothing
-                Dim main As frmMain = CAN_Analyzer.My.MyProject.Forms.frmMain
+                ' The test host swallows an exception that ends this thread, so all of it is caught and rethrown.
+                Dim main As frmMain = Nothing
                 Try
+                    Directory.SetCurrentDirectory(workDir)
+                    ' frmMain's Shared tables start as in a new process: its type initializer runs again.
+                    GetType(frmMain).TypeInitializer.Invoke(Nothing, Nothing)
+                    frmMain.CANOpenTPDOx_FromOnce = Nothing
+                    frmMain.CANOpenTPDOx_FromPeriods = Nothing
+                    frmMain.CANOpenRPDOx_FromOnce = Nothing
+                    frmMain.CANOpenRPDOx_FromPeriods = Nothing
+                    frmMain.CANOpenSYNC = Nothing
+                    main = CAN_Analyzer.My.MyProject.Forms.frmMain
                     main.Show()
                     Application.DoEvents()
                     body(main)
