@@ -110,6 +110,8 @@ Public Class JobTests
                      SendOnce(main, "123", "11")
                      Dim trace = Child(Of frmFixedTraceNoProtocol)(main)
                      Assert.True(PumpUntil(Function() RowText(trace.tloData, 0).Contains("TX 0x123 1 0x11 ")))
+                     ' Stop lets the update under way end, so every row is built before a toggle.
+                     main.StartToolStripMenuItem.PerformClick()
 
                      main.CANIdInDECIMALToolStripMenuItem.PerformClick()
                      main.CANDataInDECIMALToolStripMenuItem.PerformClick()
@@ -119,7 +121,6 @@ Public Class JobTests
                      Assert.Equal("291", Cell(trace.tloData, 1, 0).Text)
                      Assert.Equal("17", Cell(trace.tloData, 3, 0).Text)
                      Assert.Equal("CAN id in HEX", main.CANIdInDECIMALToolStripMenuItem.Text)
-                     main.StartToolStripMenuItem.PerformClick()
                  End Sub)
     End Sub
 
