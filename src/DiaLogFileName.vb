@@ -45,6 +45,7 @@ Public Class DiaLogFileName
 				stream.SetLength(0)
 				stream.Close()
 			Catch ex As Exception
+				MsgBox("The log file could not be cleared: " & ex.Message)
 			End Try
 		End If
 	End Sub

@@ -76,7 +76,7 @@ Partial Public Class frmMain
             End Try
 
             If Extended = &H40000000 Then
-                If Capture_CANID > &H1FFFFFFF Then
+                If Capture_CANID > &H1FFFFFFF OrElse Capture_CANID < 0 Then
                     MessageBox.Show("Cappure extended CAN ID in hex must be 0x to 1FFFFFFFx")
                     Capture_CANID = -1
                     Exit Sub
@@ -90,7 +90,7 @@ Partial Public Class frmMain
                 CaptureCANID_Input = (Capture_Mask And &H1FFFFFFF).ToString("X")
                 MaskCANID_Input = InputBox("Please input Hex CAN BUS ID Mask for CAN BUS ID you want to capture (bit value 0 means don't care):", "Capture CAN ID Mask", CaptureCANID_Input)
             Else
-                If Capture_CANID > &H7FF Then
+                If Capture_CANID > &H7FF OrElse Capture_CANID < 0 Then
                     MessageBox.Show("Cappure standard CAN ID in hex must be 0 to 7FF")
                     Capture_CANID = -1
                     Exit Sub
@@ -117,13 +117,13 @@ Partial Public Class frmMain
                 Exit Sub
             End Try
             If Extended = &H40000000 Then
-                If i > &H1FFFFFFF Then
+                If i > &H1FFFFFFF OrElse i < 0 Then
                     MessageBox.Show("Cappure extended CAN ID Mask in hex must be 0 to 1FFFFFFF")
                     Capture_CANID = -1
                     Exit Sub
                 End If
             Else
-                If i > &H7FF Then
+                If i > &H7FF OrElse i < 0 Then
                     MessageBox.Show("Cappure standard CAN ID Mask in hex must be 0 to 7FF")
                     Capture_CANID = -1
                     Exit Sub
@@ -170,6 +170,22 @@ Partial Public Class frmMain
         Dim captureCANID As Integer
         Dim captureMask As Integer
     End Structure
+
+    ''' <summary>
+    ''' Lets a config file's formatter build only the records below and VariableConfigDate, so a
+    ''' file that names any other type is refused instead of read.
+    ''' </summary>
+    Private Class ConfigFileBinder
+        Inherits System.Runtime.Serialization.SerializationBinder
+
+        Public Overrides Function BindToType(assemblyName As String, typeName As String) As Type
+            For Each t As Type In {GetType(VariableConfigDate), GetType(TransmitOnceJ1939), GetType(TransmitOnceCANOpen), GetType(TransmitOnceNoProtocol), GetType(TransmitPriodJ1939), GetType(TransmitPriodCANOpen), GetType(TransmitPriodNoProtocol)}
+                If t.FullName = typeName Then Return t
+                If t.MakeArrayType().FullName = typeName Then Return t.MakeArrayType()
+            Next
+            Throw New System.Runtime.Serialization.SerializationException("A config file can't hold " & typeName)
+        End Function
+    End Class
 #End Region
 
 #Region "Transmit Once"

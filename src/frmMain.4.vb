@@ -37,9 +37,111 @@ Partial Public Class frmMain
         Dim objtemp As Object
         Dim defaultConfigFile As System.IO.FileStream
         Try
-            defaultConfigFile = New System.IO.FileStream("default.cfg", System.IO.FileMode.Open, System.IO.FileAccess.ReadWrite)
+            defaultConfigFile = New System.IO.FileStream("default.cfg", System.IO.FileMode.Open, System.IO.FileAccess.Read)
+            Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
+            formatter.Binder = New ConfigFileBinder()
+            '反序列化vcd
+            vcd = CType(formatter.Deserialize(defaultConfigFile), VariableConfigDate)
+            ID_DisplayInDecimal = vcd.ID_DisplayInDecimal
+            Protocol = vcd.Protocol
+            Select Case Protocol
+                Case Protocols.NoProtocol
+                    NoProtocolToolStripMenuItem.Checked = True
+                    J1939ToolStripMenuItem.Checked = False
+                    CANOpenToolStripMenuItem.Checked = False
+                    ToolStripStatusProtocol.Text = "CAN BUS    "
+                    If ID_DisplayInDecimal = False Then
+                        CANIdInDECIMALToolStripMenuItem.Text = "CAN id in DECIMAL"
+                    Else
+                        CANIdInDECIMALToolStripMenuItem.Text = "CAN id in HEX"
+                    End If
+                Case Protocols.J1939
+                    NoProtocolToolStripMenuItem.Checked = False
+                    J1939ToolStripMenuItem.Checked = True
+                    CANOpenToolStripMenuItem.Checked = False
+                    ToolStripStatusProtocol.Text = "J1939"
+                    If ID_DisplayInDecimal = False Then
+                        CANIdInDECIMALToolStripMenuItem.Text = "PGN/PS/PF/SA in DECIMAL"
+                    Else
+                        CANIdInDECIMALToolStripMenuItem.Text = "PGN/PS/PF/SA in HEX"
+                    End If
+                Case Protocols.CANOpen
+                    NoProtocolToolStripMenuItem.Checked = False
+                    J1939ToolStripMenuItem.Checked = False
+                    CANOpenToolStripMenuItem.Checked = True
+                    ToolStripStatusProtocol.Text = "CANOpen"
+                    If ID_DisplayInDecimal = False Then
+                        CANIdInDECIMALToolStripMenuItem.Text = "COB-ID/Node ID in DECIMAL"
+                    Else
+                        CANIdInDECIMALToolStripMenuItem.Text = "COB-ID/Node ID in HEX"
+                    End If
+            End Select
+            Data_DisplayInDecimal = vcd.Data_DisplayInDecimal
+            If Data_DisplayInDecimal = True Then
+                CANDataInDECIMALToolStripMenuItem.Text = "CAN Data in HEX"
+            Else
+                CANDataInDECIMALToolStripMenuItem.Text = "CAN Data in DECIMAL"
+            End If
+            TerminationON = vcd.TerminationON
+            If TerminationON Then
+                ToolStripStatusTerminator.Text = "Terminator Resistor ON"
+            Else
+                ToolStripStatusTerminator.Text = "Terminator Resistor OFF"
+            End If
+            CANBaudRate = vcd.CANBaudRate
+            ToolStripStatusBaudRate.Text = "   CAN Baud Rate:" & CANBaudRate & " bps  "
+            ComPortNumber = vcd.ComPortNumber
+            ToolStripStatusCOM_name.Text = ComPortNumber
+            LogFile = vcd.LogFile
+            EnableLogFile = vcd.EnableLogFile
+
+            Capture_CANID = vcd.captureCANID
+            If Capture_CANID = -1 Then
+                CaptureCANIDToolStripMenuItem.Checked = False
+                Capture_CANID_old = -1
+            Else
+                CaptureCANIDToolStripMenuItem.Checked = True
+                Capture_CANID_old = Capture_CANID
+            End If
+            Capture_Mask = vcd.captureMask
+
+            'Transmit窗口
+            '非协议周期发送Transmit窗口
+            objtemp = formatter.Deserialize(defaultConfigFile)
+            If objtemp.GetType() Is GetType(TransmitPriodNoProtocol()) Then
+                TransmitPriodNoProtocol_closedWin_Value = CType(objtemp, TransmitPriodNoProtocol())
+            End If
+            '非协议单次发送Transmit窗口
+            objtemp = formatter.Deserialize(defaultConfigFile)
+            If objtemp.GetType() Is GetType(TransmitOnceNoProtocol()) Then
+                TransmitOnceNoProtocol_closedWin_Value = CType(objtemp, TransmitOnceNoProtocol())
+            End If
+            '周期发送 J1939 transmitwin 
+            objtemp = formatter.Deserialize(defaultConfigFile)
+            If objtemp.GetType() Is GetType(TransmitPriodJ1939()) Then
+                TransmitPriodJ1939_closedWin_Value = CType(objtemp, TransmitPriodJ1939())
+            End If
+            '单次发送J1939 transmit win
+            objtemp = formatter.Deserialize(defaultConfigFile)
+            If objtemp.GetType() Is GetType(TransmitOnceJ1939()) Then
+                TransmitOnceJ1939_closedWin_Value = CType(objtemp, TransmitOnceJ1939())
+            End If
+            '周期发送 Transmit窗口
+            objtemp = formatter.Deserialize(defaultConfigFile)
+            If objtemp.GetType() Is GetType(TransmitPriodCANOpen()) Then
+                TransmitPriodCANOpen_closedWin_Value = CType(objtemp, TransmitPriodCANOpen())
+            End If
+            '单次发送Transmit窗口
+            objtemp = formatter.Deserialize(defaultConfigFile)
+            If objtemp.GetType() Is GetType(TransmitOnceCANOpen()) Then
+                TransmitOnceCANOpen_closedWin_Value = CType(objtemp, TransmitOnceCANOpen())
+            End If
+
+            '关闭配置文件
+            defaultConfigFile.Close()
         Catch ioe As Exception
-#Region "打开失败，即文件不存在，可以认为时第一次运行，直接给客户设置默认值"
+            If defaultConfigFile IsNot Nothing Then defaultConfigFile.Close()
+#Region "打开或读取失败，即文件不存在或已损坏，可以认为时第一次运行，直接给客户设置默认值"
             For i As Int32 = 0 To 7 '遍历所有定时发送的CANID
 #Region "非协议 Transmit"
                 '程序自动定义发送的CAN ID 时，将cbid设置为-1，这样就不会有冲突，这里设置为-1
@@ -234,107 +336,6 @@ Partial Public Class frmMain
 #End Region
             GoTo SetupControls
         End Try
-
-        Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
-        '反序列化vcd
-        vcd = CType(formatter.Deserialize(defaultConfigFile), VariableConfigDate)
-        ID_DisplayInDecimal = vcd.ID_DisplayInDecimal
-        Protocol = vcd.Protocol
-        Select Case Protocol
-            Case Protocols.NoProtocol
-                NoProtocolToolStripMenuItem.Checked = True
-                J1939ToolStripMenuItem.Checked = False
-                CANOpenToolStripMenuItem.Checked = False
-                ToolStripStatusProtocol.Text = "CAN BUS    "
-                If ID_DisplayInDecimal = False Then
-                    CANIdInDECIMALToolStripMenuItem.Text = "CAN id in DECIMAL"
-                Else
-                    CANIdInDECIMALToolStripMenuItem.Text = "CAN id in HEX"
-                End If
-            Case Protocols.J1939
-                NoProtocolToolStripMenuItem.Checked = False
-                J1939ToolStripMenuItem.Checked = True
-                CANOpenToolStripMenuItem.Checked = False
-                ToolStripStatusProtocol.Text = "J1939"
-                If ID_DisplayInDecimal = False Then
-                    CANIdInDECIMALToolStripMenuItem.Text = "PGN/PS/PF/SA in DECIMAL"
-                Else
-                    CANIdInDECIMALToolStripMenuItem.Text = "PGN/PS/PF/SA in HEX"
-                End If
-            Case Protocols.CANOpen
-                NoProtocolToolStripMenuItem.Checked = False
-                J1939ToolStripMenuItem.Checked = False
-                CANOpenToolStripMenuItem.Checked = True
-                ToolStripStatusProtocol.Text = "CANOpen"
-                If ID_DisplayInDecimal = False Then
-                    CANIdInDECIMALToolStripMenuItem.Text = "COB-ID/Node ID in DECIMAL"
-                Else
-                    CANIdInDECIMALToolStripMenuItem.Text = "COB-ID/Node ID in HEX"
-                End If
-        End Select
-        Data_DisplayInDecimal = vcd.Data_DisplayInDecimal
-        If Data_DisplayInDecimal = True Then
-            CANDataInDECIMALToolStripMenuItem.Text = "CAN Data in HEX"
-        Else
-            CANDataInDECIMALToolStripMenuItem.Text = "CAN Data in DECIMAL"
-        End If
-        TerminationON = vcd.TerminationON
-        If TerminationON Then
-            ToolStripStatusTerminator.Text = "Terminator Resistor ON"
-        Else
-            ToolStripStatusTerminator.Text = "Terminator Resistor OFF"
-        End If
-        CANBaudRate = vcd.CANBaudRate
-        ToolStripStatusBaudRate.Text = "   CAN Baud Rate:" & CANBaudRate & " bps  "
-        ComPortNumber = vcd.ComPortNumber
-        ToolStripStatusCOM_name.Text = ComPortNumber
-        LogFile = vcd.LogFile
-        EnableLogFile = vcd.EnableLogFile
-
-        Capture_CANID = vcd.captureCANID
-        If Capture_CANID = -1 Then
-            CaptureCANIDToolStripMenuItem.Checked = False
-            Capture_CANID_old = -1
-        Else
-            CaptureCANIDToolStripMenuItem.Checked = True
-            Capture_CANID_old = Capture_CANID
-        End If
-        Capture_Mask = vcd.captureMask
-
-        'Transmit窗口
-        '非协议周期发送Transmit窗口
-        objtemp = formatter.Deserialize(defaultConfigFile)
-        If objtemp.GetType() Is GetType(TransmitPriodNoProtocol()) Then
-            TransmitPriodNoProtocol_closedWin_Value = CType(objtemp, TransmitPriodNoProtocol())
-        End If
-        '非协议单次发送Transmit窗口
-        objtemp = formatter.Deserialize(defaultConfigFile)
-        If objtemp.GetType() Is GetType(TransmitOnceNoProtocol()) Then
-            TransmitOnceNoProtocol_closedWin_Value = CType(objtemp, TransmitOnceNoProtocol())
-        End If
-        '周期发送 J1939 transmitwin 
-        objtemp = formatter.Deserialize(defaultConfigFile)
-        If objtemp.GetType() Is GetType(TransmitPriodJ1939()) Then
-            TransmitPriodJ1939_closedWin_Value = CType(objtemp, TransmitPriodJ1939())
-        End If
-        '单次发送J1939 transmit win
-        objtemp = formatter.Deserialize(defaultConfigFile)
-        If objtemp.GetType() Is GetType(TransmitOnceJ1939()) Then
-            TransmitOnceJ1939_closedWin_Value = CType(objtemp, TransmitOnceJ1939())
-        End If
-        '周期发送 Transmit窗口
-        objtemp = formatter.Deserialize(defaultConfigFile)
-        If objtemp.GetType() Is GetType(TransmitPriodCANOpen()) Then
-            TransmitPriodCANOpen_closedWin_Value = CType(objtemp, TransmitPriodCANOpen())
-        End If
-        '单次发送Transmit窗口
-        objtemp = formatter.Deserialize(defaultConfigFile)
-        If objtemp.GetType() Is GetType(TransmitOnceCANOpen()) Then
-            TransmitOnceCANOpen_closedWin_Value = CType(objtemp, TransmitOnceCANOpen())
-        End If
-
-        '关闭配置文件
-        defaultConfigFile.Close()
 SetupControls:
         '将部分repair中涉及的菜单禁用
         OpenTransmitFileToolStripMenuItem.Enabled = (Not CANEnabled)
@@ -529,7 +530,7 @@ SetupControls:
                 Exit Sub
             End Try
             tmp = 1000 * tmp
-            temp = CUInt(Fix(tmp + 0.5))
+            If tmp >= 0 AndAlso tmp < UInt32.MaxValue Then temp = CUInt(Fix(tmp + 0.5))
         ElseIf BaudRate_Str.Chars(BaudRate_Str.Length - 1) = "M"c Or BaudRate_Str.Chars(BaudRate_Str.Length - 1) = "m"c Then
             '带有M字符
             BaudRate_Str = BaudRate_Str.Substring(0, BaudRate_Str.Length - 1)
@@ -541,7 +542,7 @@ SetupControls:
                 Exit Sub
             End Try
             tmp = 1000000 * tmp
-            temp = CUInt(Fix(tmp + 0.5))
+            If tmp >= 0 AndAlso tmp < UInt32.MaxValue Then temp = CUInt(Fix(tmp + 0.5))
         Else
             '不带K或者M
             Try

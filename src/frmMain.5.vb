@@ -23,132 +23,138 @@ Partial Public Class frmMain
             Dim TransmitValue As Object
 
             TransmitReadBin = New BinaryFormatter()
+            TransmitReadBin.Binder = New ConfigFileBinder()
             TransmitReadSt = FileToDisplay.OpenFile()
+            Try
 
-            'open the setting date 
-            Dim setconfig As VariableConfigDate
-            setconfig = TransmitReadBin.Deserialize(TransmitReadSt)
+                'open the setting date 
+                Dim setconfig As VariableConfigDate
+                setconfig = TransmitReadBin.Deserialize(TransmitReadSt)
 
-            ID_DisplayInDecimal = setconfig.ID_DisplayInDecimal
-            Protocol = setconfig.Protocol
-            Select Case Protocol
-                Case 0
-                    NoProtocolToolStripMenuItem.Checked = True
-                    J1939ToolStripMenuItem.Checked = False
-                    CANOpenToolStripMenuItem.Checked = False
-                    ToolStripStatusProtocol.Text = "CAN BUS    "
+                ID_DisplayInDecimal = setconfig.ID_DisplayInDecimal
+                Protocol = setconfig.Protocol
+                Select Case Protocol
+                    Case 0
+                        NoProtocolToolStripMenuItem.Checked = True
+                        J1939ToolStripMenuItem.Checked = False
+                        CANOpenToolStripMenuItem.Checked = False
+                        ToolStripStatusProtocol.Text = "CAN BUS    "
 
-                    If ID_DisplayInDecimal = False Then
-                        CANIdInDECIMALToolStripMenuItem.Text = "CAN id in DECIMAL"
-                    Else
-                        CANIdInDECIMALToolStripMenuItem.Text = "CAN id in HEX"
-                    End If
+                        If ID_DisplayInDecimal = False Then
+                            CANIdInDECIMALToolStripMenuItem.Text = "CAN id in DECIMAL"
+                        Else
+                            CANIdInDECIMALToolStripMenuItem.Text = "CAN id in HEX"
+                        End If
 
-                Case 1
-                    NoProtocolToolStripMenuItem.Checked = False
-                    J1939ToolStripMenuItem.Checked = True
-                    CANOpenToolStripMenuItem.Checked = False
-                    ToolStripStatusProtocol.Text = "J1939"
+                    Case 1
+                        NoProtocolToolStripMenuItem.Checked = False
+                        J1939ToolStripMenuItem.Checked = True
+                        CANOpenToolStripMenuItem.Checked = False
+                        ToolStripStatusProtocol.Text = "J1939"
 
-                    If ID_DisplayInDecimal = False Then
-                        CANIdInDECIMALToolStripMenuItem.Text = "PGN/PS/PF/SA in DECIMAL"
-                    Else
-                        CANIdInDECIMALToolStripMenuItem.Text = "PGN/PS/PF/SA in HEX"
-                    End If
+                        If ID_DisplayInDecimal = False Then
+                            CANIdInDECIMALToolStripMenuItem.Text = "PGN/PS/PF/SA in DECIMAL"
+                        Else
+                            CANIdInDECIMALToolStripMenuItem.Text = "PGN/PS/PF/SA in HEX"
+                        End If
 
-                Case 2
-                    NoProtocolToolStripMenuItem.Checked = False
-                    J1939ToolStripMenuItem.Checked = False
-                    CANOpenToolStripMenuItem.Checked = True
-                    ToolStripStatusProtocol.Text = "CANOpen"
+                    Case 2
+                        NoProtocolToolStripMenuItem.Checked = False
+                        J1939ToolStripMenuItem.Checked = False
+                        CANOpenToolStripMenuItem.Checked = True
+                        ToolStripStatusProtocol.Text = "CANOpen"
 
-                    If ID_DisplayInDecimal = False Then
-                        CANIdInDECIMALToolStripMenuItem.Text = "COB-ID/Node ID in DECIMAL"
-                    Else
-                        CANIdInDECIMALToolStripMenuItem.Text = "COB-ID/Node ID in HEX"
-                    End If
+                        If ID_DisplayInDecimal = False Then
+                            CANIdInDECIMALToolStripMenuItem.Text = "COB-ID/Node ID in DECIMAL"
+                        Else
+                            CANIdInDECIMALToolStripMenuItem.Text = "COB-ID/Node ID in HEX"
+                        End If
 
-            End Select
+                End Select
 
-            Data_DisplayInDecimal = setconfig.Data_DisplayInDecimal
-            If Data_DisplayInDecimal = True Then
-                CANDataInDECIMALToolStripMenuItem.Text = "CAN Data in HEX"
-            Else
-                CANDataInDECIMALToolStripMenuItem.Text = "CAN Data in DECIMAL"
-            End If
+                Data_DisplayInDecimal = setconfig.Data_DisplayInDecimal
+                If Data_DisplayInDecimal = True Then
+                    CANDataInDECIMALToolStripMenuItem.Text = "CAN Data in HEX"
+                Else
+                    CANDataInDECIMALToolStripMenuItem.Text = "CAN Data in DECIMAL"
+                End If
 
-            TerminationON = setconfig.TerminationON
-            BusTerminationToolStripMenuItem.Checked = TerminationON
-            If TerminationON = True Then
-                ToolStripStatusTerminator.Text = "Terminator Resistor ON"
-            Else
-                ToolStripStatusTerminator.Text = "Terminator Resistor OFF"
-            End If
+                TerminationON = setconfig.TerminationON
+                BusTerminationToolStripMenuItem.Checked = TerminationON
+                If TerminationON = True Then
+                    ToolStripStatusTerminator.Text = "Terminator Resistor ON"
+                Else
+                    ToolStripStatusTerminator.Text = "Terminator Resistor OFF"
+                End If
 
-            CANBaudRate = setconfig.CANBaudRate
-            ToolStripStatusBaudRate.Text = "   CAN Baud Rate:" & CANBaudRate & " bps  "
+                CANBaudRate = setconfig.CANBaudRate
+                ToolStripStatusBaudRate.Text = "   CAN Baud Rate:" & CANBaudRate & " bps  "
 
-            ComPortNumber = setconfig.ComPortNumber
-            ToolStripStatusCOM_name.Text = ComPortNumber
+                ComPortNumber = setconfig.ComPortNumber
+                ToolStripStatusCOM_name.Text = ComPortNumber
 
-            LogFile = setconfig.LogFile
-            EnableLogFile = setconfig.EnableLogFile
+                LogFile = setconfig.LogFile
+                EnableLogFile = setconfig.EnableLogFile
 
-            Capture_CANID = setconfig.captureCANID
-            If Capture_CANID = -1 Then
-                CaptureCANIDToolStripMenuItem.Checked = False
-            Else
-                CaptureCANIDToolStripMenuItem.Checked = True
-                Capture_CANID_old = Capture_CANID
-            End If
-
-
-            Capture_Mask = setconfig.captureMask
-
-            TransmitValue = TransmitReadBin.Deserialize(TransmitReadSt)
-            If TransmitValue.GetType() Is GetType(TransmitPriodNoProtocol()) Then
-
-                TransmitPriodNoProtocol_closedWin_Value = TransmitValue
-
-            End If
-
-            TransmitValue = TransmitReadBin.Deserialize(TransmitReadSt)
-            If TransmitValue.GetType() Is GetType(TransmitOnceNoProtocol()) Then
-
-                TransmitOnceNoProtocol_closedWin_Value = TransmitValue
-
-            End If
-
-            TransmitValue = TransmitReadBin.Deserialize(TransmitReadSt)
-            If TransmitValue.GetType() Is GetType(TransmitPriodJ1939()) Then
-
-                TransmitPriodJ1939_closedWin_Value = TransmitValue
-
-            End If
-
-            TransmitValue = TransmitReadBin.Deserialize(TransmitReadSt)
-            If TransmitValue.GetType() Is GetType(TransmitOnceJ1939()) Then
-
-                TransmitOnceJ1939_closedWin_Value = TransmitValue
-
-            End If
-
-            TransmitValue = TransmitReadBin.Deserialize(TransmitReadSt)
-            If TransmitValue.GetType() Is GetType(TransmitPriodCANOpen()) Then
-
-                TransmitPriodCANOpen_closedWin_Value = TransmitValue
-
-            End If
-
-            TransmitValue = TransmitReadBin.Deserialize(TransmitReadSt)
-            If TransmitValue.GetType() Is GetType(TransmitOnceCANOpen()) Then
-
-                TransmitOnceCANOpen_closedWin_Value = TransmitValue
-
-            End If
+                Capture_CANID = setconfig.captureCANID
+                If Capture_CANID = -1 Then
+                    CaptureCANIDToolStripMenuItem.Checked = False
+                Else
+                    CaptureCANIDToolStripMenuItem.Checked = True
+                    Capture_CANID_old = Capture_CANID
+                End If
 
 
-            TransmitReadSt.Close()
+                Capture_Mask = setconfig.captureMask
+
+                TransmitValue = TransmitReadBin.Deserialize(TransmitReadSt)
+                If TransmitValue.GetType() Is GetType(TransmitPriodNoProtocol()) Then
+
+                    TransmitPriodNoProtocol_closedWin_Value = TransmitValue
+
+                End If
+
+                TransmitValue = TransmitReadBin.Deserialize(TransmitReadSt)
+                If TransmitValue.GetType() Is GetType(TransmitOnceNoProtocol()) Then
+
+                    TransmitOnceNoProtocol_closedWin_Value = TransmitValue
+
+                End If
+
+                TransmitValue = TransmitReadBin.Deserialize(TransmitReadSt)
+                If TransmitValue.GetType() Is GetType(TransmitPriodJ1939()) Then
+
+                    TransmitPriodJ1939_closedWin_Value = TransmitValue
+
+                End If
+
+                TransmitValue = TransmitReadBin.Deserialize(TransmitReadSt)
+                If TransmitValue.GetType() Is GetType(TransmitOnceJ1939()) Then
+
+                    TransmitOnceJ1939_closedWin_Value = TransmitValue
+
+                End If
+
+                TransmitValue = TransmitReadBin.Deserialize(TransmitReadSt)
+                If TransmitValue.GetType() Is GetType(TransmitPriodCANOpen()) Then
+
+                    TransmitPriodCANOpen_closedWin_Value = TransmitValue
+
+                End If
+
+                TransmitValue = TransmitReadBin.Deserialize(TransmitReadSt)
+                If TransmitValue.GetType() Is GetType(TransmitOnceCANOpen()) Then
+
+                    TransmitOnceCANOpen_closedWin_Value = TransmitValue
+
+                End If
+
+
+            Catch ex As Exception
+                MsgBox("This file can't be read as an Analyzer Config file: " & ex.Message, MsgBoxStyle.Critical, "Transmit File Open Error")
+            Finally
+                TransmitReadSt.Close()
+            End Try
 
         End If
     End Sub
@@ -166,6 +172,7 @@ Partial Public Class frmMain
             Dim TransmitSaveBin As BinaryFormatter
             Dim TransmitSaveSt As FileStream
             TransmitSaveBin = New BinaryFormatter()
+            SaveMenuFolder = SaveTransmitFile.FileName
             TransmitSaveSt = SaveTransmitFile.OpenFile()
             TransmitSaveSt.SetLength(0)
 

@@ -21,6 +21,22 @@ Public Class StartStopTests
     End Sub
 
     <Fact>
+    Public Sub DamagedSettingsFileStillStartsAndIsWrittenAnewAtClose()
+        Dim dir As String = NewDir()
+        Dim cfg As String = Path.Combine(dir, "default.cfg")
+        WithMain(Sub(main) main.J1939ToolStripMenuItem.PerformClick(), dir)
+        Dim saved As Byte() = File.ReadAllBytes(cfg)
+        File.WriteAllBytes(cfg, saved.Take(saved.Length \ 2).ToArray())
+        WithMain(Sub(main)
+                     Assert.True(main.J1939ToolStripMenuItem.Checked)
+                     Assert.True(main.OpenTransmitFileToolStripMenuItem.Enabled)
+                     AnswerInput("500k")
+                     main.CANBaudRateToolStripMenuItem.PerformClick()
+                 End Sub, dir)
+        WithMain(Sub(main) Assert.Equal("   CAN Baud Rate:500000 bps  ", main.ToolStripStatusBaudRate.Text), dir)
+    End Sub
+
+    <Fact>
     Public Sub TransmitOnceReachesFixedTraceAndLogThenStopRestoresMenus()
         Dim dir As String = NewDir()
         WithMain(Sub(main)

@@ -150,6 +150,26 @@ Public Class TraceSlipTests
     End Sub
 
     <Fact>
+    Public Sub ConfigFileSaveWritesTheFileLastSavedAs()
+        WithMain(Sub(main)
+                     Dim first As String = Path.Combine(Directory.GetCurrentDirectory(), "first.cfg")
+                     Dim second As String = Path.Combine(Directory.GetCurrentDirectory(), "second.cfg")
+                     AnswerFile(first)
+                     main.SaveTransmitFileAsToolStripMenuItem.PerformClick()
+                     AnswerFile(first)
+                     main.OpenTransmitFileToolStripMenuItem.PerformClick()
+                     AnswerFile(second)
+                     main.SaveTransmitFileAsToolStripMenuItem.PerformClick()
+                     main.BusTerminationToolStripMenuItem.PerformClick()
+                     main.SaveTransmitFileToolStripMenuItem.PerformClick()
+                     main.BusTerminationToolStripMenuItem.PerformClick()
+                     AnswerFile(second)
+                     main.OpenTransmitFileToolStripMenuItem.PerformClick()
+                     Assert.True(main.BusTerminationToolStripMenuItem.Checked)
+                 End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ConfigFileSavedWhileATransmitWindowIsOpenKeepsItsTypedRows()
         WithMain(Sub(main)
                      Dim file As String = Path.Combine(Directory.GetCurrentDirectory(), "rows.cfg")
