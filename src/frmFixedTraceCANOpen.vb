@@ -458,10 +458,14 @@ Public Class frmFixedTraceCANOpen
             frmMain.getSignal4RollingWin = 0
         End If
         ' The table is emptied on the UI thread. index_old and myNextIndex go back to 0 so the
-        ' next update rebuilds rows from row 0. Controls.Clear only removes the labels from the
-        ' panel.
+        ' next update rebuilds rows from row 0. The labels taken out of the panel are disposed, so
+        ' their window handles are freed.
         tloData.SuspendLayout()
+        Dim removedLabels() As Control = tloData.Controls.Cast(Of Control)().ToArray()
         tloData.Controls.Clear()
+        For Each removedLabel As Control In removedLabels
+            removedLabel.Dispose()
+        Next
         tloData.Size = New System.Drawing.Size(852, 0)
         tloData.RowCount = 0
         tloData.ResumeLayout()

@@ -644,7 +644,12 @@ Public Class frmFixedTraceJ1939
             frmMain.getSignal4RollingWin = 0
         End If
         tloData.SuspendLayout()
+        ' The labels taken out of the table are disposed, so their window handles are freed.
+        Dim removedLabels() As Control = tloData.Controls.Cast(Of Control)().ToArray()
         tloData.Controls.Clear()
+        For Each removedLabel As Control In removedLabels
+            removedLabel.Dispose()
+        Next
         tloData.Size = New Size(852, 0)
         tloData.RowCount = 0
         tloData.ResumeLayout()

@@ -581,7 +581,12 @@ Public Class frmFixedTraceNoProtocol
         End If
 
         Me.tloData.SuspendLayout()
+        ' The labels taken out of the table are disposed, so their window handles are freed.
+        Dim removedLabels() As Control = Me.tloData.Controls.Cast(Of Control)().ToArray()
         Me.tloData.Controls.Clear()
+        For Each removedLabel As Control In removedLabels
+            removedLabel.Dispose()
+        Next
         Me.tloData.Size = New System.Drawing.Size(852, 0)
         Me.tloData.RowCount = 0
         Me.tloData.ResumeLayout()

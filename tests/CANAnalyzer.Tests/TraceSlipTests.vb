@@ -127,6 +127,50 @@ Public Class TraceSlipTests
                  End Sub)
     End Sub
 
+    <Fact>
+    Public Sub ClearTraceDisposesTheLabelsItTakesOut()
+        WithMain(Sub(main)
+                     ' Waits for the first row, stops, clears, and tells whether that row's label was disposed.
+                     Dim cleared = Function(table As TableLayoutPanel, clear As ToolStripMenuItem) As Boolean
+                                       Assert.True(PumpUntil(Function() Cell(table, 0, 0) IsNot Nothing))
+                                       main.StartToolStripMenuItem.PerformClick()
+                                       Dim label As Control = Cell(table, 0, 0)
+                                       clear.PerformClick()
+                                       Return label.IsDisposed
+                                   End Function
+                     main.FixedTraceToolStripMenuItem.PerformClick()
+                     main.TransmitOnceToolStripMenuItem.PerformClick()
+                     main.StartToolStripMenuItem.PerformClick()
+                     Dim once = Child(Of frmTransmitOnceNoProtocol)(main)
+                     Cell(once.tloData, 0, 0).Text = "123"
+                     CType(Cell(once.tloData, 1, 0), ComboBox).SelectedIndex = 0
+                     CType(Cell(once.tloData, 11, 0), Button).PerformClick()
+                     Dim plain = Child(Of frmFixedTraceNoProtocol)(main)
+                     Assert.True(cleared(plain.tloData, plain.ClearTraceToolStripMenuItem))
+
+                     main.J1939ToolStripMenuItem.PerformClick()
+                     main.FixedTraceToolStripMenuItem.PerformClick()
+                     main.TransmitOnceToolStripMenuItem.PerformClick()
+                     main.StartToolStripMenuItem.PerformClick()
+                     Dim onceJ1939 = Child(Of frmTransmitOnceJ1939)(main)
+                     For Each cellText In {(0, "FEF1"), (2, "0"), (3, "0"), (4, "FE"), (5, "F1"), (6, "00"), (8, "11")}
+                         Cell(onceJ1939.tloData, cellText.Item1, 0).Text = cellText.Item2
+                     Next
+                     CType(Cell(onceJ1939.tloData, 7, 0), ComboBox).SelectedIndex = 0
+                     CType(Cell(onceJ1939.tloData, 16, 0), Button).PerformClick()
+                     Dim j1939 = Child(Of frmFixedTraceJ1939)(main)
+                     Assert.True(cleared(j1939.tloData, j1939.ClearTraceToolStripMenuItem))
+
+                     main.CANOpenToolStripMenuItem.PerformClick()
+                     main.FixedTraceToolStripMenuItem.PerformClick()
+                     main.TransmitOnceToolStripMenuItem.PerformClick()
+                     main.StartToolStripMenuItem.PerformClick()
+                     CType(Cell(Child(Of frmTransmitOnceCANOpen)(main).tloData, 14, 0), Button).PerformClick()
+                     Dim canopen = Child(Of frmFixedTraceCANOpen)(main)
+                     Assert.True(cleared(canopen.tloData, canopen.ClearTraceToolStripMenuItem))
+                 End Sub)
+    End Sub
+
     ''' <summary>Types a file name into the next file dialog and accepts it.</summary>
     Private Shared Sub AnswerFile(ByVal name As String)
         OnDialog(Sub(f)
