@@ -500,7 +500,7 @@ Public Class frmFixedTraceCANOpen
     Public Sub updateDataDisplay(ByVal FrameQty As UInt16, ByVal index As Int32(), ByVal IDUseHex As Boolean, ByVal DataUseHex As Boolean)
         Dim j, k, l As Integer
         Dim i As UInt16
-        Dim NewColData As Single
+        Dim NewColData As Double
         Dim RowStyleTemp As RowStyle
         Dim FirstYellowIndex As Integer
         Dim TableLayoutPanelQty As Integer
@@ -1242,7 +1242,7 @@ Public Class frmFixedTraceCANOpen
         'This function is Geared to Rolling View but shared here to reduce coding.
         Dim i, j As UInt16
         Dim k, l As Integer
-        Dim NewColData As Single
+        Dim NewColData As Double
         Dim RowStyleTemp As RowStyle
         Dim temp As String
         Dim TableLayoutPanelQty As Integer

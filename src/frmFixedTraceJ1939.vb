@@ -406,7 +406,7 @@ Public Class frmFixedTraceJ1939
                                 Case 17, 18 'Time Stamp, Time Span
                                     ' Each tick is 0.000125 s. For example, 8000 ticks display as
                                     ' 1.0000 s, and F4 shows resolution down to 0.0001 s.
-                                    Dim temp As Single = frmMain.MyFixedTraceDataJ1939(m, k) * 0.000125
+                                    Dim temp As Double = frmMain.MyFixedTraceDataJ1939(m, k) * 0.000125
                                     FixedDataLabelArray(m, k).Text = temp.ToString("F4")
                                 Case 19 ' Count Rec
                                     FixedDataLabelArray(m, k).Text = Convert.ToString(frmMain.MyFixedTraceDataJ1939(m, k))
@@ -487,7 +487,7 @@ Public Class frmFixedTraceJ1939
                                 End If
                             End If
                         Case 17, 18 'Timestamp, Time Span
-                            Dim temp As Single = frmMain.MyFixedTraceDataJ1939(j, index(i)) * 0.000125
+                            Dim temp As Double = frmMain.MyFixedTraceDataJ1939(j, index(i)) * 0.000125
                             setLabelText_ThreadSafe(FixedDataLabelArray(j, index(i)), temp.ToString("F4"))
                         Case 19 ' Count Rec.
                             setLabelText_ThreadSafe(FixedDataLabelArray(j, index(i)), Convert.ToString(frmMain.MyFixedTraceDataJ1939(j, index(i))))
@@ -784,7 +784,7 @@ Update:
                                 End If
                             End If
                         Case 17, 18  'Time Stamp, Time Span
-                            Dim tempTime As Single = frmMain.MyRollingTraceDataJ1939(j, i) * 0.000125
+                            Dim tempTime As Double = frmMain.MyRollingTraceDataJ1939(j, i) * 0.000125
                             FixedDataLabelArray(j, myNextIndex).Text = tempTime.ToString("F4")
                     End Select
                     ' Rolling labels size to their text, while fixed labels keep the column width.
@@ -870,7 +870,7 @@ Update:
                                 End If
                             End If
                         Case 17, 18 'Time Stamp, Time Span
-                            Dim tempTime As Single = frmMain.MyRollingTraceDataJ1939(j, i) * 0.000125
+                            Dim tempTime As Double = frmMain.MyRollingTraceDataJ1939(j, i) * 0.000125
                             setLabelText_ThreadSafe(FixedDataLabelArray(j, i + NewStartLine), tempTime.ToString("F4"))
                     End Select
                 Next

@@ -441,7 +441,7 @@ Public Class frmFixedTraceNoProtocol
                                 Case 12, 13
                                     ' One raw tick is 0.125 ms. Example: 8000 ticks give 1.0000
                                     ' sec, printed with four decimals.
-                                    Dim timestamp As Single = frmMain.MyFixedTraceDataNoProtocol(m, k) * 0.000125
+                                    Dim timestamp As Double = frmMain.MyFixedTraceDataNoProtocol(m, k) * 0.000125
                                     FixedDataLabelArray(m, k).Text = timestamp.ToString("F4")
                                 Case 14
                                     FixedDataLabelArray(m, k).Text = Convert.ToString(frmMain.MyFixedTraceDataNoProtocol(m, k))
@@ -517,7 +517,7 @@ Public Class frmFixedTraceNoProtocol
                                 setLabelText_ThreadSafe(FixedDataLabelArray(i, index(j)), "Yes")
                             End If
                         Case 12, 13
-                            Dim timestamp As Single = frmMain.MyFixedTraceDataNoProtocol(i, index(j)) * 0.000125
+                            Dim timestamp As Double = frmMain.MyFixedTraceDataNoProtocol(i, index(j)) * 0.000125
                             setLabelText_ThreadSafe(FixedDataLabelArray(i, index(j)), timestamp.ToString("F4"))
                         Case 14
                             setLabelText_ThreadSafe(FixedDataLabelArray(i, index(j)), Convert.ToString(frmMain.MyFixedTraceDataNoProtocol(i, index(j))))
@@ -721,7 +721,7 @@ Public Class frmFixedTraceNoProtocol
                                     FixedDataLabelArray(i, myNextIndex).Text = "Yes"
                                 End If
                             Case 12, 13
-                                Dim timestamp As Single = frmMain.MyRollingTraceDataNoProtocol(i, j) * 0.000125
+                                Dim timestamp As Double = frmMain.MyRollingTraceDataNoProtocol(i, j) * 0.000125
                                 FixedDataLabelArray(i, myNextIndex).Text = timestamp.ToString("F4")
 
                         End Select
@@ -795,7 +795,7 @@ Public Class frmFixedTraceNoProtocol
                                     setLabelText_ThreadSafe(FixedDataLabelArray(i, j + NewStartLine), "Yes")
                                 End If
                             Case 12, 13
-                                Dim timestamp As Single = frmMain.MyRollingTraceDataNoProtocol(i, j) * 0.000125
+                                Dim timestamp As Double = frmMain.MyRollingTraceDataNoProtocol(i, j) * 0.000125
                                 setLabelText_ThreadSafe(FixedDataLabelArray(i, j + NewStartLine), timestamp.ToString("F4"))
 
                         End Select
