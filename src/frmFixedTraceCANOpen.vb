@@ -107,7 +107,8 @@ Public Class frmFixedTraceCANOpen
         End If
     End Sub
     ''' <summary>
-    ''' Only RowStyles(0) is returned. If Invoke throws, the function returns Nothing.
+    ''' Only RowStyles(0) is returned. If Invoke throws, it is read directly, so the caller still
+    ''' gets a row style to copy.
     ''' </summary>
     Private Function tablelayoutPannelGetRowStyle_ThreadSafe(ByVal TableLayoutPannel As TableLayoutPanel) As RowStyle
         If (TableLayoutPannel.InvokeRequired) Then
@@ -115,6 +116,7 @@ Public Class frmFixedTraceCANOpen
             Try
                 tablelayoutPannelGetRowStyle_ThreadSafe = Me.Invoke(d, New Object() {TableLayoutPannel})
             Catch ex As Exception
+                tablelayoutPannelGetRowStyle_ThreadSafe = TableLayoutPannel.RowStyles(0)
             End Try
         Else
             Return TableLayoutPannel.RowStyles(0)
@@ -520,8 +522,7 @@ Public Class frmFixedTraceCANOpen
         ' lay itself out again after every label. The early Returns above come before the suspend,
         ' so they never leave it suspended.
         tablelayoutPannelSuspendLayout_ThreadSafe(tloData)
-        ' The row style is read once and used as the template for every row added in this call. If
-        ' the Invoke fails, this returns Nothing.
+        ' The row style is read once and used as the template for every row added in this call.
         RowStyleTemp = tablelayoutPannelGetRowStyle_ThreadSafe(tloData)
         FirstYellowIndex = -1
         ' Each entry of index is a row number in frmMain.MyFixedTraceDataCANOpen, and that row

@@ -112,7 +112,7 @@ Public Class frmFixedTraceJ1939
         End If
     End Sub
     ''' <summary>
-    ''' If Invoke throws, the function falls through and returns Nothing.
+    ''' If Invoke throws, the row style is read directly, so the caller still gets one to copy.
     ''' </summary>
     Private Function tablelayoutPannelGetRowStyle_ThreadSafe(ByVal TableLayoutPannel As TableLayoutPanel) As RowStyle
         If TableLayoutPannel.InvokeRequired Then
@@ -121,6 +121,7 @@ Public Class frmFixedTraceJ1939
                 Return Me.Invoke(d, New Object() {TableLayoutPannel})
             Catch ex As Exception
                 'Ignore the exceiption thrown, when app exiting
+                Return TableLayoutPannel.RowStyles(0)
             End Try
         Else
             Return TableLayoutPannel.RowStyles(0)

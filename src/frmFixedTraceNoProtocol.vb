@@ -121,12 +121,12 @@ Public Class frmFixedTraceNoProtocol
         If (TableLayoutPannel.InvokeRequired = True) Then
             Dim d As New tablelayoutPanelGetRowStyle(AddressOf tablelayoutPannelGetRowStyle_ThreadSafe)
             Try
-                ' If Invoke throws, the exception is ignored and the function ends without a
-                ' Return, so it yields Nothing.
+                ' If Invoke throws, the row style is read here instead, so the caller still gets
+                ' one to copy.
                 Return Me.Invoke(d, New Object() {TableLayoutPannel}) 'need to use "Me.Invoke" intead of "Invoke", because invoke only be called inside the same thread.
                 'But here I need to call inside UI thread, and UI thread is another thread, not this one
             Catch ex As Exception
-
+                Return TableLayoutPannel.RowStyles(0)
             End Try
         Else
             Return TableLayoutPannel.RowStyles(0)
