@@ -1199,8 +1199,8 @@ END_OF_CONVERTION_OF_CS_B:
                 Next
             End If
         End If
-        ' Data boxes are converted one by one, hidden ones too, and empty ones are passed over. Any
-        ' failure ends that row.
+        ' Data boxes are converted one by one, hidden ones too, and empty ones are passed over. A box
+        ' that fails keeps its text, and the boxes after it are still converted.
         If DataUseHex <> DataUseHexParameter Then
             If DataUseHexParameter Then '  hex
                 For index As Integer = 0 To 9
@@ -1212,18 +1212,19 @@ END_OF_CONVERTION_OF_CS_B:
                             If val > 255 Then
                                 txtData1(index).BackColor = Color.Yellow
                                 result = True
-                                GoTo END_OF_CONVERT_ROW
+                                GoTo END_OF_CONVERT_D1
                             End If
                         Catch ex As Exception
                             txtData1(index).BackColor = Color.Yellow
                             result = True
-                            GoTo END_OF_CONVERT_ROW
+                            GoTo END_OF_CONVERT_D1
                         End Try
                         txtData1(index).BackColor = SystemColors.Window
                         ' The text is written only after a successful parse, so a failed box keeps
                         ' its old-base text.
                         txtData1(index).Text = "0x" + val.ToString("X2")
                     End If
+END_OF_CONVERT_D1:
                     ms = Trim(txtData2(index).Text)
                     If ms.Length Then
                         Try
@@ -1231,16 +1232,17 @@ END_OF_CONVERTION_OF_CS_B:
                             If val > 255 Then
                                 txtData2(index).BackColor = Color.Yellow
                                 result = True
-                                GoTo END_OF_CONVERT_ROW
+                                GoTo END_OF_CONVERT_D2
                             End If
                         Catch ex As Exception
                             txtData2(index).BackColor = Color.Yellow
                             result = True
-                            GoTo END_OF_CONVERT_ROW
+                            GoTo END_OF_CONVERT_D2
                         End Try
                         txtData2(index).BackColor = SystemColors.Window
                         txtData2(index).Text = "0x" + val.ToString("X2")
                     End If
+END_OF_CONVERT_D2:
                     ms = Trim(txtData3(index).Text)
                     If ms.Length Then
                         Try
@@ -1248,16 +1250,17 @@ END_OF_CONVERTION_OF_CS_B:
                             If val > 255 Then
                                 txtData3(index).BackColor = Color.Yellow
                                 result = True
-                                GoTo END_OF_CONVERT_ROW
+                                GoTo END_OF_CONVERT_D3
                             End If
                         Catch ex As Exception
                             txtData3(index).BackColor = Color.Yellow
                             result = True
-                            GoTo END_OF_CONVERT_ROW
+                            GoTo END_OF_CONVERT_D3
                         End Try
                         txtData3(index).BackColor = SystemColors.Window
                         txtData3(index).Text = "0x" + val.ToString("X2")
                     End If
+END_OF_CONVERT_D3:
                     ms = Trim(txtData4(index).Text)
                     If ms.Length Then
                         Try
@@ -1265,16 +1268,17 @@ END_OF_CONVERTION_OF_CS_B:
                             If val > 255 Then
                                 txtData4(index).BackColor = Color.Yellow
                                 result = True
-                                GoTo END_OF_CONVERT_ROW
+                                GoTo END_OF_CONVERT_D4
                             End If
                         Catch ex As Exception
                             txtData4(index).BackColor = Color.Yellow
                             result = True
-                            GoTo END_OF_CONVERT_ROW
+                            GoTo END_OF_CONVERT_D4
                         End Try
                         txtData4(index).BackColor = SystemColors.Window
                         txtData4(index).Text = "0x" + val.ToString("X2")
                     End If
+END_OF_CONVERT_D4:
                     ms = Trim(txtData5(index).Text)
                     If ms.Length Then
                         Try
@@ -1282,16 +1286,17 @@ END_OF_CONVERTION_OF_CS_B:
                             If val > 255 Then
                                 txtData5(index).BackColor = Color.Yellow
                                 result = True
-                                GoTo END_OF_CONVERT_ROW
+                                GoTo END_OF_CONVERT_D5
                             End If
                         Catch ex As Exception
                             txtData5(index).BackColor = Color.Yellow
                             result = True
-                            GoTo END_OF_CONVERT_ROW
+                            GoTo END_OF_CONVERT_D5
                         End Try
                         txtData5(index).BackColor = SystemColors.Window
                         txtData5(index).Text = "0x" + val.ToString("X2")
                     End If
+END_OF_CONVERT_D5:
                     ms = Trim(txtData6(index).Text)
                     If ms.Length Then
                         Try
@@ -1299,16 +1304,17 @@ END_OF_CONVERTION_OF_CS_B:
                             If val > 255 Then
                                 txtData6(index).BackColor = Color.Yellow
                                 result = True
-                                GoTo END_OF_CONVERT_ROW
+                                GoTo END_OF_CONVERT_D6
                             End If
                         Catch ex As Exception
                             txtData6(index).BackColor = Color.Yellow
                             result = True
-                            GoTo END_OF_CONVERT_ROW
+                            GoTo END_OF_CONVERT_D6
                         End Try
                         txtData6(index).BackColor = SystemColors.Window
                         txtData6(index).Text = "0x" + val.ToString("X2")
                     End If
+END_OF_CONVERT_D6:
                     ms = Trim(txtData7(index).Text)
                     If ms.Length Then
                         Try
@@ -1316,16 +1322,17 @@ END_OF_CONVERTION_OF_CS_B:
                             If val > 255 Then
                                 txtData7(index).BackColor = Color.Yellow
                                 result = True
-                                GoTo END_OF_CONVERT_ROW
+                                GoTo END_OF_CONVERT_D7
                             End If
                         Catch ex As Exception
                             txtData7(index).BackColor = Color.Yellow
                             result = True
-                            GoTo END_OF_CONVERT_ROW
+                            GoTo END_OF_CONVERT_D7
                         End Try
                         txtData7(index).BackColor = SystemColors.Window
                         txtData7(index).Text = "0x" + val.ToString("X2")
                     End If
+END_OF_CONVERT_D7:
                     ms = Trim(txtData8(index).Text)
                     If ms.Length Then
                         Try
@@ -1356,16 +1363,17 @@ END_OF_CONVERT_ROW:
                             If val > 255 Then
                                 txtData1(index).BackColor = Color.Yellow
                                 result = True
-                                GoTo END_OF_CONVERT_ROW_B
+                                GoTo END_OF_CONVERT_D1_B
                             End If
                         Catch ex As Exception
                             txtData1(index).BackColor = Color.Yellow
                             result = True
-                            GoTo END_OF_CONVERT_ROW_B
+                            GoTo END_OF_CONVERT_D1_B
                         End Try
                         txtData1(index).BackColor = SystemColors.Window
                         txtData1(index).Text = Convert.ToString(val)
                     End If
+END_OF_CONVERT_D1_B:
                     ms = Trim(txtData2(index).Text)
                     If ms.Length Then
                         Try
@@ -1373,16 +1381,17 @@ END_OF_CONVERT_ROW:
                             If val > 255 Then
                                 txtData2(index).BackColor = Color.Yellow
                                 result = True
-                                GoTo END_OF_CONVERT_ROW_B
+                                GoTo END_OF_CONVERT_D2_B
                             End If
                         Catch ex As Exception
                             txtData2(index).BackColor = Color.Yellow
                             result = True
-                            GoTo END_OF_CONVERT_ROW_B
+                            GoTo END_OF_CONVERT_D2_B
                         End Try
                         txtData2(index).BackColor = SystemColors.Window
                         txtData2(index).Text = Convert.ToString(val)
                     End If
+END_OF_CONVERT_D2_B:
                     ms = Trim(txtData3(index).Text)
                     If ms.Length Then
                         Try
@@ -1390,16 +1399,17 @@ END_OF_CONVERT_ROW:
                             If val > 255 Then
                                 txtData3(index).BackColor = Color.Yellow
                                 result = True
-                                GoTo END_OF_CONVERT_ROW_B
+                                GoTo END_OF_CONVERT_D3_B
                             End If
                         Catch ex As Exception
                             txtData3(index).BackColor = Color.Yellow
                             result = True
-                            GoTo END_OF_CONVERT_ROW_B
+                            GoTo END_OF_CONVERT_D3_B
                         End Try
                         txtData3(index).BackColor = SystemColors.Window
                         txtData3(index).Text = Convert.ToString(val)
                     End If
+END_OF_CONVERT_D3_B:
                     ms = Trim(txtData4(index).Text)
                     If ms.Length Then
                         Try
@@ -1407,16 +1417,17 @@ END_OF_CONVERT_ROW:
                             If val > 255 Then
                                 txtData4(index).BackColor = Color.Yellow
                                 result = True
-                                GoTo END_OF_CONVERT_ROW_B
+                                GoTo END_OF_CONVERT_D4_B
                             End If
                         Catch ex As Exception
                             txtData4(index).BackColor = Color.Yellow
                             result = True
-                            GoTo END_OF_CONVERT_ROW_B
+                            GoTo END_OF_CONVERT_D4_B
                         End Try
                         txtData4(index).BackColor = SystemColors.Window
                         txtData4(index).Text = Convert.ToString(val)
                     End If
+END_OF_CONVERT_D4_B:
                     ms = Trim(txtData5(index).Text)
                     If ms.Length Then
                         Try
@@ -1424,16 +1435,17 @@ END_OF_CONVERT_ROW:
                             If val > 255 Then
                                 txtData5(index).BackColor = Color.Yellow
                                 result = True
-                                GoTo END_OF_CONVERT_ROW_B
+                                GoTo END_OF_CONVERT_D5_B
                             End If
                         Catch ex As Exception
                             txtData5(index).BackColor = Color.Yellow
                             result = True
-                            GoTo END_OF_CONVERT_ROW_B
+                            GoTo END_OF_CONVERT_D5_B
                         End Try
                         txtData5(index).BackColor = SystemColors.Window
                         txtData5(index).Text = Convert.ToString(val)
                     End If
+END_OF_CONVERT_D5_B:
                     ms = Trim(txtData6(index).Text)
                     If ms.Length Then
                         Try
@@ -1441,16 +1453,17 @@ END_OF_CONVERT_ROW:
                             If val > 255 Then
                                 txtData6(index).BackColor = Color.Yellow
                                 result = True
-                                GoTo END_OF_CONVERT_ROW_B
+                                GoTo END_OF_CONVERT_D6_B
                             End If
                         Catch ex As Exception
                             txtData6(index).BackColor = Color.Yellow
                             result = True
-                            GoTo END_OF_CONVERT_ROW_B
+                            GoTo END_OF_CONVERT_D6_B
                         End Try
                         txtData6(index).BackColor = SystemColors.Window
                         txtData6(index).Text = Convert.ToString(val)
                     End If
+END_OF_CONVERT_D6_B:
                     ms = Trim(txtData7(index).Text)
                     If ms.Length Then
                         Try
@@ -1458,16 +1471,17 @@ END_OF_CONVERT_ROW:
                             If val > 255 Then
                                 txtData7(index).BackColor = Color.Yellow
                                 result = True
-                                GoTo END_OF_CONVERT_ROW_B
+                                GoTo END_OF_CONVERT_D7_B
                             End If
                         Catch ex As Exception
                             txtData7(index).BackColor = Color.Yellow
                             result = True
-                            GoTo END_OF_CONVERT_ROW_B
+                            GoTo END_OF_CONVERT_D7_B
                         End Try
                         txtData7(index).BackColor = SystemColors.Window
                         txtData7(index).Text = Convert.ToString(val)
                     End If
+END_OF_CONVERT_D7_B:
                     ms = Trim(txtData8(index).Text)
                     If ms.Length Then
                         Try

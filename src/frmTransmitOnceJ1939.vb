@@ -1356,8 +1356,8 @@ Public Class frmTransmitOnceJ1939
         If DataUseHex <> DataUseHexParameter Then
             If DataUseHexParameter Then
                 For i = 0 To 9
-                    ' Hidden and empty boxes are converted or passed over too. Continue For moves
-                    ' on to the next row, so a bad byte leaves the later bytes unconverted.
+                    ' Hidden and empty boxes are converted or passed over too. A bad byte keeps its
+                    ' text, and the later bytes are still converted.
                     tempString = Trim(txtData1(i).Text)
                     If tempString.Length <> 0 Then
                         Try
@@ -1367,16 +1367,17 @@ Public Class frmTransmitOnceJ1939
                             If tempUInt > 255 Then
                                 txtData1(i).BackColor = Color.Yellow
                                 invalidData = True
-                                Continue For
+                                GoTo EndOfD1
                             End If
                         Catch ex As Exception
                             txtData1(i).BackColor = Color.Yellow
                             invalidData = True
-                            Continue For
+                            GoTo EndOfD1
                         End Try
                         txtData1(i).BackColor = SystemColors.Window
                         txtData1(i).Text = "0x" + tempUInt.ToString("X2")
                     End If
+EndOfD1:
 
                     tempString = Trim(txtData2(i).Text)
                     If tempString.Length <> 0 Then
@@ -1385,16 +1386,17 @@ Public Class frmTransmitOnceJ1939
                             If tempUInt > 255 Then
                                 txtData2(i).BackColor = Color.Yellow
                                 invalidData = True
-                                Continue For
+                                GoTo EndOfD2
                             End If
                         Catch ex As Exception
                             txtData2(i).BackColor = Color.Yellow
                             invalidData = True
-                            Continue For
+                            GoTo EndOfD2
                         End Try
                         txtData2(i).BackColor = SystemColors.Window
                         txtData2(i).Text = "0x" + tempUInt.ToString("X2")
                     End If
+EndOfD2:
 
                     tempString = Trim(txtData3(i).Text)
                     If tempString.Length <> 0 Then
@@ -1403,16 +1405,17 @@ Public Class frmTransmitOnceJ1939
                             If tempUInt > 255 Then
                                 txtData3(i).BackColor = Color.Yellow
                                 invalidData = True
-                                Continue For
+                                GoTo EndOfD3
                             End If
                         Catch ex As Exception
                             txtData3(i).BackColor = Color.Yellow
                             invalidData = True
-                            Continue For
+                            GoTo EndOfD3
                         End Try
                         txtData3(i).BackColor = SystemColors.Window
                         txtData3(i).Text = "0x" + tempUInt.ToString("X2")
                     End If
+EndOfD3:
 
                     tempString = Trim(txtData4(i).Text)
                     If tempString.Length <> 0 Then
@@ -1421,16 +1424,17 @@ Public Class frmTransmitOnceJ1939
                             If tempUInt > 255 Then
                                 txtData4(i).BackColor = Color.Yellow
                                 invalidData = True
-                                Continue For
+                                GoTo EndOfD4
                             End If
                         Catch ex As Exception
                             txtData4(i).BackColor = Color.Yellow
                             invalidData = True
-                            Continue For
+                            GoTo EndOfD4
                         End Try
                         txtData4(i).BackColor = SystemColors.Window
                         txtData4(i).Text = "0x" + tempUInt.ToString("X2")
                     End If
+EndOfD4:
 
                     tempString = Trim(txtData5(i).Text)
                     If tempString.Length <> 0 Then
@@ -1439,16 +1443,17 @@ Public Class frmTransmitOnceJ1939
                             If tempUInt > 255 Then
                                 txtData5(i).BackColor = Color.Yellow
                                 invalidData = True
-                                Continue For
+                                GoTo EndOfD5
                             End If
                         Catch ex As Exception
                             txtData5(i).BackColor = Color.Yellow
                             invalidData = True
-                            Continue For
+                            GoTo EndOfD5
                         End Try
                         txtData5(i).BackColor = SystemColors.Window
                         txtData5(i).Text = "0x" + tempUInt.ToString("X2")
                     End If
+EndOfD5:
 
                     tempString = Trim(txtData6(i).Text)
                     If tempString.Length <> 0 Then
@@ -1457,16 +1462,17 @@ Public Class frmTransmitOnceJ1939
                             If tempUInt > 255 Then
                                 txtData6(i).BackColor = Color.Yellow
                                 invalidData = True
-                                Continue For
+                                GoTo EndOfD6
                             End If
                         Catch ex As Exception
                             txtData6(i).BackColor = Color.Yellow
                             invalidData = True
-                            Continue For
+                            GoTo EndOfD6
                         End Try
                         txtData6(i).BackColor = SystemColors.Window
                         txtData6(i).Text = "0x" + tempUInt.ToString("X2")
                     End If
+EndOfD6:
 
                     tempString = Trim(txtData7(i).Text)
                     If tempString.Length <> 0 Then
@@ -1475,16 +1481,17 @@ Public Class frmTransmitOnceJ1939
                             If tempUInt > 255 Then
                                 txtData7(i).BackColor = Color.Yellow
                                 invalidData = True
-                                Continue For
+                                GoTo EndOfD7
                             End If
                         Catch ex As Exception
                             txtData7(i).BackColor = Color.Yellow
                             invalidData = True
-                            Continue For
+                            GoTo EndOfD7
                         End Try
                         txtData7(i).BackColor = SystemColors.Window
                         txtData7(i).Text = "0x" + tempUInt.ToString("X2")
                     End If
+EndOfD7:
 
                     tempString = Trim(txtData8(i).Text)
                     If tempString.Length <> 0 Then
@@ -1516,16 +1523,17 @@ Public Class frmTransmitOnceJ1939
                             If tempUInt > 255 Then
                                 txtData1(i).BackColor = Color.Yellow
                                 invalidData = True
-                                Continue For
+                                GoTo EndOfD1B
                             End If
                         Catch ex As Exception
                             txtData1(i).BackColor = Color.Yellow
                             invalidData = True
-                            Continue For
+                            GoTo EndOfD1B
                         End Try
                         txtData1(i).BackColor = SystemColors.Window
                         txtData1(i).Text = Convert.ToString(tempUInt)
                     End If
+EndOfD1B:
 
                     tempString = Trim(txtData2(i).Text)
                     If tempString.Length <> 0 Then
@@ -1534,16 +1542,17 @@ Public Class frmTransmitOnceJ1939
                             If tempUInt > 255 Then
                                 txtData2(i).BackColor = Color.Yellow
                                 invalidData = True
-                                Continue For
+                                GoTo EndOfD2B
                             End If
                         Catch ex As Exception
                             txtData2(i).BackColor = Color.Yellow
                             invalidData = True
-                            Continue For
+                            GoTo EndOfD2B
                         End Try
                         txtData2(i).BackColor = SystemColors.Window
                         txtData2(i).Text = Convert.ToString(tempUInt)
                     End If
+EndOfD2B:
 
                     tempString = Trim(txtData3(i).Text)
                     If tempString.Length <> 0 Then
@@ -1552,16 +1561,17 @@ Public Class frmTransmitOnceJ1939
                             If tempUInt > 255 Then
                                 txtData3(i).BackColor = Color.Yellow
                                 invalidData = True
-                                Continue For
+                                GoTo EndOfD3B
                             End If
                         Catch ex As Exception
                             txtData3(i).BackColor = Color.Yellow
                             invalidData = True
-                            Continue For
+                            GoTo EndOfD3B
                         End Try
                         txtData3(i).BackColor = SystemColors.Window
                         txtData3(i).Text = Convert.ToString(tempUInt)
                     End If
+EndOfD3B:
 
                     tempString = Trim(txtData4(i).Text)
                     If tempString.Length <> 0 Then
@@ -1570,16 +1580,17 @@ Public Class frmTransmitOnceJ1939
                             If tempUInt > 255 Then
                                 txtData4(i).BackColor = Color.Yellow
                                 invalidData = True
-                                Continue For
+                                GoTo EndOfD4B
                             End If
                         Catch ex As Exception
                             txtData4(i).BackColor = Color.Yellow
                             invalidData = True
-                            Continue For
+                            GoTo EndOfD4B
                         End Try
                         txtData4(i).BackColor = SystemColors.Window
                         txtData4(i).Text = Convert.ToString(tempUInt)
                     End If
+EndOfD4B:
 
                     tempString = Trim(txtData5(i).Text)
                     If tempString.Length <> 0 Then
@@ -1588,16 +1599,17 @@ Public Class frmTransmitOnceJ1939
                             If tempUInt > 255 Then
                                 txtData5(i).BackColor = Color.Yellow
                                 invalidData = True
-                                Continue For
+                                GoTo EndOfD5B
                             End If
                         Catch ex As Exception
                             txtData5(i).BackColor = Color.Yellow
                             invalidData = True
-                            Continue For
+                            GoTo EndOfD5B
                         End Try
                         txtData5(i).BackColor = SystemColors.Window
                         txtData5(i).Text = Convert.ToString(tempUInt)
                     End If
+EndOfD5B:
 
                     tempString = Trim(txtData6(i).Text)
                     If tempString.Length <> 0 Then
@@ -1606,16 +1618,17 @@ Public Class frmTransmitOnceJ1939
                             If tempUInt > 255 Then
                                 txtData6(i).BackColor = Color.Yellow
                                 invalidData = True
-                                Continue For
+                                GoTo EndOfD6B
                             End If
                         Catch ex As Exception
                             txtData6(i).BackColor = Color.Yellow
                             invalidData = True
-                            Continue For
+                            GoTo EndOfD6B
                         End Try
                         txtData6(i).BackColor = SystemColors.Window
                         txtData6(i).Text = Convert.ToString(tempUInt)
                     End If
+EndOfD6B:
 
                     tempString = Trim(txtData7(i).Text)
                     If tempString.Length <> 0 Then
@@ -1624,16 +1637,17 @@ Public Class frmTransmitOnceJ1939
                             If tempUInt > 255 Then
                                 txtData7(i).BackColor = Color.Yellow
                                 invalidData = True
-                                Continue For
+                                GoTo EndOfD7B
                             End If
                         Catch ex As Exception
                             txtData7(i).BackColor = Color.Yellow
                             invalidData = True
-                            Continue For
+                            GoTo EndOfD7B
                         End Try
                         txtData7(i).BackColor = SystemColors.Window
                         txtData7(i).Text = Convert.ToString(tempUInt)
                     End If
+EndOfD7B:
 
                     tempString = Trim(txtData8(i).Text)
                     If tempString.Length <> 0 Then

@@ -1136,7 +1136,7 @@ goOnCheckData4:
                             If (MSGvar > 255) Then
                                 Me.txtData1(index).BackColor = Color.Yellow
                                 foundWrongFormat = True
-                                GoTo goOnCheckData5
+                                GoTo goOnCheckData5_D1
                             Else
                                 Me.txtData1(index).BackColor = SystemColors.Window
                                 txtData1(index).Text = "0x" + MSGvar.ToString("X2")
@@ -1144,11 +1144,12 @@ goOnCheckData4:
                         Catch ex As Exception
                             Me.txtData1(index).BackColor = Color.Yellow
                             foundWrongFormat = True
-                            GoTo goOnCheckData5
+                            GoTo goOnCheckData5_D1
                         End Try
                     End If
+goOnCheckData5_D1:
                     ' Hidden and empty boxes are converted or passed over too. A failing box
-                    ' stops the row, so bytes past it keep their old-base text.
+                    ' keeps its text, and the bytes past it are still converted.
                     MSGvar_S = Trim(txtData2(index).Text)
                     If (MSGvar_S.Length <> 0) Then
                         Try
@@ -1156,7 +1157,7 @@ goOnCheckData4:
                             If (MSGvar > 255) Then
                                 Me.txtData2(index).BackColor = Color.Yellow
                                 foundWrongFormat = True
-                                GoTo goOnCheckData5
+                                GoTo goOnCheckData5_D2
                             Else
                                 Me.txtData2(index).BackColor = SystemColors.Window
                                 txtData2(index).Text = "0x" + MSGvar.ToString("X2")
@@ -1164,9 +1165,10 @@ goOnCheckData4:
                         Catch ex As Exception
                             Me.txtData2(index).BackColor = Color.Yellow
                             foundWrongFormat = True
-                            GoTo goOnCheckData5
+                            GoTo goOnCheckData5_D2
                         End Try
                     End If
+goOnCheckData5_D2:
                     MSGvar_S = Trim(txtData3(index).Text)
                     If (MSGvar_S.Length <> 0) Then
                         Try
@@ -1174,7 +1176,7 @@ goOnCheckData4:
                             If (MSGvar > 255) Then
                                 Me.txtData3(index).BackColor = Color.Yellow
                                 foundWrongFormat = True
-                                GoTo goOnCheckData5
+                                GoTo goOnCheckData5_D3
                             Else
                                 Me.txtData3(index).BackColor = SystemColors.Window
                                 txtData3(index).Text = "0x" + MSGvar.ToString("X2")
@@ -1182,9 +1184,10 @@ goOnCheckData4:
                         Catch ex As Exception
                             Me.txtData3(index).BackColor = Color.Yellow
                             foundWrongFormat = True
-                            GoTo goOnCheckData5
+                            GoTo goOnCheckData5_D3
                         End Try
                     End If
+goOnCheckData5_D3:
                     MSGvar_S = Trim(txtData4(index).Text)
                     If (MSGvar_S.Length <> 0) Then
                         Try
@@ -1192,7 +1195,7 @@ goOnCheckData4:
                             If (MSGvar > 255) Then
                                 Me.txtData4(index).BackColor = Color.Yellow
                                 foundWrongFormat = True
-                                GoTo goOnCheckData5
+                                GoTo goOnCheckData5_D4
                             Else
                                 Me.txtData4(index).BackColor = SystemColors.Window
                                 txtData4(index).Text = "0x" + MSGvar.ToString("X2")
@@ -1200,9 +1203,10 @@ goOnCheckData4:
                         Catch ex As Exception
                             Me.txtData4(index).BackColor = Color.Yellow
                             foundWrongFormat = True
-                            GoTo goOnCheckData5
+                            GoTo goOnCheckData5_D4
                         End Try
                     End If
+goOnCheckData5_D4:
                     MSGvar_S = Trim(txtData5(index).Text)
                     If (MSGvar_S.Length <> 0) Then
                         Try
@@ -1210,7 +1214,7 @@ goOnCheckData4:
                             If (MSGvar > 255) Then
                                 Me.txtData5(index).BackColor = Color.Yellow
                                 foundWrongFormat = True
-                                GoTo goOnCheckData5
+                                GoTo goOnCheckData5_D5
                             Else
                                 Me.txtData5(index).BackColor = SystemColors.Window
                                 txtData5(index).Text = "0x" + MSGvar.ToString("X2")
@@ -1218,9 +1222,10 @@ goOnCheckData4:
                         Catch ex As Exception
                             Me.txtData5(index).BackColor = Color.Yellow
                             foundWrongFormat = True
-                            GoTo goOnCheckData5
+                            GoTo goOnCheckData5_D5
                         End Try
                     End If
+goOnCheckData5_D5:
                     MSGvar_S = Trim(txtData6(index).Text)
                     If (MSGvar_S.Length <> 0) Then
                         Try
@@ -1228,7 +1233,7 @@ goOnCheckData4:
                             If (MSGvar > 255) Then
                                 Me.txtData6(index).BackColor = Color.Yellow
                                 foundWrongFormat = True
-                                GoTo goOnCheckData5
+                                GoTo goOnCheckData5_D6
                             Else
                                 Me.txtData6(index).BackColor = SystemColors.Window
                                 txtData6(index).Text = "0x" + MSGvar.ToString("X2")
@@ -1236,9 +1241,10 @@ goOnCheckData4:
                         Catch ex As Exception
                             Me.txtData6(index).BackColor = Color.Yellow
                             foundWrongFormat = True
-                            GoTo goOnCheckData5
+                            GoTo goOnCheckData5_D6
                         End Try
                     End If
+goOnCheckData5_D6:
                     MSGvar_S = Trim(txtData7(index).Text)
                     If (MSGvar_S.Length <> 0) Then
                         Try
@@ -1246,7 +1252,7 @@ goOnCheckData4:
                             If (MSGvar > 255) Then
                                 Me.txtData7(index).BackColor = Color.Yellow
                                 foundWrongFormat = True
-                                GoTo goOnCheckData5
+                                GoTo goOnCheckData5_D7
                             Else
                                 Me.txtData7(index).BackColor = SystemColors.Window
                                 txtData7(index).Text = "0x" + MSGvar.ToString("X2")
@@ -1254,9 +1260,10 @@ goOnCheckData4:
                         Catch ex As Exception
                             Me.txtData7(index).BackColor = Color.Yellow
                             foundWrongFormat = True
-                            GoTo goOnCheckData5
+                            GoTo goOnCheckData5_D7
                         End Try
                     End If
+goOnCheckData5_D7:
                     MSGvar_S = Trim(txtData8(index).Text)
                     If (MSGvar_S.Length <> 0) Then
                         Try
@@ -1288,7 +1295,7 @@ goOnCheckData5:
                             If (MSGvar > 255) Then
                                 Me.txtData1(index).BackColor = Color.Yellow
                                 foundWrongFormat = True
-                                GoTo goOnCheckData6
+                                GoTo goOnCheckData6_D1
                             Else
                                 Me.txtData1(index).BackColor = SystemColors.Window
                                 txtData1(index).Text = Convert.ToString(MSGvar)
@@ -1296,9 +1303,10 @@ goOnCheckData5:
                         Catch ex As Exception
                             Me.txtData1(index).BackColor = Color.Yellow
                             foundWrongFormat = True
-                            GoTo goOnCheckData6
+                            GoTo goOnCheckData6_D1
                         End Try
                     End If
+goOnCheckData6_D1:
                     MSGvar_S = Trim(txtData2(index).Text)
                     If (MSGvar_S.Length <> 0) Then
                         Try
@@ -1306,7 +1314,7 @@ goOnCheckData5:
                             If (MSGvar > 255) Then
                                 Me.txtData2(index).BackColor = Color.Yellow
                                 foundWrongFormat = True
-                                GoTo goOnCheckData6
+                                GoTo goOnCheckData6_D2
                             Else
                                 Me.txtData2(index).BackColor = SystemColors.Window
                                 txtData2(index).Text = Convert.ToString(MSGvar)
@@ -1314,9 +1322,10 @@ goOnCheckData5:
                         Catch ex As Exception
                             Me.txtData2(index).BackColor = Color.Yellow
                             foundWrongFormat = True
-                            GoTo goOnCheckData6
+                            GoTo goOnCheckData6_D2
                         End Try
                     End If
+goOnCheckData6_D2:
                     MSGvar_S = Trim(txtData3(index).Text)
                     If (MSGvar_S.Length <> 0) Then
                         Try
@@ -1324,7 +1333,7 @@ goOnCheckData5:
                             If (MSGvar > 255) Then
                                 Me.txtData3(index).BackColor = Color.Yellow
                                 foundWrongFormat = True
-                                GoTo goOnCheckData6
+                                GoTo goOnCheckData6_D3
                             Else
                                 Me.txtData3(index).BackColor = SystemColors.Window
                                 txtData3(index).Text = Convert.ToString(MSGvar)
@@ -1332,9 +1341,10 @@ goOnCheckData5:
                         Catch ex As Exception
                             Me.txtData3(index).BackColor = Color.Yellow
                             foundWrongFormat = True
-                            GoTo goOnCheckData6
+                            GoTo goOnCheckData6_D3
                         End Try
                     End If
+goOnCheckData6_D3:
                     MSGvar_S = Trim(txtData4(index).Text)
                     If (MSGvar_S.Length <> 0) Then
                         Try
@@ -1342,7 +1352,7 @@ goOnCheckData5:
                             If (MSGvar > 255) Then
                                 Me.txtData4(index).BackColor = Color.Yellow
                                 foundWrongFormat = True
-                                GoTo goOnCheckData6
+                                GoTo goOnCheckData6_D4
                             Else
                                 Me.txtData4(index).BackColor = SystemColors.Window
                                 txtData4(index).Text = Convert.ToString(MSGvar)
@@ -1350,9 +1360,10 @@ goOnCheckData5:
                         Catch ex As Exception
                             Me.txtData4(index).BackColor = Color.Yellow
                             foundWrongFormat = True
-                            GoTo goOnCheckData6
+                            GoTo goOnCheckData6_D4
                         End Try
                     End If
+goOnCheckData6_D4:
                     MSGvar_S = Trim(txtData5(index).Text)
                     If (MSGvar_S.Length <> 0) Then
                         Try
@@ -1360,7 +1371,7 @@ goOnCheckData5:
                             If (MSGvar > 255) Then
                                 Me.txtData5(index).BackColor = Color.Yellow
                                 foundWrongFormat = True
-                                GoTo goOnCheckData6
+                                GoTo goOnCheckData6_D5
                             Else
                                 Me.txtData5(index).BackColor = SystemColors.Window
                                 txtData5(index).Text = Convert.ToString(MSGvar)
@@ -1368,9 +1379,10 @@ goOnCheckData5:
                         Catch ex As Exception
                             Me.txtData5(index).BackColor = Color.Yellow
                             foundWrongFormat = True
-                            GoTo goOnCheckData6
+                            GoTo goOnCheckData6_D5
                         End Try
                     End If
+goOnCheckData6_D5:
                     MSGvar_S = Trim(txtData6(index).Text)
                     If (MSGvar_S.Length <> 0) Then
                         Try
@@ -1378,7 +1390,7 @@ goOnCheckData5:
                             If (MSGvar > 255) Then
                                 Me.txtData6(index).BackColor = Color.Yellow
                                 foundWrongFormat = True
-                                GoTo goOnCheckData6
+                                GoTo goOnCheckData6_D6
                             Else
                                 Me.txtData6(index).BackColor = SystemColors.Window
                                 txtData6(index).Text = Convert.ToString(MSGvar)
@@ -1386,9 +1398,10 @@ goOnCheckData5:
                         Catch ex As Exception
                             Me.txtData6(index).BackColor = Color.Yellow
                             foundWrongFormat = True
-                            GoTo goOnCheckData6
+                            GoTo goOnCheckData6_D6
                         End Try
                     End If
+goOnCheckData6_D6:
                     MSGvar_S = Trim(txtData7(index).Text)
                     If (MSGvar_S.Length <> 0) Then
                         Try
@@ -1396,7 +1409,7 @@ goOnCheckData5:
                             If (MSGvar > 255) Then
                                 Me.txtData7(index).BackColor = Color.Yellow
                                 foundWrongFormat = True
-                                GoTo goOnCheckData6
+                                GoTo goOnCheckData6_D7
                             Else
                                 Me.txtData7(index).BackColor = SystemColors.Window
                                 txtData7(index).Text = Convert.ToString(MSGvar)
@@ -1404,9 +1417,10 @@ goOnCheckData5:
                         Catch ex As Exception
                             Me.txtData7(index).BackColor = Color.Yellow
                             foundWrongFormat = True
-                            GoTo goOnCheckData6
+                            GoTo goOnCheckData6_D7
                         End Try
                     End If
+goOnCheckData6_D7:
                     MSGvar_S = Trim(txtData8(index).Text)
                     If (MSGvar_S.Length <> 0) Then
                         Try

@@ -185,8 +185,8 @@ EndParameterDetection2:
 
                     s = Trim(txtData1(j).Text)
 
-                    ' An empty box is passed over too. A failed byte ends the row, and the bytes
-                    ' after it keep their current text.
+                    ' An empty box is passed over too. A failed byte keeps its text and turns
+                    ' yellow, and the bytes after it are still converted.
                     If s.Length <> 0 AndAlso txtData1(j).Visible AndAlso txtData1(j).Enabled Then
                         Try
                             ' The source is decimal, from 0 to 255 per byte. A box already showing
@@ -197,18 +197,19 @@ EndParameterDetection2:
                                 'Error Handling Code
                                 txtData1(j).BackColor = Color.Yellow
                                 err_found = True
-                                GoTo EndParameterDetection_Record
+                                GoTo EndOfD1_Record
                             End If
                         Catch excpt As Exception
                             'Error Handling Code
                             txtData1(j).BackColor = Color.Yellow
                             err_found = True
-                            GoTo EndParameterDetection_Record
+                            GoTo EndOfD1_Record
                         End Try
                         txtData1(j).BackColor = SystemColors.Window
                         ' X2 pads to two digits, so 10 becomes "0x0A" and 255 becomes "0xFF".
                         txtData1(j).Text = "0x" + val_Parameter.ToString("X2")
                     End If
+EndOfD1_Record:
 
 
                     'Data(1)
@@ -223,17 +224,18 @@ EndParameterDetection2:
                                 'Error Handling Code
                                 txtData2(j).BackColor = Color.Yellow
                                 err_found = True
-                                GoTo EndParameterDetection_Record
+                                GoTo EndOfD2_Record
                             End If
                         Catch excpt As Exception
                             'Error Handling Code
                             txtData2(j).BackColor = Color.Yellow
                             err_found = True
-                            GoTo EndParameterDetection_Record
+                            GoTo EndOfD2_Record
                         End Try
                         txtData2(j).BackColor = SystemColors.Window
                         txtData2(j).Text = "0x" + val_Parameter.ToString("X2")
                     End If
+EndOfD2_Record:
 
 
 
@@ -248,17 +250,18 @@ EndParameterDetection2:
                                 'Error Handling Code
                                 txtData3(j).BackColor = Color.Yellow
                                 err_found = True
-                                GoTo EndParameterDetection_Record
+                                GoTo EndOfD3_Record
                             End If
                         Catch excpt As Exception
                             'Error Handling Code
                             txtData3(j).BackColor = Color.Yellow
                             err_found = True
-                            GoTo EndParameterDetection_Record
+                            GoTo EndOfD3_Record
                         End Try
                         txtData3(j).BackColor = SystemColors.Window
                         txtData3(j).Text = "0x" + val_Parameter.ToString("X2")
                     End If
+EndOfD3_Record:
 
 
 
@@ -274,17 +277,18 @@ EndParameterDetection2:
                                 'Error Handling Code
                                 txtData4(j).BackColor = Color.Yellow
                                 err_found = True
-                                GoTo EndParameterDetection_Record
+                                GoTo EndOfD4_Record
                             End If
                         Catch excpt As Exception
                             'Error Handling Code
                             txtData4(j).BackColor = Color.Yellow
                             err_found = True
-                            GoTo EndParameterDetection_Record
+                            GoTo EndOfD4_Record
                         End Try
                         txtData4(j).BackColor = SystemColors.Window
                         txtData4(j).Text = "0x" + val_Parameter.ToString("X2")
                     End If
+EndOfD4_Record:
 
 
                     'Data(4)
@@ -298,17 +302,18 @@ EndParameterDetection2:
                                 'Error Handling Code
                                 txtData5(j).BackColor = Color.Yellow
                                 err_found = True
-                                GoTo EndParameterDetection_Record
+                                GoTo EndOfD5_Record
                             End If
                         Catch excpt As Exception
                             'Error Handling Code
                             txtData5(j).BackColor = Color.Yellow
                             err_found = True
-                            GoTo EndParameterDetection_Record
+                            GoTo EndOfD5_Record
                         End Try
                         txtData5(j).BackColor = SystemColors.Window
                         txtData5(j).Text = "0x" + val_Parameter.ToString("X2")
                     End If
+EndOfD5_Record:
 
 
                     'Data(5)
@@ -322,17 +327,18 @@ EndParameterDetection2:
                                 'Error Handling Code
                                 txtData6(j).BackColor = Color.Yellow
                                 err_found = True
-                                GoTo EndParameterDetection_Record
+                                GoTo EndOfD6_Record
                             End If
                         Catch excpt As Exception
                             'Error Handling Code
                             txtData6(j).BackColor = Color.Yellow
                             err_found = True
-                            GoTo EndParameterDetection_Record
+                            GoTo EndOfD6_Record
                         End Try
                         txtData6(j).BackColor = SystemColors.Window
                         txtData6(j).Text = "0x" + val_Parameter.ToString("X2")
                     End If
+EndOfD6_Record:
 
                     'Data(6)
                     s = Trim(txtData7(j).Text)
@@ -344,17 +350,18 @@ EndParameterDetection2:
                                 'Error Handling Code
                                 txtData7(j).BackColor = Color.Yellow
                                 err_found = True
-                                GoTo EndParameterDetection_Record
+                                GoTo EndOfD7_Record
                             End If
                         Catch excpt As Exception
                             'Error Handling Code
                             txtData7(j).BackColor = Color.Yellow
                             err_found = True
-                            GoTo EndParameterDetection_Record
+                            GoTo EndOfD7_Record
                         End Try
                         txtData7(j).BackColor = SystemColors.Window
                         txtData7(j).Text = "0x" + val_Parameter.ToString("X2")
                     End If
+EndOfD7_Record:
 
                     'Data(7)
                     s = Trim(txtData8(j).Text)
@@ -378,8 +385,7 @@ EndParameterDetection2:
                         txtData8(j).Text = "0x" + val_Parameter.ToString("X2")
                     End If
 
-' Every failure in the row jumps here, so the remaining bytes of this row are passed over and
-' the next row starts.
+' A failure in the last byte jumps here, and the next row starts.
 EndParameterDetection_Record:
                 Next
 
@@ -406,18 +412,19 @@ EndParameterDetection_Record:
                                 'Error Handling Code
                                 txtData1(j).BackColor = Color.Yellow
                                 err_found = True
-                                GoTo EndParameterDetection_Record2
+                                GoTo EndOfD1_Record2
                             End If
                         Catch excpt As Exception
                             'Error Handling Code
                             txtData1(j).BackColor = Color.Yellow
                             err_found = True
-                            GoTo EndParameterDetection_Record2
+                            GoTo EndOfD1_Record2
                         End Try
                         txtData1(j).BackColor = SystemColors.Window
                         ' Decimal output has no padding, so "0x0A" becomes "10".
                         txtData1(j).Text = Convert.ToString(val_Parameter)
                     End If
+EndOfD1_Record2:
 
 
                     'Data(1)
@@ -431,17 +438,18 @@ EndParameterDetection_Record:
                                 'Error Handling Code
                                 txtData2(j).BackColor = Color.Yellow
                                 err_found = True
-                                GoTo EndParameterDetection_Record2
+                                GoTo EndOfD2_Record2
                             End If
                         Catch excpt As Exception
                             'Error Handling Code
                             txtData2(j).BackColor = Color.Yellow
                             err_found = True
-                            GoTo EndParameterDetection_Record2
+                            GoTo EndOfD2_Record2
                         End Try
                         txtData2(j).BackColor = SystemColors.Window
                         txtData2(j).Text = Convert.ToString(val_Parameter)
                     End If
+EndOfD2_Record2:
 
 
                     'Data(2)
@@ -455,17 +463,18 @@ EndParameterDetection_Record:
                                 'Error Handling Code
                                 txtData3(j).BackColor = Color.Yellow
                                 err_found = True
-                                GoTo EndParameterDetection_Record2
+                                GoTo EndOfD3_Record2
                             End If
                         Catch excpt As Exception
                             'Error Handling Code
                             txtData3(j).BackColor = Color.Yellow
                             err_found = True
-                            GoTo EndParameterDetection_Record2
+                            GoTo EndOfD3_Record2
                         End Try
                         txtData3(j).BackColor = SystemColors.Window
                         txtData3(j).Text = Convert.ToString(val_Parameter)
                     End If
+EndOfD3_Record2:
 
 
                     'Data(3)
@@ -479,17 +488,18 @@ EndParameterDetection_Record:
                                 'Error Handling Code
                                 txtData4(j).BackColor = Color.Yellow
                                 err_found = True
-                                GoTo EndParameterDetection_Record2
+                                GoTo EndOfD4_Record2
                             End If
                         Catch excpt As Exception
                             'Error Handling Code
                             txtData4(j).BackColor = Color.Yellow
                             err_found = True
-                            GoTo EndParameterDetection_Record2
+                            GoTo EndOfD4_Record2
                         End Try
                         txtData4(j).BackColor = SystemColors.Window
                         txtData4(j).Text = Convert.ToString(val_Parameter)
                     End If
+EndOfD4_Record2:
 
 
                     'Data(4)
@@ -503,17 +513,18 @@ EndParameterDetection_Record:
                                 'Error Handling Code
                                 txtData5(j).BackColor = Color.Yellow
                                 err_found = True
-                                GoTo EndParameterDetection_Record2
+                                GoTo EndOfD5_Record2
                             End If
                         Catch excpt As Exception
                             'Error Handling Code
                             txtData5(j).BackColor = Color.Yellow
                             err_found = True
-                            GoTo EndParameterDetection_Record2
+                            GoTo EndOfD5_Record2
                         End Try
                         txtData5(j).BackColor = SystemColors.Window
                         txtData5(j).Text = Convert.ToString(val_Parameter)
                     End If
+EndOfD5_Record2:
 
 
                     'Data(5)
@@ -527,17 +538,18 @@ EndParameterDetection_Record:
                                 'Error Handling Code
                                 txtData6(j).BackColor = Color.Yellow
                                 err_found = True
-                                GoTo EndParameterDetection_Record2
+                                GoTo EndOfD6_Record2
                             End If
                         Catch excpt As Exception
                             'Error Handling Code
                             txtData6(j).BackColor = Color.Yellow
                             err_found = True
-                            GoTo EndParameterDetection_Record2
+                            GoTo EndOfD6_Record2
                         End Try
                         txtData6(j).BackColor = SystemColors.Window
                         txtData6(j).Text = Convert.ToString(val_Parameter)
                     End If
+EndOfD6_Record2:
 
                     'Data(6)
                     s = Trim(txtData7(j).Text)
@@ -550,17 +562,18 @@ EndParameterDetection_Record:
                                 'Error Handling Code
                                 txtData7(j).BackColor = Color.Yellow
                                 err_found = True
-                                GoTo EndParameterDetection_Record2
+                                GoTo EndOfD7_Record2
                             End If
                         Catch excpt As Exception
                             'Error Handling Code
                             txtData7(j).BackColor = Color.Yellow
                             err_found = True
-                            GoTo EndParameterDetection_Record2
+                            GoTo EndOfD7_Record2
                         End Try
                         txtData7(j).BackColor = SystemColors.Window
                         txtData7(j).Text = Convert.ToString(val_Parameter)
                     End If
+EndOfD7_Record2:
 
                     'Data(7)
                     s = Trim(txtData8(j).Text)
@@ -587,7 +600,7 @@ EndParameterDetection_Record:
 
 
 
-' This is the end-of-row target for the hex-to-decimal data pass.
+' This is the last byte's target for the hex-to-decimal data pass.
 EndParameterDetection_Record2:
                 Next
 

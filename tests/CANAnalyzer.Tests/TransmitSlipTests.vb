@@ -145,4 +145,48 @@ Public Class TransmitSlipTests
                  End Sub)
     End Sub
 
+    ' Issue 26, find 12: a bad byte ended its row's data format toggle, so the bytes after it kept
+    ' the old base and were later sent as other values.
+    <Fact>
+    Public Sub DataToggleConvertsTheBytesAfterABadOne()
+        WithMain(Sub(main)
+                     main.TransmitOnceToolStripMenuItem.PerformClick()
+                     main.TransmitPeriodicallyToolStripMenuItem.PerformClick()
+                     Dim once = Child(Of frmTransmitOnceNoProtocol)(main)
+                     Dim period = Child(Of frmTransmitPeriodNoProtocol)(main)
+                     Cell(once.tloData, 3, 0).Text = "zz"
+                     Cell(once.tloData, 4, 0).Text = "10"
+                     CType(Cell(period.tloData, 2, 0), ComboBox).SelectedIndex = 2
+                     CType(Cell(period.tloData, 4, 0), ComboBox).SelectedIndex = 3
+                     Cell(period.tloData, 5, 0).Text = "zz"
+                     Cell(period.tloData, 6, 0).Text = "10"
+                     Dim seen As New List(Of String)
+                     Acknowledge(seen)
+                     Acknowledge(seen)
+                     main.CANDataInDECIMALToolStripMenuItem.PerformClick()
+                     Assert.Equal("16", Cell(once.tloData, 4, 0).Text)
+                     Assert.Equal("16", Cell(period.tloData, 6, 0).Text)
+
+                     main.J1939ToolStripMenuItem.PerformClick()
+                     main.TransmitOnceToolStripMenuItem.PerformClick()
+                     Dim j1939 = Child(Of frmTransmitOnceJ1939)(main)
+                     Cell(j1939.tloData, 8, 0).Text = "300"
+                     Cell(j1939.tloData, 9, 0).Text = "16"
+                     Acknowledge(seen)
+                     main.CANDataInDECIMALToolStripMenuItem.PerformClick()
+                     Assert.Equal("0x10", Cell(j1939.tloData, 9, 0).Text)
+
+                     main.CANOpenToolStripMenuItem.PerformClick()
+                     main.TransmitOnceToolStripMenuItem.PerformClick()
+                     Dim canopen = Child(Of frmTransmitOnceCANOpen)(main)
+                     CType(Cell(canopen.tloData, 0, 0), ComboBox).SelectedIndex = 3
+                     Cell(canopen.tloData, 6, 0).Text = "zz"
+                     Cell(canopen.tloData, 7, 0).Text = "10"
+                     Acknowledge(seen)
+                     main.CANDataInDECIMALToolStripMenuItem.PerformClick()
+                     Assert.Equal("16", Cell(canopen.tloData, 7, 0).Text)
+                     Assert.Equal(4, seen.Count)
+                 End Sub)
+    End Sub
+
 End Class
