@@ -1835,10 +1835,11 @@ END_OF_CONVERT_ROW_B:
                 txtCOBID(index).Visible = True
                 cmbCS_State(index).Visible = True
                 txtCS_State(index).Visible = False
-                ' On first use this raises cmbCS_State_SelectedIndexChanged, which writes the
-                ' Start command byte into Data1 and locks the box. If the combo already holds 0,
-                ' no event is raised and Data1 keeps its text.
+                ' cmbCS_State_SelectedIndexChanged writes the Start command byte into Data1 and
+                ' locks the box. A combo that already holds 0 raises no event, so it is called
+                ' directly too, and Data1 does not keep the byte of the row's previous type.
                 cmbCS_State(index).SelectedIndex = 0
+                cmbCS_State_SelectedIndexChanged(cmbCS_State(index), e)
                 tloData.Controls.Add(cmbCS_State(index), 3, index)
             ' The time stamp uses the fixed COB-ID 0x100 (256) and node ID 0. It sends six data
             ' bytes, or none when RTR is checked.

@@ -108,6 +108,7 @@ Public Class TransmitSlipTests
     End Sub
 
     ' Item 4: CANopen rows that kept a locked D1 or a stale yellow Node-ID, or sent a blank Node-ID.
+    ' Issue 26: a row back at NMT kept the D1 byte of its previous type as its command.
     <Fact>
     Public Sub CANopenRowsRecoverFromNmtAndRefuseABlankPdoNodeId()
         WithMain(Sub(main)
@@ -124,6 +125,9 @@ Public Class TransmitSlipTests
                      type0.SelectedIndex = 0
                      type0.SelectedIndex = 3
                      Assert.True(Cell(once.tloData, 6, 0).Enabled)
+                     Cell(once.tloData, 6, 0).Text = "0x55"
+                     type0.SelectedIndex = 0
+                     Assert.Equal("1", Cell(once.tloData, 6, 0).Text)
 
                      Dim type1 = CType(Cell(once.tloData, 0, 1), ComboBox)
                      type1.SelectedIndex = 3
