@@ -571,12 +571,15 @@ ENDOFWITHCOBIDFORPDOX:
     End Sub
     ''' <summary>
     ''' A row with RTR checked carries no data. The DLC is set to 0, which hides every data box
-    ''' through CmbDLC_SelectedIndexChanged. Unchecking leaves the DLC as it is.
+    ''' through CmbDLC_SelectedIndexChanged. Unchecking gives a time stamp row, whose DLC combo is
+    ''' locked, its six bytes back; other rows keep the DLC as it is.
     ''' </summary>
     Private Sub RTR_CheckedChanged(sender As Object, e As EventArgs)
         Dim indx As Integer = sender.name
         If sender.checked Then
             cmbDLC(indx).SelectedIndex = 0
+        ElseIf cmbObjType(indx).SelectedIndex = 1 Then
+            cmbDLC(indx).SelectedIndex = 6
         End If
     End Sub
     ''' <summary>
@@ -1698,8 +1701,9 @@ END_OF_CONVERT_ROW_B:
                 txtData6(indx).Visible = False
                 txtData7(indx).Visible = False
                 txtData8(indx).Visible = False
-                ' Unchecking raises RTR_CheckedChanged only if the box was checked. That handler
-                ' acts only on a checked box, so control does not loop back here.
+                ' Unchecking raises RTR_CheckedChanged only if the box was checked. On a time stamp
+                ' row that handler sets DLC 6, which finds the box already clear, so control does
+                ' not loop back here again.
                 chkRTR(indx).Checked = False
             Case 2
                 txtData1(indx).Visible = True

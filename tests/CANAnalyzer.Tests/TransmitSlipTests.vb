@@ -193,4 +193,20 @@ Public Class TransmitSlipTests
                  End Sub)
     End Sub
 
+    ' Issue 26, find 10: unchecking RTR on a time stamp row left its locked DLC at 0, so an empty
+    ' frame went out instead of six bytes.
+    <Fact>
+    Public Sub CANopenTimeStampRowGetsItsSixBytesBackWhenRtrIsUnchecked()
+        WithMain(Sub(main)
+                     main.CANOpenToolStripMenuItem.PerformClick()
+                     main.TransmitOnceToolStripMenuItem.PerformClick()
+                     Dim once = Child(Of frmTransmitOnceCANOpen)(main)
+                     CType(Cell(once.tloData, 0, 0), ComboBox).SelectedIndex = 1
+                     Dim rtr = CType(Cell(once.tloData, 5, 0), CheckBox)
+                     rtr.Checked = True
+                     rtr.Checked = False
+                     Assert.Equal(6, CType(Cell(once.tloData, 4, 0), ComboBox).SelectedIndex)
+                 End Sub)
+    End Sub
+
 End Class
