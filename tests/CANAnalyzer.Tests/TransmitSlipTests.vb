@@ -1,7 +1,8 @@
 ''' <summary>Issue 6: slips in the transmit windows that send wrong data, refuse good rows or end the program.</summary>
 Public Class TransmitSlipTests
 
-    ' Item 1: the J1939 once window's ID format toggle wrote into the periodic window's store.
+    ' Item 1: the J1939 once window's ID format toggle wrote into the periodic window's store,
+    ' both ways (issue 26, finds 5 and 11).
     <Fact>
     Public Sub J1939OnceIdToggleConvertsAllRowsAndLeavesThePeriodicStoreAlone()
         WithMain(Sub(main)
@@ -16,6 +17,8 @@ Public Class TransmitSlipTests
                      main.CANIdInDECIMALToolStripMenuItem.PerformClick()
                      Assert.Empty(seen)
                      Assert.Equal("59904", Cell(once.tloData, 0, 9).Text)
+                     Assert.Equal(&HFEF1, frmMain.TransmitPriodJ1939_closedWin_Value(0).PGN)
+                     main.CANIdInDECIMALToolStripMenuItem.PerformClick()
                      Assert.Equal(&HFEF1, frmMain.TransmitPriodJ1939_closedWin_Value(0).PGN)
                  End Sub)
     End Sub
