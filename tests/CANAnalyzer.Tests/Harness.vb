@@ -116,6 +116,17 @@ Public Module Harness
         Return main.MdiChildren.OfType(Of T)().First()
     End Function
 
+    ''' <summary>Sends one plain-CAN frame from the once window's first row.</summary>
+    Public Sub SendOnce(ByVal main As frmMain, ByVal id As String, ParamArray data() As String)
+        Dim once = Child(Of frmTransmitOnceNoProtocol)(main)
+        Cell(once.tloData, 0, 0).Text = id
+        CType(Cell(once.tloData, 1, 0), ComboBox).SelectedIndex = data.Length
+        For i As Integer = 0 To data.Length - 1
+            Cell(once.tloData, 3 + i, 0).Text = data(i)
+        Next
+        CType(Cell(once.tloData, 11, 0), Button).PerformClick()
+    End Sub
+
     ''' <summary>The control at a column and row of a window's data table.</summary>
     Public Function Cell(ByVal table As TableLayoutPanel, ByVal col As Integer, ByVal row As Integer) As Control
         Return table.GetControlFromPosition(col, row)

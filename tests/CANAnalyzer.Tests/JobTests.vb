@@ -3,17 +3,6 @@ Imports System.IO
 ''' <summary>One short test per job of the main window's menus that no issue test takes.</summary>
 Public Class JobTests
 
-    ''' <summary>Starts the analyzer and sends one plain-CAN frame from the once window's first row.</summary>
-    Private Shared Sub SendOnce(ByVal main As frmMain, ByVal id As String, ParamArray data() As String)
-        Dim once = Child(Of frmTransmitOnceNoProtocol)(main)
-        Cell(once.tloData, 0, 0).Text = id
-        CType(Cell(once.tloData, 1, 0), ComboBox).SelectedIndex = data.Length
-        For i As Integer = 0 To data.Length - 1
-            Cell(once.tloData, 3 + i, 0).Text = data(i)
-        Next
-        CType(Cell(once.tloData, 11, 0), Button).PerformClick()
-    End Sub
-
     <Fact>
     Public Sub ComPortDialogSetsThePortShownAndHandedToTheAdapter()
         WithMain(Sub(main)

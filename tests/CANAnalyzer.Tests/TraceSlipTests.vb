@@ -115,10 +115,7 @@ Public Class TraceSlipTests
                      main.RollingTraceToolStripMenuItem.PerformClick()
                      main.TransmitOnceToolStripMenuItem.PerformClick()
                      main.StartToolStripMenuItem.PerformClick()
-                     Dim once = Child(Of frmTransmitOnceNoProtocol)(main)
-                     Cell(once.tloData, 0, 0).Text = "291"
-                     CType(Cell(once.tloData, 1, 0), ComboBox).SelectedIndex = 0
-                     CType(Cell(once.tloData, 11, 0), Button).PerformClick()
+                     SendOnce(main, "291")
                      Dim traces = main.MdiChildren.OfType(Of frmFixedTraceNoProtocol)().ToList()
                      Assert.True(PumpUntil(Function() traces.All(Function(t) RowText(t.tloData, 0).StartsWith("TX 291 "))))
                      main.StartToolStripMenuItem.PerformClick()
@@ -141,10 +138,7 @@ Public Class TraceSlipTests
                      main.FixedTraceToolStripMenuItem.PerformClick()
                      main.TransmitOnceToolStripMenuItem.PerformClick()
                      main.StartToolStripMenuItem.PerformClick()
-                     Dim once = Child(Of frmTransmitOnceNoProtocol)(main)
-                     Cell(once.tloData, 0, 0).Text = "123"
-                     CType(Cell(once.tloData, 1, 0), ComboBox).SelectedIndex = 0
-                     CType(Cell(once.tloData, 11, 0), Button).PerformClick()
+                     SendOnce(main, "123")
                      Dim plain = Child(Of frmFixedTraceNoProtocol)(main)
                      Assert.True(cleared(plain.tloData, plain.ClearTraceToolStripMenuItem))
 
