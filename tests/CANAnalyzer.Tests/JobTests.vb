@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>One short test per job of the main window's menus that no issue test takes.</summary>
+''' <summary>One short test per job of the main window's menus that no other test class takes.</summary>
 Public Class JobTests
 
     <Fact>

@@ -1,8 +1,8 @@
-''' <summary>Issue 6: slips in the transmit windows that send wrong data, refuse good rows or end the program.</summary>
+''' <summary>Slips in the transmit windows that send wrong data, refuse good rows or end the program.</summary>
 Public Class TransmitSlipTests
 
-    ' Item 1: the J1939 once window's ID format toggle wrote into the periodic window's store,
-    ' both ways (issue 26, finds 5 and 11).
+    ' The J1939 once window's ID format toggle wrote into the periodic window's store,
+    ' both ways.
     <Fact>
     Public Sub J1939OnceIdToggleConvertsAllRowsAndLeavesThePeriodicStoreAlone()
         WithMain(Sub(main)
@@ -23,7 +23,7 @@ Public Class TransmitSlipTests
                  End Sub)
     End Sub
 
-    ' Item 2: Send parsed the data text that verification had trimmed without trimming it.
+    ' Send parsed the data text that verification had trimmed without trimming it.
     <Fact>
     Public Sub OnceSendTrimsDataAsVerificationDoes()
         WithMain(Sub(main)
@@ -41,7 +41,7 @@ Public Class TransmitSlipTests
                  End Sub)
     End Sub
 
-    ' Item 2, periodic: Start and Update parsed the data text untrimmed too.
+    ' Periodic: Start and Update parsed the data text untrimmed too.
     <Fact>
     Public Sub PeriodicStartTrimsDataAsVerificationDoes()
         WithMain(Sub(main)
@@ -59,7 +59,7 @@ Public Class TransmitSlipTests
                  End Sub)
     End Sub
 
-    ' Item 3, periodic: a disabled D1 ended verification and conversion before D2.
+    ' Periodic: a disabled D1 ended verification and conversion before D2.
     <Fact>
     Public Sub PeriodicManualRowFromPositionTwoIsCheckedAndConverted()
         WithMain(Sub(main)
@@ -87,7 +87,7 @@ Public Class TransmitSlipTests
                  End Sub)
     End Sub
 
-    ' Item 3, once: a byte hidden by the DLC kept its old base through the data format toggle.
+    ' Once: a byte hidden by the DLC kept its old base through the data format toggle.
     <Fact>
     Public Sub OnceByteHiddenByDlcIsConvertedAndSentInTheNewBase()
         WithMain(Sub(main)
@@ -110,8 +110,8 @@ Public Class TransmitSlipTests
                  End Sub)
     End Sub
 
-    ' Item 4: CANopen rows that kept a locked D1 or a stale yellow Node-ID, or sent a blank Node-ID.
-    ' Issue 26: a row back at NMT kept the D1 byte of its previous type as its command.
+    ' CANopen rows that kept a locked D1 or a stale yellow Node-ID, or sent a blank Node-ID.
+    ' A row back at NMT kept the D1 byte of its previous type as its command.
     <Fact>
     Public Sub CANopenRowsRecoverFromNmtAndRefuseABlankPdoNodeId()
         WithMain(Sub(main)
@@ -152,7 +152,7 @@ Public Class TransmitSlipTests
                  End Sub)
     End Sub
 
-    ' Issue 26, find 12: a bad byte ended its row's data format toggle, so the bytes after it kept
+    ' A bad byte ended its row's data format toggle, so the bytes after it kept
     ' the old base and were later sent as other values.
     <Fact>
     Public Sub DataToggleConvertsTheBytesAfterABadOne()
@@ -196,7 +196,7 @@ Public Class TransmitSlipTests
                  End Sub)
     End Sub
 
-    ' Issue 26, find 10: unchecking RTR on a time stamp row left its locked DLC at 0, so an empty
+    ' Unchecking RTR on a time stamp row left its locked DLC at 0, so an empty
     ' frame went out instead of six bytes.
     <Fact>
     Public Sub CANopenTimeStampRowGetsItsSixBytesBackWhenRtrIsUnchecked()
