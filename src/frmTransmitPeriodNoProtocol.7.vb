@@ -160,7 +160,7 @@ Partial Public Class frmTransmitPeriodNoProtocol
         ' passed over with a GoTo to the next byte's label; a bad byte ends the row.
         If DataUseHexParameter = True Then
             Dim validateString As String
-            Dim ID As UInt32
+            Dim DataValue As UInt32
 
             ' The loop does work only on the pass where i equals row, so it reaches just the
             ' controls of that row. Exit For and Continue For both end the byte checks for the
@@ -192,10 +192,10 @@ Partial Public Class frmTransmitPeriodNoProtocol
                             ' The value is parsed as UInt32 before the byte range is tested. This
                             ' way "100" (256) is rejected by the range check instead of
                             ' overflowing a narrower type.
-                            ID = Convert.ToUInt32(validateString, 16)
+                            DataValue = Convert.ToUInt32(validateString, 16)
 
                             ' A byte must fit in 8 bits. "FF" passes and "100" fails.
-                            If ID > &HFF Then
+                            If DataValue > &HFF Then
                                 txtData1(i).BackColor = Color.Yellow
                                 error_ = True
                                 ' After a bad byte, the later bytes are not checked. They keep
@@ -231,9 +231,9 @@ HexData2:
                     Else
 
                         Try
-                            ID = Convert.ToUInt32(validateString, 16)
+                            DataValue = Convert.ToUInt32(validateString, 16)
 
-                            If ID > &HFF Then
+                            If DataValue > &HFF Then
                                 txtData2(i).BackColor = Color.Yellow
                                 error_ = True
                                 Continue For
@@ -262,9 +262,9 @@ HexData3:
                     Else
 
                         Try
-                            ID = Convert.ToUInt32(validateString, 16)
+                            DataValue = Convert.ToUInt32(validateString, 16)
 
-                            If ID > &HFF Then
+                            If DataValue > &HFF Then
                                 txtData3(i).BackColor = Color.Yellow
                                 error_ = True
                                 Continue For
@@ -293,9 +293,9 @@ HexData4:
                     Else
 
                         Try
-                            ID = Convert.ToUInt32(validateString, 16)
+                            DataValue = Convert.ToUInt32(validateString, 16)
 
-                            If ID > &HFF Then
+                            If DataValue > &HFF Then
                                 txtData4(i).BackColor = Color.Yellow
                                 error_ = True
                                 Continue For
@@ -324,9 +324,9 @@ HexData5:
                     Else
 
                         Try
-                            ID = Convert.ToUInt32(validateString, 16)
+                            DataValue = Convert.ToUInt32(validateString, 16)
 
-                            If ID > &HFF Then
+                            If DataValue > &HFF Then
                                 txtData5(i).BackColor = Color.Yellow
                                 error_ = True
                                 Continue For
@@ -355,9 +355,9 @@ HexData6:
                     Else
 
                         Try
-                            ID = Convert.ToUInt32(validateString, 16)
+                            DataValue = Convert.ToUInt32(validateString, 16)
 
-                            If ID > &HFF Then
+                            If DataValue > &HFF Then
                                 txtData6(i).BackColor = Color.Yellow
                                 error_ = True
                                 Continue For
@@ -387,9 +387,9 @@ HexData7:
                     Else
 
                         Try
-                            ID = Convert.ToUInt32(validateString, 16)
+                            DataValue = Convert.ToUInt32(validateString, 16)
 
-                            If ID > &HFF Then
+                            If DataValue > &HFF Then
                                 txtData7(i).BackColor = Color.Yellow
                                 error_ = True
                                 Continue For
@@ -419,9 +419,9 @@ HexData8:
                     Else
 
                         Try
-                            ID = Convert.ToUInt32(validateString, 16)
+                            DataValue = Convert.ToUInt32(validateString, 16)
 
-                            If ID > &HFF Then
+                            If DataValue > &HFF Then
                                 txtData8(i).BackColor = Color.Yellow
                                 error_ = True
                                 Continue For
