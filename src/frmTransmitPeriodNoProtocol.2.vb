@@ -543,8 +543,7 @@ D8_Set:
     Private Sub Sync_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
         ' sender is late-bound here, and its Name is the row number set in New.
         Dim row As Integer = sender.name
-        Dim checkboxstatus As Boolean = chkSync(row).Checked
-        If checkboxstatus Then
+        If chkSync(row).Checked Then
             For i As Integer = 0 To 7
                 If (i <> row) Then
                     chkSync(i).Checked = False

@@ -209,11 +209,8 @@ Partial Public Class frmTransmitPeriodNoProtocol
     End Sub
 
     Private Sub Mode_SelectedIndexChanged(sender As Object, e As EventArgs)
-        Dim RowNo As Integer
         ' The Name must hold the row number, as for the DLC boxes.
-        RowNo = sender.name
-
-        MakeGreyAndAutoCell(RowNo)
+        MakeGreyAndAutoCell(sender.name)
 
     End Sub
 
