@@ -233,9 +233,6 @@ Partial Public Class frmTransmitPeriodNoProtocol
         Dim usPeriod As UInt16
         Dim RowOf(7) As Integer
 
-        Dim b As Boolean
-        b = True
-
 
         ' Every used row is checked before any output argument is written, so a failure in this
         ' loop leaves all ByRef arguments unchanged.
@@ -442,7 +439,7 @@ Partial Public Class frmTransmitPeriodNoProtocol
             Next
         End If
 
-        Return b
+        Return True
     End Function
 
     Private Sub txtID_TextChanged(sender As Object, e As EventArgs)
