@@ -504,7 +504,7 @@ Public Class frmFixedTraceCANOpen
         Dim i As UInt16
         Dim NewColData As Double
         Dim RowStyleTemp As RowStyle
-        Dim FirstYellowIndex As Integer
+        Dim LastYellowIndex As Integer
         Dim TableLayoutPanelQty As Integer
         ' A global pause in frmMain is copied into the local Pause flag and the menu text whenever
         ' an update arrives. This window then stays paused after frmMain clears PauseDisplay,
@@ -524,7 +524,7 @@ Public Class frmFixedTraceCANOpen
         tablelayoutPannelSuspendLayout_ThreadSafe(tloData)
         ' The row style is read once and used as the template for every row added in this call.
         RowStyleTemp = tablelayoutPannelGetRowStyle_ThreadSafe(tloData)
-        FirstYellowIndex = -1
+        LastYellowIndex = -1
         ' Each entry of index is a row number in frmMain.MyFixedTraceDataCANOpen, and that row
         ' number is also the display row. When the same row appears more than once in a batch,
         ' only its last occurrence is drawn. Finding this scans the rest of the batch for every
@@ -920,10 +920,10 @@ Public Class frmFixedTraceCANOpen
                         ' panel's columns.
                         addControlTablelayoutPannel_ThreadSafe(tloData, FixedDataLabelArray(j, k), j, k)
                     Next
-                    ' FirstYellowIndex is overwritten by each yellow row, so it ends as the last
+                    ' LastYellowIndex is overwritten by each yellow row, so it ends as the last
                     ' yellow row handled in this batch, not the lowest row number.
                     If frmMain.YellowColorCurrent_FixedWin(k) Then
-                        FirstYellowIndex = k
+                        LastYellowIndex = k
                     End If
                 Next
                 ' index_old counts the rows built so far. Every later entry with a lower row
@@ -1215,16 +1215,16 @@ Public Class frmFixedTraceCANOpen
                     End Select
                 Next ' for 18 columns
                 If frmMain.YellowColorCurrent_FixedWin(index(i)) Then
-                    FirstYellowIndex = index(i)
+                    LastYellowIndex = index(i)
                 End If
             End If
         Next  ' for FrameQty(i)
         tablelayoutPannelResumeLayout_ThreadSafe(tloData)
         setVisibleTablelayoutPannel_ThreadSafe(tloData, True)
         ' After layout resumes, the label in column 3 of that yellow row is selected.
-        If FirstYellowIndex >= 0 Then
+        If LastYellowIndex >= 0 Then
             'if yellow row present then select that label.
-            LabelSelect_threadSafe(FixedDataLabelArray(3, FirstYellowIndex)) 'label on a yellow row
+            LabelSelect_threadSafe(FixedDataLabelArray(3, LastYellowIndex)) 'label on a yellow row
         End If
 
 
