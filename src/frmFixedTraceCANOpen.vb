@@ -505,7 +505,6 @@ Public Class frmFixedTraceCANOpen
         Dim NewColData As Double
         Dim RowStyleTemp As RowStyle
         Dim LastYellowIndex As Integer
-        Dim TableLayoutPanelQty As Integer
         ' A global pause in frmMain is copied into the local Pause flag and the menu text whenever
         ' an update arrives. This window then stays paused after frmMain clears PauseDisplay,
         ' until Resume is picked here.
@@ -561,8 +560,7 @@ Public Class frmFixedTraceCANOpen
                 ReDim Preserve FixedDataLabelArray(17, index(i))
 
                 For k = index_old To index(i)
-                    TableLayoutPanelQty = getTablelayoutPannelRowCount_ThreadSafe(tloData)
-                    setTablelayoutPannelRowCount_ThreadSafe(tloData, TableLayoutPanelQty + 1)
+                    setTablelayoutPannelRowCount_ThreadSafe(tloData, getTablelayoutPannelRowCount_ThreadSafe(tloData) + 1)
                     ' RowCount was set to 0 in Load, but the designer's row style is still in
                     ' RowStyles(0), so each new row copies that Percent 100 style.
                     addRowStylesTablelayoutPannel_ThreadSafe(tloData, New System.Windows.Forms.RowStyle(RowStyleTemp.SizeType, RowStyleTemp.Height))
@@ -1246,7 +1244,6 @@ Public Class frmFixedTraceCANOpen
         Dim NewColData As Double
         Dim RowStyleTemp As RowStyle
         Dim temp As String
-        Dim TableLayoutPanelQty As Integer
         If frmMain.PauseDisplay = True Then
             'show or update the "pause initiated" information, and return.
             Pause = True
@@ -1298,8 +1295,7 @@ Start:
                 ' ReDim Preserve may only change the last dimension, which is why rows are the
                 ' second index. Labels already created are kept.
                 ReDim Preserve FixedDataLabelArray(16, myNextIndex)
-                TableLayoutPanelQty = getTablelayoutPannelRowCount_ThreadSafe(tloData)
-                setTablelayoutPannelRowCount_ThreadSafe(tloData, TableLayoutPanelQty + 1)
+                setTablelayoutPannelRowCount_ThreadSafe(tloData, getTablelayoutPannelRowCount_ThreadSafe(tloData) + 1)
                 addRowStylesTablelayoutPannel_ThreadSafe(tloData, New System.Windows.Forms.RowStyle(RowStyleTemp.SizeType, RowStyleTemp.Height))
                 ' These flags are declared inside the frame loop with an initial value, so they
                 ' start False again for every frame. Column 2 reads what column 1 set for the same

@@ -330,8 +330,7 @@ Public Class frmFixedTraceJ1939
                 ' second index of FixedDataLabelArray.
                 ReDim Preserve FixedDataLabelArray(19, index(i))
                 For k = index_old To index(i)
-                    Dim rowcount = getTablelayoutPannelRowCount_ThreadSafe(tloData)
-                    setTablelayoutPannelRowCount_ThreadSafe(tloData, rowcount + 1)
+                    setTablelayoutPannelRowCount_ThreadSafe(tloData, getTablelayoutPannelRowCount_ThreadSafe(tloData) + 1)
                     addRowStylesTablelayoutPannel_ThreadSafe(tloData, New RowStyle(rs.SizeType, rs.Height))
                     For m = 0 To 19
                         FixedDataLabelArray(m, k) = New Label
@@ -725,8 +724,7 @@ Update:
                 setTablelayoutPannelSize_ThreadSafe(tloData, New Size(852, 20 * (myNextIndex + 1)))
                 ' Each frame adds one row of 19 labels (columns 0 to 18).
                 ReDim Preserve FixedDataLabelArray(18, myNextIndex)
-                Dim rowcount = getTablelayoutPannelRowCount_ThreadSafe(tloData)
-                setTablelayoutPannelRowCount_ThreadSafe(tloData, rowcount + 1)
+                setTablelayoutPannelRowCount_ThreadSafe(tloData, getTablelayoutPannelRowCount_ThreadSafe(tloData) + 1)
                 addRowStylesTablelayoutPannel_ThreadSafe(tloData, New RowStyle(rs.SizeType, rs.Height))
                 For j = 0 To 18
                     FixedDataLabelArray(j, myNextIndex) = New Label

@@ -362,8 +362,7 @@ Public Class frmFixedTraceNoProtocol
                 For k = index_old To index(j)
                     'add cell to the table
                     '!!!For Threading!!! Codes which could be outside Me.UI_Thread, access and/or modify UI contrls must be changed as below
-                    Dim myCountRow As Integer = getTablelayoutPannelRowCount_ThreadSafe(Me.tloData)
-                    setTablelayoutPannelRowCount_ThreadSafe(Me.tloData, myCountRow + 1)
+                    setTablelayoutPannelRowCount_ThreadSafe(Me.tloData, getTablelayoutPannelRowCount_ThreadSafe(Me.tloData) + 1)
                     addRowStylesTablelayoutPannel_ThreadSafe(Me.tloData, New RowStyle(RowStyle4Add.SizeType, RowStyle4Add.Height))
                     For m = 0 To 14
                         FixedDataLabelArray(m, k) = New Label
@@ -672,8 +671,7 @@ Public Class frmFixedTraceNoProtocol
 
                     ReDim Preserve FixedDataLabelArray(13, myNextIndex)
 
-                    Dim myCountRow As Integer = getTablelayoutPannelRowCount_ThreadSafe(Me.tloData)
-                    setTablelayoutPannelRowCount_ThreadSafe(Me.tloData, myCountRow + 1)
+                    setTablelayoutPannelRowCount_ThreadSafe(Me.tloData, getTablelayoutPannelRowCount_ThreadSafe(Me.tloData) + 1)
                     addRowStylesTablelayoutPannel_ThreadSafe(Me.tloData, New RowStyle(RowStyle4Add.SizeType, RowStyle4Add.Height))
                     For i = 0 To 13
                         FixedDataLabelArray(i, myNextIndex) = New Label
