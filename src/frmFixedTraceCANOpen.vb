@@ -1243,7 +1243,6 @@ Public Class frmFixedTraceCANOpen
         Dim k, l As Integer
         Dim NewColData As Double
         Dim RowStyleTemp As RowStyle
-        Dim temp As String
         If frmMain.PauseDisplay = True Then
             'show or update the "pause initiated" information, and return.
             Pause = True
@@ -1270,8 +1269,7 @@ Start:
                 For k = FrameQty To 99
                     For i = 0 To 16
                         'pass the display value from latter line to previous line.
-                        temp = getLabelText_ThreadSafe(FixedDataLabelArray(i, k))
-                        setLabelText_ThreadSafe(FixedDataLabelArray(i, k - FrameQty), temp)
+                        setLabelText_ThreadSafe(FixedDataLabelArray(i, k - FrameQty), getLabelText_ThreadSafe(FixedDataLabelArray(i, k)))
                     Next
                     NewStartLine = 100 - FrameQty
                 Next

@@ -696,7 +696,6 @@ Public Class frmFixedTraceJ1939
         tablelayoutPannelSuspendLayout_ThreadSafe(tloData)
         Dim rs As RowStyle = tloData.RowStyles(0)
 
-        Dim temp As String
 Update:
         ' Once 100 rows exist, the list scrolls instead of growing. The newest FrameQty frames go
         ' into the last FrameQty rows. For example, with FrameQty = 30, rows 30 to 99 are copied
@@ -707,8 +706,7 @@ Update:
                 ' the source row i, so no source row is overwritten before it is read.
                 For i = FrameQty To 99
                     For j = 0 To 18
-                        temp = getLabelText_ThreadSafe(FixedDataLabelArray(j, i))
-                        setLabelText_ThreadSafe(FixedDataLabelArray(j, i - FrameQty), temp)
+                        setLabelText_ThreadSafe(FixedDataLabelArray(j, i - FrameQty), getLabelText_ThreadSafe(FixedDataLabelArray(j, i)))
                     Next
                     ' After the shift, new frames start at row 100 - FrameQty.
                     NewStartLine = 100 - FrameQty

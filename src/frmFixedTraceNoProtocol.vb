@@ -634,7 +634,6 @@ Public Class frmFixedTraceNoProtocol
         End If
         Dim j As UInt16
         Dim i As Integer
-        Dim label_text As String
         tablelayoutPannelSuspendLayout_ThreadSafe(Me.tloData)
         Dim RowStyle4Add As RowStyle = tablelayoutPannelGetRowStyle_ThreadSafe(Me.tloData)
 
@@ -651,8 +650,7 @@ Public Class frmFixedTraceNoProtocol
                     For i = FrameQty To 99
                         For m = 0 To 13
 
-                            label_text = getLabelText_ThreadSafe(FixedDataLabelArray(m, i))
-                            setLabelText_ThreadSafe(FixedDataLabelArray(m, i - FrameQty), label_text)
+                            setLabelText_ThreadSafe(FixedDataLabelArray(m, i - FrameQty), getLabelText_ThreadSafe(FixedDataLabelArray(m, i)))
                         Next
                     Next
                     NewStartLine = 100 - FrameQty
