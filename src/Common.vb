@@ -1,6 +1,6 @@
 Public Module Common
     ''' <summary>
-    ''' The protocol chosen under Setup > Protocol Setup; frmMain compares Protocol with 0, 1 and 2.
+    ''' The protocol chosen under Setup > Protocol Setup; frmMain compares Protocol with these values.
     ''' </summary>
     Public Enum Protocols As Byte
         NoProtocol = 0

@@ -374,7 +374,7 @@ Partial Public Class frmMain
             'Because PauseDisplay always is true, realy Pause when I click PauseTraceToolStripMenuItem on the ContextStrip of Trace.
             'So I should set the variable of pause false first, and then trgger click event of PauseTraceToolStripMenuItem on the ContextStrip.
             Select Case Protocol
-                Case 0 'non-protocol
+                Case Protocols.NoProtocol 'non-protocol
                     If fixedwinNoProtocol.Visible Then
                         fixedwinNoProtocol.Pause = False
                         fixedwinNoProtocol.PauseTraceToolStripMenuItem.Text = "Pause"
@@ -383,7 +383,7 @@ Partial Public Class frmMain
                         RollingwinNoProtocol.Pause = False
                         RollingwinNoProtocol.PauseTraceToolStripMenuItem.Text = "Pause"
                     End If
-                Case 1 'J1939
+                Case Protocols.J1939 'J1939
                     If fixedwinJ1939.Visible Then
                         fixedwinJ1939.Pause = False
                         fixedwinJ1939.PauseTraceToolStripMenuItem.Text = "Pause"
@@ -392,7 +392,7 @@ Partial Public Class frmMain
                         RollingwinJ1939.Pause = False
                         RollingwinJ1939.PauseTraceToolStripMenuItem.Text = "Pause"
                     End If
-                Case 2 'CANOpen
+                Case Protocols.CANOpen 'CANOpen
                     If fixedwinCANOpen.Visible Then
                         fixedwinCANOpen.Pause = False
                         fixedwinCANOpen.PauseTraceToolStripMenuItem.Text = "Pause"

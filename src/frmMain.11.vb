@@ -18,13 +18,13 @@ Partial Public Class frmMain
                 If (Capture_CANID_old And &H40000000) <> 0 Then
                     ' The previous ID is offered only if its frame type is allowed under the
                     ' current protocol: no extended IDs for CANOpen and no standard IDs for J1939.
-                    If Me.Protocol <> 2 Then
+                    If Me.Protocol <> Protocols.CANOpen Then
                         CaptureCANID_Input = (Capture_CANID_old And &H1FFFFFFF).ToString("X") + "x"
                     Else
                         CaptureCANID_Input = ""
                     End If
                 Else
-                    If Me.Protocol <> 1 Then
+                    If Me.Protocol <> Protocols.J1939 Then
                         CaptureCANID_Input = (Capture_CANID_old And &H7FF).ToString("X")
                     Else
                         CaptureCANID_Input = ""
@@ -51,14 +51,14 @@ Partial Public Class frmMain
             If str1.Last = "x"c Then
                 Extended = &H40000000
                 str1 = str1.Substring(0, Len(str1) - 1)
-                If Me.Protocol = 2 Then
+                If Me.Protocol = Protocols.CANOpen Then
                     MessageBox.Show("CAN ID can not be extended for CANOpen")
                     Capture_CANID = -1
                     Exit Sub
                 End If
             Else
                 Extended = 0
-                If Me.Protocol = 1 Then
+                If Me.Protocol = Protocols.J1939 Then
                     MessageBox.Show("CAN ID can not be standard for J1939")
                     Capture_CANID = -1
                     Exit Sub

@@ -26,7 +26,7 @@ Partial Public Class frmMain
         Loop
         getSignal4fixedWin = 0
 
-        If Protocol = 0 Then
+        If Protocol = Protocols.NoProtocol Then
             ' IsDisposed is read without a Nothing check, so this field must already hold a form
             ' instance, disposed or not, before this handler runs. The same holds for every window
             ' field read in the menu handlers.
@@ -56,7 +56,7 @@ Partial Public Class frmMain
             fixedwinNoProtocol.updateHexDecFormat(Not Me.ID_DisplayInDecimal, Not Me.Data_DisplayInDecimal, True)
             fixedwinNoProtocol.MdiParent = Me
             fixedwinNoProtocol.Show()
-        ElseIf Protocol = 1 Then
+        ElseIf Protocol = Protocols.J1939 Then
             If (fixedwinJ1939.IsDisposed = True) Then
                 fixedwinJ1939 = New frmFixedTraceJ1939
                 index4MyFixedTraceDataJ1939 = 0
@@ -96,7 +96,7 @@ Partial Public Class frmMain
         ' The three protocol items act as a single choice: checking this one unchecks the other
         ' two and sets Protocol to match.
         If NoProtocolToolStripMenuItem.Checked = True Then
-            Protocol = 0
+            Protocol = Protocols.NoProtocol
             J1939ToolStripMenuItem.Checked = False
             CANOpenToolStripMenuItem.Checked = False
             If ID_DisplayInDecimal = False Then
@@ -157,7 +157,7 @@ Partial Public Class frmMain
             ' When this item ends up unchecked, selection moves on to J1939, so Protocol still
             ' gets a value.
             J1939ToolStripMenuItem.Checked = True
-            Protocol = 1
+            Protocol = Protocols.J1939
             If ID_DisplayInDecimal = False Then
                 Me.CANIdInDECIMALToolStripMenuItem.Text = "PGN/PS/PF in DECIMAL"
             Else
@@ -224,7 +224,7 @@ Partial Public Class frmMain
         If J1939ToolStripMenuItem.Checked = True Then
 
 
-            Protocol = 1
+            Protocol = Protocols.J1939
             NoProtocolToolStripMenuItem.Checked = False
             CANOpenToolStripMenuItem.Checked = False
             If ID_DisplayInDecimal = False Then
@@ -286,7 +286,7 @@ Partial Public Class frmMain
         Else
             ' When J1939 ends up unchecked, selection moves on to CANOpen.
             CANOpenToolStripMenuItem.Checked = True
-            Protocol = 2
+            Protocol = Protocols.CANOpen
             If ID_DisplayInDecimal = False Then
                 Me.CANIdInDECIMALToolStripMenuItem.Text = "COB-ID/Node ID in DECIMAL"
             Else
@@ -353,7 +353,7 @@ Partial Public Class frmMain
         ' Checking CANOpen unchecks the other two items and disposes every visible window of no
         ' protocol and J1939.
         If CANOpenToolStripMenuItem.Checked = True Then
-            Protocol = 2
+            Protocol = Protocols.CANOpen
             NoProtocolToolStripMenuItem.Checked = False
             J1939ToolStripMenuItem.Checked = False
             If ID_DisplayInDecimal = False Then
@@ -417,7 +417,7 @@ Partial Public Class frmMain
         Else
             ' When CANOpen ends up unchecked, selection moves back to no protocol.
             NoProtocolToolStripMenuItem.Checked = True
-            Protocol = 0
+            Protocol = Protocols.NoProtocol
 
             If ID_DisplayInDecimal = False Then
                 Me.CANIdInDECIMALToolStripMenuItem.Text = "CAN id in DECIMAL"
@@ -477,9 +477,9 @@ Partial Public Class frmMain
         ' shown in decimal. Its wording follows the current protocol.
         If ID_DisplayInDecimal = False Then
             ID_DisplayInDecimal = True
-            If Protocol = 0 Then
+            If Protocol = Protocols.NoProtocol Then
                 Me.CANIdInDECIMALToolStripMenuItem.Text = "CAN id in HEX"
-            ElseIf Protocol = 1 Then
+            ElseIf Protocol = Protocols.J1939 Then
                 Me.CANIdInDECIMALToolStripMenuItem.Text = "PGN/PS/PF in HEX"
             Else
                 Me.CANIdInDECIMALToolStripMenuItem.Text = "COB-ID/Node ID in HEX"
@@ -487,9 +487,9 @@ Partial Public Class frmMain
 
         Else
             ID_DisplayInDecimal = False
-            If Protocol = 0 Then
+            If Protocol = Protocols.NoProtocol Then
                 Me.CANIdInDECIMALToolStripMenuItem.Text = "CAN id in DECIMAL"
-            ElseIf Protocol = 1 Then
+            ElseIf Protocol = Protocols.J1939 Then
                 Me.CANIdInDECIMALToolStripMenuItem.Text = "PGN/PS/PF in DECIMAL"
             Else
                 Me.CANIdInDECIMALToolStripMenuItem.Text = "COB-ID/Node ID in DECIMAL"
@@ -653,7 +653,7 @@ Partial Public Class frmMain
             Application.DoEvents()
         Loop
         getSignal4RollingWin = 0
-        If Protocol = 0 Then
+        If Protocol = Protocols.NoProtocol Then
             If (RollingwinNoProtocol.IsDisposed = True) Then
                 ' A rolling window uses the same form class as the fixed one, built with the
                 ' constructor that takes True. Creating it leaves the shared fixed trace buffers
@@ -664,7 +664,7 @@ Partial Public Class frmMain
             RollingwinNoProtocol.updateHexDecFormat4Rolling(Not Me.ID_DisplayInDecimal, Not Me.Data_DisplayInDecimal, True)
             RollingwinNoProtocol.MdiParent = Me
             RollingwinNoProtocol.Show()
-        ElseIf Protocol = 1 Then
+        ElseIf Protocol = Protocols.J1939 Then
             If (RollingwinJ1939.IsDisposed = True) Then
                 RollingwinJ1939 = New frmFixedTraceJ1939(True)
             End If
@@ -684,7 +684,7 @@ Partial Public Class frmMain
     End Sub
     '=====================================
     Private Sub TransmitPeriodicallyToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TransmitPeriodicallyToolStripMenuItem.Click
-        If Protocol = 0 Then
+        If Protocol = Protocols.NoProtocol Then
             If (transmitWinPeriod.IsDisposed = True) Then
 
                 ' The format is given to the constructor and set again through setHEXDecimal. In
@@ -705,7 +705,7 @@ Partial Public Class frmMain
 
             transmitWinPeriod.MdiParent = Me
             transmitWinPeriod.Show()
-        ElseIf Protocol = 1 Then
+        ElseIf Protocol = Protocols.J1939 Then
             If (transmitWinPeriodJ1939.IsDisposed = True) Then
 
                 transmitWinPeriodJ1939 = New frmTransmitPeriodJ1939(Not Me.ID_DisplayInDecimal, Not Me.Data_DisplayInDecimal)
@@ -740,7 +740,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub TransmitOnceToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TransmitOnceToolStripMenuItem.Click
-        If Protocol = 0 Then
+        If Protocol = Protocols.NoProtocol Then
             If (transmitWinOnce.IsDisposed = True) Then
                 ' As with the periodic window, the format goes in at construction and through
                 ' setHEXDecimal, and the send button follows CANEnabled on every show.
@@ -753,7 +753,7 @@ Partial Public Class frmMain
             End If
             transmitWinOnce.MdiParent = Me
             transmitWinOnce.Show()
-        ElseIf Protocol = 1 Then
+        ElseIf Protocol = Protocols.J1939 Then
             If (transmitWinOnceJ1939.IsDisposed = True) Then
                 transmitWinOnceJ1939 = New frmTransmitOnceJ1939(Not Me.ID_DisplayInDecimal, Not Me.Data_DisplayInDecimal)
                 transmitWinOnceJ1939.setHEXDecimal(Not Me.ID_DisplayInDecimal, Not Me.Data_DisplayInDecimal)

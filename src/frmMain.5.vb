@@ -34,7 +34,7 @@ Partial Public Class frmMain
                 ID_DisplayInDecimal = setconfig.ID_DisplayInDecimal
                 Protocol = setconfig.Protocol
                 Select Case Protocol
-                    Case 0
+                    Case Protocols.NoProtocol
                         NoProtocolToolStripMenuItem.Checked = True
                         J1939ToolStripMenuItem.Checked = False
                         CANOpenToolStripMenuItem.Checked = False
@@ -46,7 +46,7 @@ Partial Public Class frmMain
                             CANIdInDECIMALToolStripMenuItem.Text = "CAN id in HEX"
                         End If
 
-                    Case 1
+                    Case Protocols.J1939
                         NoProtocolToolStripMenuItem.Checked = False
                         J1939ToolStripMenuItem.Checked = True
                         CANOpenToolStripMenuItem.Checked = False
@@ -58,7 +58,7 @@ Partial Public Class frmMain
                             CANIdInDECIMALToolStripMenuItem.Text = "PGN/PS/PF/SA in HEX"
                         End If
 
-                    Case 2
+                    Case Protocols.CANOpen
                         NoProtocolToolStripMenuItem.Checked = False
                         J1939ToolStripMenuItem.Checked = False
                         CANOpenToolStripMenuItem.Checked = True

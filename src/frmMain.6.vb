@@ -100,7 +100,7 @@ Partial Public Class frmMain
         ' There is no Case Else. Any Protocol value other than 0, 1 or 2 updates no window, but
         ' the log above is still written.
         Select Case Protocol
-            Case 0
+            Case Protocols.NoProtocol
                 '--------------------
                 If fixedwinNoProtocol.Visible = True Then
                     If fixedwinNoProtocol.Pause = False Then
@@ -191,7 +191,7 @@ Partial Public Class frmMain
                     LastTimeStamp4Noprotocol = 0
                 End If
                 '--------------------
-            Case 1
+            Case Protocols.J1939
 
                 '--------------------
                 If fixedwinJ1939.Visible = True Then
@@ -269,7 +269,7 @@ Partial Public Class frmMain
                     LastTimeStamp4J1939 = 0
                 End If
                 '--------------------
-            Case 2
+            Case Protocols.CANOpen
                 '--------------------
                 If fixedwinCANOpen.Visible = True Then
                     If fixedwinCANOpen.Pause = False Then
