@@ -138,7 +138,7 @@ Partial Public Class frmMain
             ' The same encoding applies to the ID: 18FEF100 entered as extended is stored as
             ' 58FEF100. The value is kept in Capture_CANID_old so the next prompt can offer it
             ' again.
-            Capture_CANID = Capture_CANID + CInt(Extended)
+            Capture_CANID = Capture_CANID + Extended
             Capture_CANID_old = Capture_CANID
 
         Else
