@@ -6,8 +6,8 @@ Partial Public Class frmMain
 
 #Region "CAN Filters"
     Private Sub CaptureCANIDToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CaptureCANIDToolStripMenuItem.Click
-        Dim str1 As String
-        Dim i As Integer
+        Dim CANID_Str As String
+        Dim Mask As Integer
         Dim Extended As Integer = -1
         Dim CaptureCANID_Input As String
         Dim MaskCANID_Input As String
@@ -30,16 +30,16 @@ Partial Public Class frmMain
                         CaptureCANID_Input = ""
                     End If
                 End If
-                str1 = InputBox("Please input Hex CAN BUS ID you want to capture (29Bits ID with suffix x):", "Capture CAN ID", CaptureCANID_Input)
+                CANID_Str = InputBox("Please input Hex CAN BUS ID you want to capture (29Bits ID with suffix x):", "Capture CAN ID", CaptureCANID_Input)
             Else
-                str1 = InputBox("Please input Hex CAN BUS ID you want to capture (29Bits ID with suffix x):", "Capture CAN ID")
+                CANID_Str = InputBox("Please input Hex CAN BUS ID you want to capture (29Bits ID with suffix x):", "Capture CAN ID")
             End If
 
             ' Pressing Cancel in InputBox returns an empty string, which ends up at the "must
             ' input" message below.
-            str1 = str1.Trim
-            If str1 <> "" Then
-                str1 = str1.ToLower()
+            CANID_Str = CANID_Str.Trim
+            If CANID_Str <> "" Then
+                CANID_Str = CANID_Str.ToLower()
             Else
                 MessageBox.Show("You must input CAN ID in hex")
                 Capture_CANID = -1
@@ -48,9 +48,9 @@ Partial Public Class frmMain
 
             ' A trailing "x" selects a 29-bit ID. It is removed before the hex parse, so it never
             ' reaches Convert.ToInt32.
-            If str1.Last = "x"c Then
+            If CANID_Str.Last = "x"c Then
                 Extended = &H40000000
-                str1 = str1.Substring(0, Len(str1) - 1)
+                CANID_Str = CANID_Str.Substring(0, Len(CANID_Str) - 1)
                 If Me.Protocol = Protocols.CANOpen Then
                     MessageBox.Show("CAN ID can not be extended for CANOpen")
                     Capture_CANID = -1
@@ -68,7 +68,7 @@ Partial Public Class frmMain
             ' Every failed check sets Capture_CANID to -1, so a half-validated value never remains
             ' as the active filter.
             Try
-                Capture_CANID = Convert.ToInt32(str1, 16)
+                Capture_CANID = Convert.ToInt32(CANID_Str, 16)
             Catch ex As Exception
                 MessageBox.Show("You must input CAN ID in hex")
                 Capture_CANID = -1
@@ -110,29 +110,29 @@ Partial Public Class frmMain
             Try
                 ' The mask must be plain hex with no suffix. Anything that fails to parse,
                 ' including a cancelled prompt, leaves the filter off.
-                i = Convert.ToInt32(MaskCANID_Input, 16)
+                Mask = Convert.ToInt32(MaskCANID_Input, 16)
             Catch ex As Exception
                 MessageBox.Show("You must input CAN ID Mask in hex, and don't have suffix 'x' ")
                 Capture_CANID = -1
                 Exit Sub
             End Try
             If Extended = &H40000000 Then
-                If i > &H1FFFFFFF OrElse i < 0 Then
+                If Mask > &H1FFFFFFF OrElse Mask < 0 Then
                     MessageBox.Show("Cappure extended CAN ID Mask in hex must be 0 to 1FFFFFFF")
                     Capture_CANID = -1
                     Exit Sub
                 End If
             Else
-                If i > &H7FF OrElse i < 0 Then
+                If Mask > &H7FF OrElse Mask < 0 Then
                     MessageBox.Show("Cappure standard CAN ID Mask in hex must be 0 to 7FF")
                     Capture_CANID = -1
                     Exit Sub
                 End If
             End If
             ' The flag bit &H40000000 marks a filter as extended, both here and in Capture_CANID.
-            ' Since i is at most 1FFFFFFF, adding the flag equals a bitwise Or. For example, mask
+            ' Since Mask is at most 1FFFFFFF, adding the flag equals a bitwise Or. For example, mask
             ' 1FFFFFFF becomes 5FFFFFFF.
-            Capture_Mask = i + Extended
+            Capture_Mask = Mask + Extended
             CaptureCANIDToolStripMenuItem.Checked = True
 
             ' The same encoding applies to the ID: 18FEF100 entered as extended is stored as
