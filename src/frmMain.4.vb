@@ -514,7 +514,7 @@ SetupControls:
     '======================================
     Private Sub CANBaudRateToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles CANBaudRateToolStripMenuItem.Click
         Dim BaudRate_Str As String = InputBox("Please set CAN Bus Baud rate in Decimal Digital Number, you can use suffix K or M ", "CAN Bus Baud Rate", CANBaudRate)
-        Dim temp As UInt32
+        Dim NewBaudRate As UInt32
         BaudRate_Str = Trim(BaudRate_Str)
         If BaudRate_Str = "" Then
             '不予理睬
@@ -530,7 +530,7 @@ SetupControls:
                 Exit Sub
             End Try
             tmp = 1000 * tmp
-            If tmp >= 0 AndAlso tmp < UInt32.MaxValue Then temp = CUInt(Fix(tmp + 0.5))
+            If tmp >= 0 AndAlso tmp < UInt32.MaxValue Then NewBaudRate = CUInt(Fix(tmp + 0.5))
         ElseIf BaudRate_Str.Chars(BaudRate_Str.Length - 1) = "M"c Or BaudRate_Str.Chars(BaudRate_Str.Length - 1) = "m"c Then
             '带有M字符
             BaudRate_Str = BaudRate_Str.Substring(0, BaudRate_Str.Length - 1)
@@ -542,30 +542,30 @@ SetupControls:
                 Exit Sub
             End Try
             tmp = 1000000 * tmp
-            If tmp >= 0 AndAlso tmp < UInt32.MaxValue Then temp = CUInt(Fix(tmp + 0.5))
+            If tmp >= 0 AndAlso tmp < UInt32.MaxValue Then NewBaudRate = CUInt(Fix(tmp + 0.5))
         Else
             '不带K或者M
             Try
-                temp = CUInt(BaudRate_Str)
+                NewBaudRate = CUInt(BaudRate_Str)
             Catch ex As Exception
                 MsgBox("CAN bus Baud Rate must be decimal digital number", MsgBoxStyle.Critical, "CAN BUS Baud Rate Setting Error")
                 Exit Sub
             End Try
         End If
 
-        If temp >= 25000 AndAlso temp <= 1000000 Then
-            If temp < 50000 Then
-                If 1500000 Mod temp <> 0 Then
+        If NewBaudRate >= 25000 AndAlso NewBaudRate <= 1000000 Then
+            If NewBaudRate < 50000 Then
+                If 1500000 Mod NewBaudRate <> 0 Then
                     MsgBox("1500000/BaudRate must be integer when Baudrate<50K", MsgBoxStyle.Critical, "CAN BUS Baud Rate Setting Error")
                     Return
                 End If
             Else
-                If 3000000 Mod temp <> 0 Then
+                If 3000000 Mod NewBaudRate <> 0 Then
                     MsgBox("3000000/BaudRate must be integer when Baudrate>=50K", MsgBoxStyle.Critical, "CAN BUS Baud Rate Setting Error")
                     Return
                 End If
             End If
-            CANBaudRate = temp
+            CANBaudRate = NewBaudRate
             ToolStripStatusBaudRate.Text = "   CAN Baud Rate:" & CANBaudRate & " bps  "
         Else
             MsgBox("CAN bus Baud Rate must be in the range [25k, 1M] ", MsgBoxStyle.Critical, "CAN BUS Baud Rate Setting Error")
