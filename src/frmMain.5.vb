@@ -15,7 +15,7 @@ Partial Public Class frmMain
         FileToDisplay.Filter = "Analyzer Config|*.cfg"
 
         If FileToDisplay.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            SaveMenuFolder = FileToDisplay.FileName
+            TransmitFileName = FileToDisplay.FileName
             SaveTransmitFileToolStripMenuItem.Enabled = True
 
             Dim TransmitReadBin As BinaryFormatter
@@ -172,7 +172,7 @@ Partial Public Class frmMain
             Dim TransmitSaveBin As BinaryFormatter
             Dim TransmitSaveSt As FileStream
             TransmitSaveBin = New BinaryFormatter()
-            SaveMenuFolder = SaveTransmitFile.FileName
+            TransmitFileName = SaveTransmitFile.FileName
             TransmitSaveSt = SaveTransmitFile.OpenFile()
             TransmitSaveSt.SetLength(0)
 
@@ -208,7 +208,7 @@ Partial Public Class frmMain
         Call CloseAllToolWindowsToolStripMenuItem_Click(sender, e)
         Dim TransmitSaveBin As BinaryFormatter
         Dim TransmitSaveSt As FileStream
-        TransmitSaveSt = New FileStream(SaveMenuFolder, FileMode.Create)
+        TransmitSaveSt = New FileStream(TransmitFileName, FileMode.Create)
         TransmitSaveBin = New BinaryFormatter()
 
 

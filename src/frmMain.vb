@@ -117,7 +117,7 @@ Partial Public Class frmMain
     Public Shared CANOpenRPDOx_FromPeriods() As UInt32
     Public Shared CANOpenSYNC() As UInt32
 
-    Private SaveMenuFolder As String
+    Private TransmitFileName As String
 
 
     ''' <summary>
