@@ -113,7 +113,6 @@ DATA_Set:
             frmMain.TransmitPriodNoProtocol_closedWin_Value(k).Periods = txtPeriod(k).Text
             frmMain.TransmitPriodNoProtocol_closedWin_Value(k).Sync = chkSync(k).Checked
 
-            tmpstr = txtData1(k).Text
             ' All eight bytes follow the same pattern. Empty or unparseable text throws and is
             ' caught, giving -1. A value above 255 also gives -1.
             If DataUseHex Then
