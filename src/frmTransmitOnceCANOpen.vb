@@ -589,13 +589,13 @@ ENDOFWITHCOBIDFORPDOX:
     ''' parameters choose the base for the COB-ID and for the data bytes.
     ''' </summary>
     Private Function verifyRowHEXDecimal(ByVal CANIDUseHexParameter As Boolean, ByVal DataUseHexParameter As Boolean, ByVal row As Integer) As Boolean
-        Dim result As Boolean = False
+        Dim invalidData As Boolean = False
         Dim ms As String
         Dim val As UInt32
         ' Yellow left by the Leave handler, or a blank box as Load restores a saved -1, marks an
         ' invalid node ID. The row is refused without checking anything else.
         If txtNodeID(row).BackColor = Color.Yellow Or Trim(txtNodeID(row).Text) = "" Then
-            result = True
+            invalidData = True
             Return False
         End If
         If CANIDUseHexParameter Then
@@ -604,24 +604,24 @@ ENDOFWITHCOBIDFORPDOX:
             ' in the same pass.
             If ms.Length = 0 Then
                 txtCOBID(row).BackColor = Color.Yellow
-                result = True
+                invalidData = True
             Else
                 Try
                     val = Convert.ToUInt32(ms, 16)
                     If val > 2047 Then
                         txtCOBID(row).BackColor = Color.Yellow
-                        result = True
+                        invalidData = True
                         Return False
                     End If
                     ' COB-ID 0 is accepted only for NMT (object type 0).
                     If val = 0 And cmbObjType(row).SelectedIndex <> 0 Then
                         txtCOBID(row).BackColor = Color.Yellow
-                        result = True
+                        invalidData = True
                         Return False
                     End If
                 Catch ex As Exception
                     txtCOBID(row).BackColor = Color.Yellow
-                    result = True
+                    invalidData = True
                     Return False
                 End Try
                 ' This is reached only when the value passed both range checks.
@@ -633,23 +633,23 @@ ENDOFWITHCOBIDFORPDOX:
             ms = Trim(txtCOBID(row).Text)
             If ms.Length = 0 Then
                 txtCOBID(row).BackColor = Color.Yellow
-                result = True
+                invalidData = True
             Else
                 Try
                     val = Convert.ToUInt32(ms)
                     If val > 2047 Then
                         txtCOBID(row).BackColor = Color.Yellow
-                        result = True
+                        invalidData = True
                         Return False
                     End If
                     If val = 0 And cmbObjType(row).SelectedIndex <> 0 Then
                         txtCOBID(row).BackColor = Color.Yellow
-                        result = True
+                        invalidData = True
                         Return False
                     End If
                 Catch ex As Exception
                     txtCOBID(row).BackColor = Color.Yellow
-                    result = True
+                    invalidData = True
                     Return False
                 End Try
                 txtCOBID(row).BackColor = SystemColors.Window
@@ -671,20 +671,20 @@ ENDOFWITHCOBIDFORPDOX:
                     If ms.Length = 0 Then
                         If cmbDLC(index).SelectedIndex > 0 Then
                             txtData1(index).BackColor = Color.Yellow
-                            result = True
+                            invalidData = True
                         End If
                     Else
                         Try
                             val = Convert.ToUInt32(ms, 16)
                             If val > 255 Then
                                 txtData1(index).BackColor = Color.Yellow
-                                result = True
+                                invalidData = True
                                 ' This jumps to Next, which ends the check of this row.
                                 GoTo ENDOFVERIFICATION
                             End If
                         Catch ex As Exception
                             txtData1(index).BackColor = Color.Yellow
-                            result = True
+                            invalidData = True
                             GoTo ENDOFVERIFICATION
                         End Try
                         txtData1(index).BackColor = SystemColors.Window
@@ -695,19 +695,19 @@ ENDOFWITHCOBIDFORPDOX:
                         If ms.Length = 0 Then
                             If cmbDLC(index).SelectedIndex > 1 Then
                                 txtData2(index).BackColor = Color.Yellow
-                                result = True
+                                invalidData = True
                             End If
                         Else
                             Try
                                 val = Convert.ToUInt32(ms, 16)
                                 If val > 255 Then
                                     txtData2(index).BackColor = Color.Yellow
-                                    result = True
+                                    invalidData = True
                                     GoTo ENDOFVERIFICATION
                                 End If
                             Catch ex As Exception
                                 txtData2(index).BackColor = Color.Yellow
-                                result = True
+                                invalidData = True
                                 GoTo ENDOFVERIFICATION
                             End Try
                             txtData2(index).BackColor = SystemColors.Window
@@ -718,19 +718,19 @@ ENDOFWITHCOBIDFORPDOX:
                             If ms.Length = 0 Then
                                 If cmbDLC(index).SelectedIndex > 2 Then
                                     txtData3(index).BackColor = Color.Yellow
-                                    result = True
+                                    invalidData = True
                                 End If
                             Else
                                 Try
                                     val = Convert.ToUInt32(ms, 16)
                                     If val > 255 Then
                                         txtData3(index).BackColor = Color.Yellow
-                                        result = True
+                                        invalidData = True
                                         GoTo ENDOFVERIFICATION
                                     End If
                                 Catch ex As Exception
                                     txtData3(index).BackColor = Color.Yellow
-                                    result = True
+                                    invalidData = True
                                     GoTo ENDOFVERIFICATION
                                 End Try
                                 txtData3(index).BackColor = SystemColors.Window
@@ -741,19 +741,19 @@ ENDOFWITHCOBIDFORPDOX:
                                 If ms.Length = 0 Then
                                     If cmbDLC(index).SelectedIndex > 3 Then
                                         txtData4(index).BackColor = Color.Yellow
-                                        result = True
+                                        invalidData = True
                                     End If
                                 Else
                                     Try
                                         val = Convert.ToUInt32(ms, 16)
                                         If val > 255 Then
                                             txtData4(index).BackColor = Color.Yellow
-                                            result = True
+                                            invalidData = True
                                             GoTo ENDOFVERIFICATION
                                         End If
                                     Catch ex As Exception
                                         txtData4(index).BackColor = Color.Yellow
-                                        result = True
+                                        invalidData = True
                                         GoTo ENDOFVERIFICATION
                                     End Try
                                     txtData4(index).BackColor = SystemColors.Window
@@ -764,19 +764,19 @@ ENDOFWITHCOBIDFORPDOX:
                                     If ms.Length = 0 Then
                                         If cmbDLC(index).SelectedIndex > 4 Then
                                             txtData5(index).BackColor = Color.Yellow
-                                            result = True
+                                            invalidData = True
                                         End If
                                     Else
                                         Try
                                             val = Convert.ToUInt32(ms, 16)
                                             If val > 255 Then
                                                 txtData5(index).BackColor = Color.Yellow
-                                                result = True
+                                                invalidData = True
                                                 GoTo ENDOFVERIFICATION
                                             End If
                                         Catch ex As Exception
                                             txtData5(index).BackColor = Color.Yellow
-                                            result = True
+                                            invalidData = True
                                             GoTo ENDOFVERIFICATION
                                         End Try
                                         txtData5(index).BackColor = SystemColors.Window
@@ -787,19 +787,19 @@ ENDOFWITHCOBIDFORPDOX:
                                         If ms.Length = 0 Then
                                             If cmbDLC(index).SelectedIndex > 5 Then
                                                 txtData6(index).BackColor = Color.Yellow
-                                                result = True
+                                                invalidData = True
                                             End If
                                         Else
                                             Try
                                                 val = Convert.ToUInt32(ms, 16)
                                                 If val > 255 Then
                                                     txtData6(index).BackColor = Color.Yellow
-                                                    result = True
+                                                    invalidData = True
                                                     GoTo ENDOFVERIFICATION
                                                 End If
                                             Catch ex As Exception
                                                 txtData6(index).BackColor = Color.Yellow
-                                                result = True
+                                                invalidData = True
                                                 GoTo ENDOFVERIFICATION
                                             End Try
                                             txtData6(index).BackColor = SystemColors.Window
@@ -810,19 +810,19 @@ ENDOFWITHCOBIDFORPDOX:
                                             If ms.Length = 0 Then
                                                 If cmbDLC(index).SelectedIndex > 6 Then
                                                     txtData7(index).BackColor = Color.Yellow
-                                                    result = True
+                                                    invalidData = True
                                                 End If
                                             Else
                                                 Try
                                                     val = Convert.ToUInt32(ms, 16)
                                                     If val > 255 Then
                                                         txtData7(index).BackColor = Color.Yellow
-                                                        result = True
+                                                        invalidData = True
                                                         GoTo ENDOFVERIFICATION
                                                     End If
                                                 Catch ex As Exception
                                                     txtData7(index).BackColor = Color.Yellow
-                                                    result = True
+                                                    invalidData = True
                                                     GoTo ENDOFVERIFICATION
                                                 End Try
                                                 txtData7(index).BackColor = SystemColors.Window
@@ -833,19 +833,19 @@ ENDOFWITHCOBIDFORPDOX:
                                                 If ms.Length = 0 Then
                                                     If cmbDLC(index).SelectedIndex > 7 Then
                                                         txtData8(index).BackColor = Color.Yellow
-                                                        result = True
+                                                        invalidData = True
                                                     End If
                                                 Else
                                                     Try
                                                         val = Convert.ToUInt32(ms, 16)
                                                         If val > 255 Then
                                                             txtData8(index).BackColor = Color.Yellow
-                                                            result = True
+                                                            invalidData = True
                                                             GoTo ENDOFVERIFICATION
                                                         End If
                                                     Catch ex As Exception
                                                         txtData8(index).BackColor = Color.Yellow
-                                                        result = True
+                                                        invalidData = True
                                                         GoTo ENDOFVERIFICATION
                                                     End Try
                                                     txtData8(index).BackColor = SystemColors.Window
@@ -873,19 +873,19 @@ ENDOFVERIFICATION:
                     If ms.Length = 0 Then
                         If cmbDLC(index).SelectedIndex > 0 Then
                             txtData1(index).BackColor = Color.Yellow
-                            result = True
+                            invalidData = True
                         End If
                     Else
                         Try
                             val = Convert.ToUInt32(ms)
                             If val > 255 Then
                                 txtData1(index).BackColor = Color.Yellow
-                                result = True
+                                invalidData = True
                                 GoTo END_OF_VERIFY_ROW
                             End If
                         Catch ex As Exception
                             txtData1(index).BackColor = Color.Yellow
-                            result = True
+                            invalidData = True
                             GoTo END_OF_VERIFY_ROW
                         End Try
                         txtData1(index).BackColor = SystemColors.Window
@@ -896,19 +896,19 @@ ENDOFVERIFICATION:
                         If ms.Length = 0 Then
                             If cmbDLC(index).SelectedIndex > 1 Then
                                 txtData2(index).BackColor = Color.Yellow
-                                result = True
+                                invalidData = True
                             End If
                         Else
                             Try
                                 val = Convert.ToUInt32(ms)
                                 If val > 255 Then
                                     txtData2(index).BackColor = Color.Yellow
-                                    result = True
+                                    invalidData = True
                                     GoTo END_OF_VERIFY_ROW
                                 End If
                             Catch ex As Exception
                                 txtData2(index).BackColor = Color.Yellow
-                                result = True
+                                invalidData = True
                                 GoTo END_OF_VERIFY_ROW
                             End Try
                             txtData2(index).BackColor = SystemColors.Window
@@ -919,19 +919,19 @@ ENDOFVERIFICATION:
                             If ms.Length = 0 Then
                                 If cmbDLC(index).SelectedIndex > 2 Then
                                     txtData3(index).BackColor = Color.Yellow
-                                    result = True
+                                    invalidData = True
                                 End If
                             Else
                                 Try
                                     val = Convert.ToUInt32(ms)
                                     If val > 255 Then
                                         txtData3(index).BackColor = Color.Yellow
-                                        result = True
+                                        invalidData = True
                                         GoTo END_OF_VERIFY_ROW
                                     End If
                                 Catch ex As Exception
                                     txtData3(index).BackColor = Color.Yellow
-                                    result = True
+                                    invalidData = True
                                     GoTo END_OF_VERIFY_ROW
                                 End Try
                                 txtData3(index).BackColor = SystemColors.Window
@@ -942,19 +942,19 @@ ENDOFVERIFICATION:
                                 If ms.Length = 0 Then
                                     If cmbDLC(index).SelectedIndex > 3 Then
                                         txtData4(index).BackColor = Color.Yellow
-                                        result = True
+                                        invalidData = True
                                     End If
                                 Else
                                     Try
                                         val = Convert.ToUInt32(ms)
                                         If val > 255 Then
                                             txtData4(index).BackColor = Color.Yellow
-                                            result = True
+                                            invalidData = True
                                             GoTo END_OF_VERIFY_ROW
                                         End If
                                     Catch ex As Exception
                                         txtData4(index).BackColor = Color.Yellow
-                                        result = True
+                                        invalidData = True
                                         GoTo END_OF_VERIFY_ROW
                                     End Try
                                     txtData4(index).BackColor = SystemColors.Window
@@ -965,19 +965,19 @@ ENDOFVERIFICATION:
                                     If ms.Length = 0 Then
                                         If cmbDLC(index).SelectedIndex > 4 Then
                                             txtData5(index).BackColor = Color.Yellow
-                                            result = True
+                                            invalidData = True
                                         End If
                                     Else
                                         Try
                                             val = Convert.ToUInt32(ms)
                                             If val > 255 Then
                                                 txtData5(index).BackColor = Color.Yellow
-                                                result = True
+                                                invalidData = True
                                                 GoTo END_OF_VERIFY_ROW
                                             End If
                                         Catch ex As Exception
                                             txtData5(index).BackColor = Color.Yellow
-                                            result = True
+                                            invalidData = True
                                             GoTo END_OF_VERIFY_ROW
                                         End Try
                                         txtData5(index).BackColor = SystemColors.Window
@@ -988,19 +988,19 @@ ENDOFVERIFICATION:
                                         If ms.Length = 0 Then
                                             If cmbDLC(index).SelectedIndex > 5 Then
                                                 txtData6(index).BackColor = Color.Yellow
-                                                result = True
+                                                invalidData = True
                                             End If
                                         Else
                                             Try
                                                 val = Convert.ToUInt32(ms)
                                                 If val > 255 Then
                                                     txtData6(index).BackColor = Color.Yellow
-                                                    result = True
+                                                    invalidData = True
                                                     GoTo END_OF_VERIFY_ROW
                                                 End If
                                             Catch ex As Exception
                                                 txtData6(index).BackColor = Color.Yellow
-                                                result = True
+                                                invalidData = True
                                                 GoTo END_OF_VERIFY_ROW
                                             End Try
                                             txtData6(index).BackColor = SystemColors.Window
@@ -1011,19 +1011,19 @@ ENDOFVERIFICATION:
                                             If ms.Length = 0 Then
                                                 If cmbDLC(index).SelectedIndex > 6 Then
                                                     txtData7(index).BackColor = Color.Yellow
-                                                    result = True
+                                                    invalidData = True
                                                 End If
                                             Else
                                                 Try
                                                     val = Convert.ToUInt32(ms)
                                                     If val > 255 Then
                                                         txtData7(index).BackColor = Color.Yellow
-                                                        result = True
+                                                        invalidData = True
                                                         GoTo END_OF_VERIFY_ROW
                                                     End If
                                                 Catch ex As Exception
                                                     txtData7(index).BackColor = Color.Yellow
-                                                    result = True
+                                                    invalidData = True
                                                     GoTo END_OF_VERIFY_ROW
                                                 End Try
                                                 txtData7(index).BackColor = SystemColors.Window
@@ -1034,19 +1034,19 @@ ENDOFVERIFICATION:
                                                 If ms.Length = 0 Then
                                                     If cmbDLC(index).SelectedIndex > 7 Then
                                                         txtData8(index).BackColor = Color.Yellow
-                                                        result = True
+                                                        invalidData = True
                                                     End If
                                                 Else
                                                     Try
                                                         val = Convert.ToUInt32(ms)
                                                         If val > 255 Then
                                                             txtData8(index).BackColor = Color.Yellow
-                                                            result = True
+                                                            invalidData = True
                                                             GoTo END_OF_VERIFY_ROW
                                                         End If
                                                     Catch ex As Exception
                                                         txtData8(index).BackColor = Color.Yellow
-                                                        result = True
+                                                        invalidData = True
                                                         GoTo END_OF_VERIFY_ROW
                                                     End Try
                                                     txtData8(index).BackColor = SystemColors.Window
@@ -1063,8 +1063,8 @@ ENDOFVERIFICATION:
 END_OF_VERIFY_ROW:
             Next
         End If
-        ' result becomes True as soon as any field has been flagged.
-        Return Not (result)
+        ' invalidData becomes True as soon as any field has been flagged.
+        Return Not (invalidData)
     End Function
 
     ''' <summary>
@@ -1074,7 +1074,7 @@ END_OF_VERIFY_ROW:
     ''' even when some fields failed, so a yellow field may still hold old-base text.
     ''' </summary>
     Public Sub setHEXDecimal(ByVal CANIDUseHexParameter As Boolean, ByVal DataUseHexParameter As Boolean)
-        Dim result As Boolean = False
+        Dim invalidData As Boolean = False
         Dim ms As String
         Dim val As UInt32
         ' Nothing is rewritten when the ID base is unchanged.
@@ -1089,12 +1089,12 @@ END_OF_VERIFY_ROW:
                             val = Convert.ToUInt32(ms)
                             If val > 2047 Then
                                 txtCOBID(index).BackColor = Color.Yellow
-                                result = True
+                                invalidData = True
                                 GoTo END_OF_CONVERTION_OF_COBID
                             End If
                         Catch ex As Exception
                             txtCOBID(index).BackColor = Color.Yellow
-                            result = True
+                            invalidData = True
                             GoTo END_OF_CONVERTION_OF_COBID
                         End Try
                         txtCOBID(index).BackColor = SystemColors.Window
@@ -1111,12 +1111,12 @@ END_OF_CONVERTION_OF_COBID:
                             val = Convert.ToByte(ms)
                             If val > 127 Then
                                 txtNodeID(index).BackColor = Color.Yellow
-                                result = True
+                                invalidData = True
                                 GoTo END_OF_CONVERTION_OF_NID
                             End If
                         Catch ex As Exception
                             txtNodeID(index).BackColor = Color.Yellow
-                            result = True
+                            invalidData = True
                             GoTo END_OF_CONVERTION_OF_NID
                         End Try
                         txtNodeID(index).BackColor = SystemColors.Window
@@ -1135,7 +1135,7 @@ END_OF_CONVERTION_OF_NID:
                                 val = Convert.ToByte(ms)
                             Catch ex As Exception
                                 txtCS_State(index).BackColor = Color.Yellow
-                                result = True
+                                invalidData = True
                                 GoTo END_OF_CONVERTION_OF_CS
                             End Try
                             txtCS_State(index).BackColor = SystemColors.Window
@@ -1153,12 +1153,12 @@ END_OF_CONVERTION_OF_CS:
                             val = Convert.ToUInt32(ms, 16)
                             If val > 2047 Then
                                 txtCOBID(index).BackColor = Color.Yellow
-                                result = True
+                                invalidData = True
                                 GoTo END_OF_CONVERTION_OF_COBID_B
                             End If
                         Catch ex As Exception
                             txtCOBID(index).BackColor = Color.Yellow
-                            result = True
+                            invalidData = True
                             GoTo END_OF_CONVERTION_OF_COBID_B
                         End Try
                         txtCOBID(index).BackColor = SystemColors.Window
@@ -1172,12 +1172,12 @@ END_OF_CONVERTION_OF_COBID_B:
                             val = Convert.ToByte(ms, 16)
                             If val > 127 Then
                                 txtNodeID(index).BackColor = Color.Yellow
-                                result = True
+                                invalidData = True
                                 GoTo END_OF_CONVERTION_OF_NID_B
                             End If
                         Catch ex As Exception
                             txtNodeID(index).BackColor = Color.Yellow
-                            result = True
+                            invalidData = True
                             GoTo END_OF_CONVERTION_OF_NID_B
                         End Try
                         txtNodeID(index).BackColor = SystemColors.Window
@@ -1191,7 +1191,7 @@ END_OF_CONVERTION_OF_NID_B:
                                 val = Convert.ToByte(ms, 16)
                             Catch ex As Exception
                                 txtCS_State(index).BackColor = Color.Yellow
-                                result = True
+                                invalidData = True
                                 GoTo END_OF_CONVERTION_OF_CS_B
                             End Try
                             txtCS_State(index).BackColor = SystemColors.Window
@@ -1214,12 +1214,12 @@ END_OF_CONVERTION_OF_CS_B:
                             val = Convert.ToUInt32(ms)
                             If val > 255 Then
                                 txtData1(index).BackColor = Color.Yellow
-                                result = True
+                                invalidData = True
                                 GoTo END_OF_CONVERT_D1
                             End If
                         Catch ex As Exception
                             txtData1(index).BackColor = Color.Yellow
-                            result = True
+                            invalidData = True
                             GoTo END_OF_CONVERT_D1
                         End Try
                         txtData1(index).BackColor = SystemColors.Window
@@ -1234,12 +1234,12 @@ END_OF_CONVERT_D1:
                             val = Convert.ToUInt32(ms)
                             If val > 255 Then
                                 txtData2(index).BackColor = Color.Yellow
-                                result = True
+                                invalidData = True
                                 GoTo END_OF_CONVERT_D2
                             End If
                         Catch ex As Exception
                             txtData2(index).BackColor = Color.Yellow
-                            result = True
+                            invalidData = True
                             GoTo END_OF_CONVERT_D2
                         End Try
                         txtData2(index).BackColor = SystemColors.Window
@@ -1252,12 +1252,12 @@ END_OF_CONVERT_D2:
                             val = Convert.ToUInt32(ms)
                             If val > 255 Then
                                 txtData3(index).BackColor = Color.Yellow
-                                result = True
+                                invalidData = True
                                 GoTo END_OF_CONVERT_D3
                             End If
                         Catch ex As Exception
                             txtData3(index).BackColor = Color.Yellow
-                            result = True
+                            invalidData = True
                             GoTo END_OF_CONVERT_D3
                         End Try
                         txtData3(index).BackColor = SystemColors.Window
@@ -1270,12 +1270,12 @@ END_OF_CONVERT_D3:
                             val = Convert.ToUInt32(ms)
                             If val > 255 Then
                                 txtData4(index).BackColor = Color.Yellow
-                                result = True
+                                invalidData = True
                                 GoTo END_OF_CONVERT_D4
                             End If
                         Catch ex As Exception
                             txtData4(index).BackColor = Color.Yellow
-                            result = True
+                            invalidData = True
                             GoTo END_OF_CONVERT_D4
                         End Try
                         txtData4(index).BackColor = SystemColors.Window
@@ -1288,12 +1288,12 @@ END_OF_CONVERT_D4:
                             val = Convert.ToUInt32(ms)
                             If val > 255 Then
                                 txtData5(index).BackColor = Color.Yellow
-                                result = True
+                                invalidData = True
                                 GoTo END_OF_CONVERT_D5
                             End If
                         Catch ex As Exception
                             txtData5(index).BackColor = Color.Yellow
-                            result = True
+                            invalidData = True
                             GoTo END_OF_CONVERT_D5
                         End Try
                         txtData5(index).BackColor = SystemColors.Window
@@ -1306,12 +1306,12 @@ END_OF_CONVERT_D5:
                             val = Convert.ToUInt32(ms)
                             If val > 255 Then
                                 txtData6(index).BackColor = Color.Yellow
-                                result = True
+                                invalidData = True
                                 GoTo END_OF_CONVERT_D6
                             End If
                         Catch ex As Exception
                             txtData6(index).BackColor = Color.Yellow
-                            result = True
+                            invalidData = True
                             GoTo END_OF_CONVERT_D6
                         End Try
                         txtData6(index).BackColor = SystemColors.Window
@@ -1324,12 +1324,12 @@ END_OF_CONVERT_D6:
                             val = Convert.ToUInt32(ms)
                             If val > 255 Then
                                 txtData7(index).BackColor = Color.Yellow
-                                result = True
+                                invalidData = True
                                 GoTo END_OF_CONVERT_D7
                             End If
                         Catch ex As Exception
                             txtData7(index).BackColor = Color.Yellow
-                            result = True
+                            invalidData = True
                             GoTo END_OF_CONVERT_D7
                         End Try
                         txtData7(index).BackColor = SystemColors.Window
@@ -1342,12 +1342,12 @@ END_OF_CONVERT_D7:
                             val = Convert.ToUInt32(ms)
                             If val > 255 Then
                                 txtData8(index).BackColor = Color.Yellow
-                                result = True
+                                invalidData = True
                                 GoTo END_OF_CONVERT_ROW
                             End If
                         Catch ex As Exception
                             txtData8(index).BackColor = Color.Yellow
-                            result = True
+                            invalidData = True
                             GoTo END_OF_CONVERT_ROW
                         End Try
                         txtData8(index).BackColor = SystemColors.Window
@@ -1365,12 +1365,12 @@ END_OF_CONVERT_ROW:
                             val = Convert.ToUInt32(ms, 16)
                             If val > 255 Then
                                 txtData1(index).BackColor = Color.Yellow
-                                result = True
+                                invalidData = True
                                 GoTo END_OF_CONVERT_D1_B
                             End If
                         Catch ex As Exception
                             txtData1(index).BackColor = Color.Yellow
-                            result = True
+                            invalidData = True
                             GoTo END_OF_CONVERT_D1_B
                         End Try
                         txtData1(index).BackColor = SystemColors.Window
@@ -1383,12 +1383,12 @@ END_OF_CONVERT_D1_B:
                             val = Convert.ToUInt32(ms, 16)
                             If val > 255 Then
                                 txtData2(index).BackColor = Color.Yellow
-                                result = True
+                                invalidData = True
                                 GoTo END_OF_CONVERT_D2_B
                             End If
                         Catch ex As Exception
                             txtData2(index).BackColor = Color.Yellow
-                            result = True
+                            invalidData = True
                             GoTo END_OF_CONVERT_D2_B
                         End Try
                         txtData2(index).BackColor = SystemColors.Window
@@ -1401,12 +1401,12 @@ END_OF_CONVERT_D2_B:
                             val = Convert.ToUInt32(ms, 16)
                             If val > 255 Then
                                 txtData3(index).BackColor = Color.Yellow
-                                result = True
+                                invalidData = True
                                 GoTo END_OF_CONVERT_D3_B
                             End If
                         Catch ex As Exception
                             txtData3(index).BackColor = Color.Yellow
-                            result = True
+                            invalidData = True
                             GoTo END_OF_CONVERT_D3_B
                         End Try
                         txtData3(index).BackColor = SystemColors.Window
@@ -1419,12 +1419,12 @@ END_OF_CONVERT_D3_B:
                             val = Convert.ToUInt32(ms, 16)
                             If val > 255 Then
                                 txtData4(index).BackColor = Color.Yellow
-                                result = True
+                                invalidData = True
                                 GoTo END_OF_CONVERT_D4_B
                             End If
                         Catch ex As Exception
                             txtData4(index).BackColor = Color.Yellow
-                            result = True
+                            invalidData = True
                             GoTo END_OF_CONVERT_D4_B
                         End Try
                         txtData4(index).BackColor = SystemColors.Window
@@ -1437,12 +1437,12 @@ END_OF_CONVERT_D4_B:
                             val = Convert.ToUInt32(ms, 16)
                             If val > 255 Then
                                 txtData5(index).BackColor = Color.Yellow
-                                result = True
+                                invalidData = True
                                 GoTo END_OF_CONVERT_D5_B
                             End If
                         Catch ex As Exception
                             txtData5(index).BackColor = Color.Yellow
-                            result = True
+                            invalidData = True
                             GoTo END_OF_CONVERT_D5_B
                         End Try
                         txtData5(index).BackColor = SystemColors.Window
@@ -1455,12 +1455,12 @@ END_OF_CONVERT_D5_B:
                             val = Convert.ToUInt32(ms, 16)
                             If val > 255 Then
                                 txtData6(index).BackColor = Color.Yellow
-                                result = True
+                                invalidData = True
                                 GoTo END_OF_CONVERT_D6_B
                             End If
                         Catch ex As Exception
                             txtData6(index).BackColor = Color.Yellow
-                            result = True
+                            invalidData = True
                             GoTo END_OF_CONVERT_D6_B
                         End Try
                         txtData6(index).BackColor = SystemColors.Window
@@ -1473,12 +1473,12 @@ END_OF_CONVERT_D6_B:
                             val = Convert.ToUInt32(ms, 16)
                             If val > 255 Then
                                 txtData7(index).BackColor = Color.Yellow
-                                result = True
+                                invalidData = True
                                 GoTo END_OF_CONVERT_D7_B
                             End If
                         Catch ex As Exception
                             txtData7(index).BackColor = Color.Yellow
-                            result = True
+                            invalidData = True
                             GoTo END_OF_CONVERT_D7_B
                         End Try
                         txtData7(index).BackColor = SystemColors.Window
@@ -1491,12 +1491,12 @@ END_OF_CONVERT_D7_B:
                             val = Convert.ToUInt32(ms, 16)
                             If val > 255 Then
                                 txtData8(index).BackColor = Color.Yellow
-                                result = True
+                                invalidData = True
                                 GoTo END_OF_CONVERT_ROW_B
                             End If
                         Catch ex As Exception
                             txtData8(index).BackColor = Color.Yellow
-                            result = True
+                            invalidData = True
                             GoTo END_OF_CONVERT_ROW_B
                         End Try
                         txtData8(index).BackColor = SystemColors.Window
@@ -1507,7 +1507,7 @@ END_OF_CONVERT_ROW_B:
             End If
         End If
         ' One message covers every field flagged in this call.
-        If result Then
+        If invalidData Then
             MsgBox("some data format or values (in yellow color) are invalid", MsgBoxStyle.Critical, "Error in Data or COB ID Input")
         End If
         ' The bases are stored after conversion, so the next parse uses the new base.
