@@ -299,7 +299,6 @@ ENDOFWITHCOBIDFORPDOX:
     ''' the bases this form was created with.
     ''' </summary>
     Private Sub frmTransmitOnceCANOpen_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Dim val As UInt32
         ' Send_Click treats a one-element list as empty and appends at Length-2. Both lists must
         ' therefore exist, with that spare slot, before any row is sent.
         If frmMain.CANOpenTPDOx_FromOnce Is Nothing Then
@@ -1799,7 +1798,6 @@ END_OF_CONVERT_ROW_B:
     ''' </summary>
     Private Sub cmbObjType_SelectedIndexChanged(sender As Object, e As EventArgs)
 
-        Dim canid As UInt32
         Dim index As Integer = sender.name
         Dim temp As UInt32
         ' Column 3 holds at most one CS control. It is removed first, so a repeated call or a
