@@ -83,7 +83,6 @@ Public Class frmTransmitOnceCANOpen
 ENDOFTHISROWOFNODEID:
             frmMain.TransmitOnceCANOpen_closedWin_Value(indx).dlc_index = cmbDLC(indx).SelectedIndex
             frmMain.TransmitOnceCANOpen_closedWin_Value(indx).RTR = chkRTR(indx).Checked
-            ms = txtData1(indx).Text
             If DataUseHex Then
                 Try
                     ' An empty box throws here and is saved as -1, the same as unparsable text.

@@ -127,10 +127,9 @@ Public Class frmTransmitOnceJ1939
             frmMain.TransmitOnceJ1939_closedWin_Value(j).Pri_index = cmbPri(j).SelectedIndex
 
             ' assign -1 if invalid or empty
-            strVal = txtData1(j).Text   ' D1
             ' The text is not trimmed here. An empty or unparsable box throws and is saved as -1.
             ' In hex, the "0x" prefix written by Load is accepted.
-            Try
+            Try ' D1
                 If DataUseHex Then
                     tempUint = Convert.ToUInt32(txtData1(j).Text, 16)
                 Else

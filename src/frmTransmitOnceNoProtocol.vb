@@ -115,7 +115,6 @@ Public Class frmTransmitOnceNoProtocol
             frmMain.TransmitOnceNoProtocol_closedWin_Value(index).RTR = chkRTR(index).Checked
             ' Data bytes are saved whatever the DLC, so bytes hidden by a smaller DLC survive
             ' closing and reopening. An empty box makes Convert throw, which stores -1.
-            MSGvar_S = txtData1(index).Text
             If (DataUseHex = True) Then
                 Try
                     MSGvar = Convert.ToUInt32(txtData1(index).Text, 16)
