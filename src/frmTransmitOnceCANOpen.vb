@@ -14,13 +14,13 @@ Public Class frmTransmitOnceCANOpen
     Dim txtData3(9) As TextBox
     Dim txtData4(9) As TextBox
     Dim txtData5(9) As TextBox
-    Dim txtData6(9) As TextBOX
+    Dim txtData6(9) As TextBox
     Dim txtData7(9) As TextBox
     Dim txtData8(9) As TextBox
     Dim cmbObjType(9) As ComboBox
     Dim txtNodeID(9) As TextBox
     Dim cmbCS_State(9) As ComboBox
-    Dim txtCS_State(9) As TextBOX
+    Dim txtCS_State(9) As TextBox
     Dim cmbDLC(9) As ComboBox
     Dim btnCMD(9) As Button
     Dim chkRTR(9) As CheckBox
