@@ -1597,7 +1597,7 @@ END_OF_CONVERT_ROW_B:
                 Dim i As Int32
                 For i = 0 To frmMain.CANOpenRPDOx_FromOnce.Length - 2  ' search if the RPDO has already in the list
                     ' This uses the same COB-ID-only match as the TPDOx list.
-                    If (frmMain.CANOpenRPDOx_FromOnce(i) And &HFFFFUL) = canid Then  ' found same RPDOx, no need to add to the list
+                    If (frmMain.CANOpenRPDOx_FromOnce(i) And &HFFFFUI) = canid Then  ' found same RPDOx, no need to add to the list
                         Exit For
                     End If
                     If i = frmMain.CANOpenRPDOx_FromOnce.Length - 2 Then  ' the RPDO number has not been in the list yet
