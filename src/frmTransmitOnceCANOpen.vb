@@ -2122,20 +2122,6 @@ END_OF_CONVERT_ROW_B:
                             txtNodeID(index).BackColor = Color.Yellow
                         End If
                     Catch ex As Exception
-                        temp = 0
-                        If temp = 0 Then
-                            temp = 1
-                            If IDUseHex Then
-                                txtNodeID(index).Text = "0x01"
-                            Else
-                                txtNodeID(index).Text = "1"
-                            End If
-                            txtNodeID(index).BackColor = SystemColors.Window
-                        End If
-                    End Try
-                Else
-                    temp = 0
-                    If temp = 0 Then
                         temp = 1
                         If IDUseHex Then
                             txtNodeID(index).Text = "0x01"
@@ -2143,7 +2129,15 @@ END_OF_CONVERT_ROW_B:
                             txtNodeID(index).Text = "1"
                         End If
                         txtNodeID(index).BackColor = SystemColors.Window
+                    End Try
+                Else
+                    temp = 1
+                    If IDUseHex Then
+                        txtNodeID(index).Text = "0x01"
+                    Else
+                        txtNodeID(index).Text = "1"
                     End If
+                    txtNodeID(index).BackColor = SystemColors.Window
                 End If
                 ' The TPDO4 COB-ID is 0x480 plus the node ID.
                 temp = &H480 + temp
@@ -2203,20 +2197,6 @@ END_OF_CONVERT_ROW_B:
                             txtNodeID(index).BackColor = Color.Yellow
                         End If
                     Catch ex As Exception
-                        temp = 0
-                        If temp = 0 Then
-                            temp = 1
-                            If IDUseHex Then
-                                txtNodeID(index).Text = "0x01"
-                            Else
-                                txtNodeID(index).Text = "1"
-                            End If
-                            txtNodeID(index).BackColor = SystemColors.Window
-                        End If
-                    End Try
-                Else
-                    temp = 0
-                    If temp = 0 Then
                         temp = 1
                         If IDUseHex Then
                             txtNodeID(index).Text = "0x01"
@@ -2224,7 +2204,15 @@ END_OF_CONVERT_ROW_B:
                             txtNodeID(index).Text = "1"
                         End If
                         txtNodeID(index).BackColor = SystemColors.Window
+                    End Try
+                Else
+                    temp = 1
+                    If IDUseHex Then
+                        txtNodeID(index).Text = "0x01"
+                    Else
+                        txtNodeID(index).Text = "1"
                     End If
+                    txtNodeID(index).BackColor = SystemColors.Window
                 End If
                 ' The RPDO1 COB-ID is 0x200 plus the node ID.
                 temp = &H200 + temp
@@ -2263,20 +2251,6 @@ END_OF_CONVERT_ROW_B:
                             txtNodeID(index).BackColor = Color.Yellow
                         End If
                     Catch ex As Exception
-                        temp = 0
-                        If temp = 0 Then
-                            temp = 1
-                            If IDUseHex Then
-                                txtNodeID(index).Text = "0x01"
-                            Else
-                                txtNodeID(index).Text = "1"
-                            End If
-                            txtNodeID(index).BackColor = SystemColors.Window
-                        End If
-                    End Try
-                Else
-                    temp = 0
-                    If temp = 0 Then
                         temp = 1
                         If IDUseHex Then
                             txtNodeID(index).Text = "0x01"
@@ -2284,7 +2258,15 @@ END_OF_CONVERT_ROW_B:
                             txtNodeID(index).Text = "1"
                         End If
                         txtNodeID(index).BackColor = SystemColors.Window
+                    End Try
+                Else
+                    temp = 1
+                    If IDUseHex Then
+                        txtNodeID(index).Text = "0x01"
+                    Else
+                        txtNodeID(index).Text = "1"
                     End If
+                    txtNodeID(index).BackColor = SystemColors.Window
                 End If
                 ' The RPDO2 COB-ID is 0x300 plus the node ID.
                 temp = &H300 + temp
@@ -2323,20 +2305,6 @@ END_OF_CONVERT_ROW_B:
                             txtNodeID(index).BackColor = Color.Yellow
                         End If
                     Catch ex As Exception
-                        temp = 0
-                        If temp = 0 Then
-                            temp = 1
-                            If IDUseHex Then
-                                txtNodeID(index).Text = "0x01"
-                            Else
-                                txtNodeID(index).Text = "1"
-                            End If
-                            txtNodeID(index).BackColor = SystemColors.Window
-                        End If
-                    End Try
-                Else
-                    temp = 0
-                    If temp = 0 Then
                         temp = 1
                         If IDUseHex Then
                             txtNodeID(index).Text = "0x01"
@@ -2344,7 +2312,15 @@ END_OF_CONVERT_ROW_B:
                             txtNodeID(index).Text = "1"
                         End If
                         txtNodeID(index).BackColor = SystemColors.Window
+                    End Try
+                Else
+                    temp = 1
+                    If IDUseHex Then
+                        txtNodeID(index).Text = "0x01"
+                    Else
+                        txtNodeID(index).Text = "1"
                     End If
+                    txtNodeID(index).BackColor = SystemColors.Window
                 End If
                 ' The RPDO3 COB-ID is 0x400 plus the node ID.
                 temp = &H400 + temp
@@ -2383,20 +2359,6 @@ END_OF_CONVERT_ROW_B:
                             txtNodeID(index).BackColor = Color.Yellow
                         End If
                     Catch ex As Exception
-                        temp = 0
-                        If temp = 0 Then
-                            temp = 1
-                            If IDUseHex Then
-                                txtNodeID(index).Text = "0x01"
-                            Else
-                                txtNodeID(index).Text = "1"
-                            End If
-                            txtNodeID(index).BackColor = SystemColors.Window
-                        End If
-                    End Try
-                Else
-                    temp = 0
-                    If temp = 0 Then
                         temp = 1
                         If IDUseHex Then
                             txtNodeID(index).Text = "0x01"
@@ -2404,7 +2366,15 @@ END_OF_CONVERT_ROW_B:
                             txtNodeID(index).Text = "1"
                         End If
                         txtNodeID(index).BackColor = SystemColors.Window
+                    End Try
+                Else
+                    temp = 1
+                    If IDUseHex Then
+                        txtNodeID(index).Text = "0x01"
+                    Else
+                        txtNodeID(index).Text = "1"
                     End If
+                    txtNodeID(index).BackColor = SystemColors.Window
                 End If
                 ' The RPDO4 COB-ID is 0x500 plus the node ID.
                 temp = &H500 + temp
