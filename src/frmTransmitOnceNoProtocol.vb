@@ -1135,7 +1135,6 @@ goOnCheckData4:
                             If (MSGvar > 255) Then
                                 Me.txtData1(index).BackColor = Color.Yellow
                                 foundWrongFormat = True
-                                GoTo goOnCheckData5_D1
                             Else
                                 Me.txtData1(index).BackColor = SystemColors.Window
                                 txtData1(index).Text = "0x" + MSGvar.ToString("X2")
@@ -1143,10 +1142,8 @@ goOnCheckData4:
                         Catch ex As Exception
                             Me.txtData1(index).BackColor = Color.Yellow
                             foundWrongFormat = True
-                            GoTo goOnCheckData5_D1
                         End Try
                     End If
-goOnCheckData5_D1:
                     ' Hidden and empty boxes are converted or passed over too. A failing box
                     ' keeps its text, and the bytes past it are still converted.
                     MSGvar_S = Trim(txtData2(index).Text)
@@ -1156,7 +1153,6 @@ goOnCheckData5_D1:
                             If (MSGvar > 255) Then
                                 Me.txtData2(index).BackColor = Color.Yellow
                                 foundWrongFormat = True
-                                GoTo goOnCheckData5_D2
                             Else
                                 Me.txtData2(index).BackColor = SystemColors.Window
                                 txtData2(index).Text = "0x" + MSGvar.ToString("X2")
@@ -1164,10 +1160,8 @@ goOnCheckData5_D1:
                         Catch ex As Exception
                             Me.txtData2(index).BackColor = Color.Yellow
                             foundWrongFormat = True
-                            GoTo goOnCheckData5_D2
                         End Try
                     End If
-goOnCheckData5_D2:
                     MSGvar_S = Trim(txtData3(index).Text)
                     If (MSGvar_S.Length <> 0) Then
                         Try
@@ -1175,7 +1169,6 @@ goOnCheckData5_D2:
                             If (MSGvar > 255) Then
                                 Me.txtData3(index).BackColor = Color.Yellow
                                 foundWrongFormat = True
-                                GoTo goOnCheckData5_D3
                             Else
                                 Me.txtData3(index).BackColor = SystemColors.Window
                                 txtData3(index).Text = "0x" + MSGvar.ToString("X2")
@@ -1183,10 +1176,8 @@ goOnCheckData5_D2:
                         Catch ex As Exception
                             Me.txtData3(index).BackColor = Color.Yellow
                             foundWrongFormat = True
-                            GoTo goOnCheckData5_D3
                         End Try
                     End If
-goOnCheckData5_D3:
                     MSGvar_S = Trim(txtData4(index).Text)
                     If (MSGvar_S.Length <> 0) Then
                         Try
@@ -1194,7 +1185,6 @@ goOnCheckData5_D3:
                             If (MSGvar > 255) Then
                                 Me.txtData4(index).BackColor = Color.Yellow
                                 foundWrongFormat = True
-                                GoTo goOnCheckData5_D4
                             Else
                                 Me.txtData4(index).BackColor = SystemColors.Window
                                 txtData4(index).Text = "0x" + MSGvar.ToString("X2")
@@ -1202,10 +1192,8 @@ goOnCheckData5_D3:
                         Catch ex As Exception
                             Me.txtData4(index).BackColor = Color.Yellow
                             foundWrongFormat = True
-                            GoTo goOnCheckData5_D4
                         End Try
                     End If
-goOnCheckData5_D4:
                     MSGvar_S = Trim(txtData5(index).Text)
                     If (MSGvar_S.Length <> 0) Then
                         Try
@@ -1213,7 +1201,6 @@ goOnCheckData5_D4:
                             If (MSGvar > 255) Then
                                 Me.txtData5(index).BackColor = Color.Yellow
                                 foundWrongFormat = True
-                                GoTo goOnCheckData5_D5
                             Else
                                 Me.txtData5(index).BackColor = SystemColors.Window
                                 txtData5(index).Text = "0x" + MSGvar.ToString("X2")
@@ -1221,10 +1208,8 @@ goOnCheckData5_D4:
                         Catch ex As Exception
                             Me.txtData5(index).BackColor = Color.Yellow
                             foundWrongFormat = True
-                            GoTo goOnCheckData5_D5
                         End Try
                     End If
-goOnCheckData5_D5:
                     MSGvar_S = Trim(txtData6(index).Text)
                     If (MSGvar_S.Length <> 0) Then
                         Try
@@ -1232,7 +1217,6 @@ goOnCheckData5_D5:
                             If (MSGvar > 255) Then
                                 Me.txtData6(index).BackColor = Color.Yellow
                                 foundWrongFormat = True
-                                GoTo goOnCheckData5_D6
                             Else
                                 Me.txtData6(index).BackColor = SystemColors.Window
                                 txtData6(index).Text = "0x" + MSGvar.ToString("X2")
@@ -1240,10 +1224,8 @@ goOnCheckData5_D5:
                         Catch ex As Exception
                             Me.txtData6(index).BackColor = Color.Yellow
                             foundWrongFormat = True
-                            GoTo goOnCheckData5_D6
                         End Try
                     End If
-goOnCheckData5_D6:
                     MSGvar_S = Trim(txtData7(index).Text)
                     If (MSGvar_S.Length <> 0) Then
                         Try
@@ -1251,7 +1233,6 @@ goOnCheckData5_D6:
                             If (MSGvar > 255) Then
                                 Me.txtData7(index).BackColor = Color.Yellow
                                 foundWrongFormat = True
-                                GoTo goOnCheckData5_D7
                             Else
                                 Me.txtData7(index).BackColor = SystemColors.Window
                                 txtData7(index).Text = "0x" + MSGvar.ToString("X2")
@@ -1259,10 +1240,8 @@ goOnCheckData5_D6:
                         Catch ex As Exception
                             Me.txtData7(index).BackColor = Color.Yellow
                             foundWrongFormat = True
-                            GoTo goOnCheckData5_D7
                         End Try
                     End If
-goOnCheckData5_D7:
                     MSGvar_S = Trim(txtData8(index).Text)
                     If (MSGvar_S.Length <> 0) Then
                         Try
@@ -1294,7 +1273,6 @@ goOnCheckData5:
                             If (MSGvar > 255) Then
                                 Me.txtData1(index).BackColor = Color.Yellow
                                 foundWrongFormat = True
-                                GoTo goOnCheckData6_D1
                             Else
                                 Me.txtData1(index).BackColor = SystemColors.Window
                                 txtData1(index).Text = Convert.ToString(MSGvar)
@@ -1302,10 +1280,8 @@ goOnCheckData5:
                         Catch ex As Exception
                             Me.txtData1(index).BackColor = Color.Yellow
                             foundWrongFormat = True
-                            GoTo goOnCheckData6_D1
                         End Try
                     End If
-goOnCheckData6_D1:
                     MSGvar_S = Trim(txtData2(index).Text)
                     If (MSGvar_S.Length <> 0) Then
                         Try
@@ -1313,7 +1289,6 @@ goOnCheckData6_D1:
                             If (MSGvar > 255) Then
                                 Me.txtData2(index).BackColor = Color.Yellow
                                 foundWrongFormat = True
-                                GoTo goOnCheckData6_D2
                             Else
                                 Me.txtData2(index).BackColor = SystemColors.Window
                                 txtData2(index).Text = Convert.ToString(MSGvar)
@@ -1321,10 +1296,8 @@ goOnCheckData6_D1:
                         Catch ex As Exception
                             Me.txtData2(index).BackColor = Color.Yellow
                             foundWrongFormat = True
-                            GoTo goOnCheckData6_D2
                         End Try
                     End If
-goOnCheckData6_D2:
                     MSGvar_S = Trim(txtData3(index).Text)
                     If (MSGvar_S.Length <> 0) Then
                         Try
@@ -1332,7 +1305,6 @@ goOnCheckData6_D2:
                             If (MSGvar > 255) Then
                                 Me.txtData3(index).BackColor = Color.Yellow
                                 foundWrongFormat = True
-                                GoTo goOnCheckData6_D3
                             Else
                                 Me.txtData3(index).BackColor = SystemColors.Window
                                 txtData3(index).Text = Convert.ToString(MSGvar)
@@ -1340,10 +1312,8 @@ goOnCheckData6_D2:
                         Catch ex As Exception
                             Me.txtData3(index).BackColor = Color.Yellow
                             foundWrongFormat = True
-                            GoTo goOnCheckData6_D3
                         End Try
                     End If
-goOnCheckData6_D3:
                     MSGvar_S = Trim(txtData4(index).Text)
                     If (MSGvar_S.Length <> 0) Then
                         Try
@@ -1351,7 +1321,6 @@ goOnCheckData6_D3:
                             If (MSGvar > 255) Then
                                 Me.txtData4(index).BackColor = Color.Yellow
                                 foundWrongFormat = True
-                                GoTo goOnCheckData6_D4
                             Else
                                 Me.txtData4(index).BackColor = SystemColors.Window
                                 txtData4(index).Text = Convert.ToString(MSGvar)
@@ -1359,10 +1328,8 @@ goOnCheckData6_D3:
                         Catch ex As Exception
                             Me.txtData4(index).BackColor = Color.Yellow
                             foundWrongFormat = True
-                            GoTo goOnCheckData6_D4
                         End Try
                     End If
-goOnCheckData6_D4:
                     MSGvar_S = Trim(txtData5(index).Text)
                     If (MSGvar_S.Length <> 0) Then
                         Try
@@ -1370,7 +1337,6 @@ goOnCheckData6_D4:
                             If (MSGvar > 255) Then
                                 Me.txtData5(index).BackColor = Color.Yellow
                                 foundWrongFormat = True
-                                GoTo goOnCheckData6_D5
                             Else
                                 Me.txtData5(index).BackColor = SystemColors.Window
                                 txtData5(index).Text = Convert.ToString(MSGvar)
@@ -1378,10 +1344,8 @@ goOnCheckData6_D4:
                         Catch ex As Exception
                             Me.txtData5(index).BackColor = Color.Yellow
                             foundWrongFormat = True
-                            GoTo goOnCheckData6_D5
                         End Try
                     End If
-goOnCheckData6_D5:
                     MSGvar_S = Trim(txtData6(index).Text)
                     If (MSGvar_S.Length <> 0) Then
                         Try
@@ -1389,7 +1353,6 @@ goOnCheckData6_D5:
                             If (MSGvar > 255) Then
                                 Me.txtData6(index).BackColor = Color.Yellow
                                 foundWrongFormat = True
-                                GoTo goOnCheckData6_D6
                             Else
                                 Me.txtData6(index).BackColor = SystemColors.Window
                                 txtData6(index).Text = Convert.ToString(MSGvar)
@@ -1397,10 +1360,8 @@ goOnCheckData6_D5:
                         Catch ex As Exception
                             Me.txtData6(index).BackColor = Color.Yellow
                             foundWrongFormat = True
-                            GoTo goOnCheckData6_D6
                         End Try
                     End If
-goOnCheckData6_D6:
                     MSGvar_S = Trim(txtData7(index).Text)
                     If (MSGvar_S.Length <> 0) Then
                         Try
@@ -1408,7 +1369,6 @@ goOnCheckData6_D6:
                             If (MSGvar > 255) Then
                                 Me.txtData7(index).BackColor = Color.Yellow
                                 foundWrongFormat = True
-                                GoTo goOnCheckData6_D7
                             Else
                                 Me.txtData7(index).BackColor = SystemColors.Window
                                 txtData7(index).Text = Convert.ToString(MSGvar)
@@ -1416,10 +1376,8 @@ goOnCheckData6_D6:
                         Catch ex As Exception
                             Me.txtData7(index).BackColor = Color.Yellow
                             foundWrongFormat = True
-                            GoTo goOnCheckData6_D7
                         End Try
                     End If
-goOnCheckData6_D7:
                     MSGvar_S = Trim(txtData8(index).Text)
                     If (MSGvar_S.Length <> 0) Then
                         Try
